@@ -1,0 +1,102 @@
+Imports DevExpress.XtraEditors.Controls
+
+Public Class ColorSelect
+    Public ExcelApp As Microsoft.Office.Interop.Excel.Application = DataMapAddin.CurrentInstance.HostApplication
+    Private Sub ColorPick_MapColor_EditValueChanged(sender As Object, e As EventArgs) Handles ColorPick_MapColor.EditValueChanged
+        Dim My As System.Drawing.Color = ColorPick_MapColor.Color
+
+        ' The fill has no alpha, so transparency is dropped here and only kept in the text.
+        ExcelApp.Selection.Interior.Color = RGB(My.R, My.G, My.B)
+        If My.A = 255 Then
+            ExcelApp.Selection.value = ExcelColor2HEX(RGB(My.R, My.G, My.B))
+        Else
+            ' Alpha is scaled to 0..1 and rounded, e.g. A=128 gives 0.5.
+            ExcelApp.Selection.value = "rgba(" & My.R & "," & My.G & ", " & My.B & "," & ExcelApp.WorksheetFunction.Round(My.A / 255, 2) & ")"
+        End If
+
+    End Sub
+    Public Function ExcelColor2HEX(myColor As Long) As String
+        Dim my1, my2, my3
+        my1 = myColor Mod 256
+        my2 = (myColor \ 256) Mod 256
+        my3 = (myColor \ 256) \ 256
+        ExcelColor2HEX = "#" & ExcelApp.WorksheetFunction.Text(Hex(my1), "00") & ExcelApp.WorksheetFunction.Text(Hex(my2), "00") & ExcelApp.WorksheetFunction.Text(Hex(my3), "00")
+
+    End Function
+    ''' <summary>
+    ''' Alpha comes first, giving "#AARRGGBB".
+    ''' </summary>
+    Public Function ExcelColor2HE(R As Integer, G As Integer, B As Integer, A As Integer) As String
+
+        ExcelColor2HE = "#" & ExcelApp.WorksheetFunction.Text(Hex(A), "00") & ExcelApp.WorksheetFunction.Text(Hex(R), "00") & ExcelApp.WorksheetFunction.Text(Hex(G), "00") & ExcelApp.WorksheetFunction.Text(Hex(B), "00")
+
+    End Function
+    Private Sub Btn_InCol216_Click(sender As Object, e As EventArgs) Handles Btn_InCol216.Click
+        Dim w As Microsoft.Office.Interop.Excel.Worksheet = ExcelApp.ActiveSheet
+        Dim rwCount, colCount As Integer
+        Dim mRange As Microsoft.Office.Interop.Excel.Range = ExcelApp.Selection
+
+        rwCount = mRange.Rows.Count
+        colCount = mRange.Columns.Count
+        For rw = 0 To rwCount - 1
+            For col = 0 To colCount - 1
+                ' Only the fill is read, so writing a value into the next column does not change
+                ' the color read on the next step.
+                w.Cells(mRange.Row + rw, mRange.Column + col + 1).value = ExcelColor2HEXE(CType(w.Cells(mRange.Row + rw, mRange.Column + col).DisplayFormat.Interior.Color, Long))
+                ' Keeps the form responsive while a large selection is processed.
+                Application.DoEvents()
+            Next
+            Application.DoEvents()
+        Next
+    End Sub
+    Private Sub ColorPick_MapColor_ColorPickDialogShowing(sender As Object, e As DevExpress.XtraEditors.ColorPickDialogShowingEventArgs) Handles ColorPick_MapColor.ColorPickDialogShowing
+        ' The form is TopMost, so it is hidden while the picker dialog is open and shown again
+        ' when it closes.
+        Me.Hide()
+    End Sub
+
+    Private Sub ColorPick_MapColor_ColorPickDialogClosed(sender As Object, e As DevExpress.XtraEditors.ColorPickDialogClosedEventArgs) Handles ColorPick_MapColor.ColorPickDialogClosed
+        Me.Show()
+    End Sub
+    ''' <summary>
+    ''' Excel stores a color as R + G*256 + B*65536, so the low byte is red. RGB(255,128,0) = 33023
+    ''' gives "#FF8000".
+    ''' </summary>
+    Public Function ExcelColor2HEXE(myColor As Long) As String
+        Dim my1, my2, my3 As String
+        my1 = Hex(myColor Mod 256)
+        my2 = Hex((myColor \ 256) Mod 256)
+        my3 = Hex((myColor \ 256) \ 256)
+        ' Pad each channel to two digits so the code is always six hex characters.
+        If my1.Length = 1 Then my1 = "0" & my1
+        If my2.Length = 1 Then my2 = "0" & my2
+        If my3.Length = 1 Then my3 = "0" & my3
+
+        ExcelColor2HEXE = "#" & my1 & my2 & my3
+
+    End Function
+    Private Sub Btn_InExcelCol_Click(sender As Object, e As EventArgs) Handles Btn_InExcelCol.Click
+        Dim w As Microsoft.Office.Interop.Excel.Worksheet = ExcelApp.ActiveSheet
+        Dim rwCount, colCount As Integer
+        Dim mRange As Microsoft.Office.Interop.Excel.Range = ExcelApp.Selection
+
+        rwCount = mRange.Rows.Count
+        colCount = mRange.Columns.Count
+        For rw = 0 To rwCount - 1
+            For col = 0 To colCount - 1
+                w.Cells(mRange.Row + rw, mRange.Column + col + 1).value = w.Cells(mRange.Row + rw, mRange.Column + col).DisplayFormat.Interior.Color
+                Application.DoEvents()
+            Next
+            Application.DoEvents()
+        Next
+    End Sub
+
+    Private Sub ColorSelect_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        colorSelectStatus = True
+    End Sub
+
+    Private Sub ColorSelect_Closed(sender As Object, e As FormClosedEventArgs) Handles MyBase.Closed
+        colorSelectStatus = False
+    End Sub
+
+End Class

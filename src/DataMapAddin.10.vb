@@ -1,0 +1,219 @@
+Imports AddinExpress.MSO
+Imports Microsoft.Office.Interop
+
+Partial Public Class DataMapAddin
+    Inherits ADXAddinModule
+
+    ''' <summary>
+    ''' Redraws row rowNum alone when showStatus is True, after clearing the map. Otherwise it sends
+    ''' every row from 5 to DataNum in turn.
+    ''' </summary>
+    Private Sub Type_GB005(ByVal showStatus As Boolean, ByVal rowNum As Integer)
+        Dim PolysString As String = ""
+        Dim waypoints, lines, polys As String
+        Dim lngPath As String = ""
+        Dim way As Integer
+        Dim a, b, c, d, Ranges As Object
+        Dim i As Integer
+
+        If showStatus Then
+            'single point
+            a = sheet.Range("C" & rowNum).Text
+            b = sheet.Range("D" & rowNum).Text
+            c = sheet.Range("F" & rowNum).Text
+            d = sheet.Range("G" & rowNum).Text
+            lines = JsString(sheet.Range("M" & rowNum).Text)
+            ' CountA counts non-empty cells, but the loop reads the first "way" columns from N.
+            ' Waypoints must therefore be filled from N onward with no gaps.
+            way = CInt(ExcelApp.WorksheetFunction.CountA(sheet.Range("N" & rowNum & ":W" & rowNum)))
+            If way = 0 Then
+                waypoints = ""
+                polys = ""
+            Else
+                Ranges = sheet.Range("N" & rowNum & ":W" & rowNum).Value
+                waypoints = ""
+                polys = ""
+                For i = 0 To way - 1
+                    ' Each waypoint cell must hold "lng,lat", because the code indexes the part
+                    ' after the comma. Prepending reverses the column order: N="1,2" and O="3,4"
+                    ' give "LngLat(3,4),LngLat(1,2),".
+                    waypoints = "new AMap.LngLat(" & JsNumber(Split(Ranges(1, i + 1), ",")(0)) & "," & JsNumber(Split(Ranges(1, i + 1), ",")(1)) & ")," & waypoints
+                    polys = "[" & JsNumber(Split(Ranges(1, i + 1), ",")(0)) & "," & JsNumber(Split(Ranges(1, i + 1), ",")(1)) & "]," & polys
+                Next
+                ' Left drops the trailing comma left by the loop.
+                waypoints = "waypoints:[" & Left(waypoints, Len(waypoints) - 1) & "]"
+            End If
+            PolysString = "map.clearMap();
+                        var driving = new AMap.Driving({map: map,policy: AMap.DrivingPolicy['" & JsString(sheet.Range("D3").Text) & "']});
+                        driving.search([" & JsNumber(a) & "," & JsNumber(b) & "],[" & JsNumber(c) & "," & JsNumber(d) & "],{" & waypoints & "}); 
+    function drawRoute (route) {
+        var path = parseRouteToPath(route)
+                 var startMarker = new AMap.Marker({
+            position: path[0],
+            icon: 'https://webapi.amap.com/theme/v1.3/markers/n/start.png',
+            map: map
+        })
+        var endMarker = new AMap.Marker({
+            position: path[path.length - 1],
+            icon: 'https://webapi.amap.com/theme/v1.3/markers/n/end.png',
+            map: map
+        })
+        var routeLine = new AMap.Polyline({
+            path: path,
+            isOutline: true,
+            outlineColor: '#ffeeee',
+            borderWeight: 2,
+            strokeWeight: 8,
+            strokeColor: '" & lines & "',
+            lineJoin: 'round'
+        })
+        routeLine.setMap(map)
+        map.setFitView([ startMarker, endMarker, routeLine ])
+    }
+    function parseRouteToPath(route) {
+        var path = []
+        for (var i = 0, l = route.steps.length; i < l; i++) {
+            var step = route.steps[i]
+
+            for (var j = 0, n = step.path.length; j < n; j++) {
+              path.push(step.path[j])
+            }
+        }
+        return path
+    }"
+            WebBrowser.EvalScript(PolysString)
+        Else
+            ' The row callbacks in the script call back into .NET through this name.
+            WebBrowser.RegisterJSExtensionFunction("geoDistanceM", New EO.WebBrowser.JSExtInvokeHandler(AddressOf WebView_JSgeoDistanceM))
+            For i = 5 To DataNum
+                Try
+                    a = sheet.Range("C" & i).Text
+                    b = sheet.Range("D" & i).Text
+                    c = sheet.Range("F" & i).Text
+                    d = sheet.Range("G" & i).Text
+                    lines = JsString(sheet.Range("M" & i).Text)
+                    way = CInt(ExcelApp.WorksheetFunction.CountA(sheet.Range("N" & i & ":W" & i)))
+                    If way = 0 Then
+                        waypoints = ""
+                        polys = ""
+                    Else
+                        Ranges = sheet.Range("N" & i & ":W" & i).Value
+                        waypoints = ""
+                        polys = ""
+                        For j As Integer = 0 To way - 1
+                            waypoints = "new AMap.LngLat(" & JsNumber(Split(Ranges(1, j + 1), ",")(0)) & "," & JsNumber(Split(Ranges(1, j + 1), ",")(1)) & ")," & waypoints
+                            polys = "[" & JsNumber(Split(Ranges(1, j + 1), ",")(0)) & "," & JsNumber(Split(Ranges(1, j + 1), ",")(1)) & "]," & polys
+                        Next
+                        waypoints = "waypoints:[" & Left(waypoints, Len(waypoints) - 1) & "]"
+                        ' Names carry the row number, so each row's script declares its own
+                        ' globals, e.g. markers7 and positions7 for row 7.
+                        polys = "var markers" & i & "  = [];var positions" & i & "  =[" & Left(polys, Len(polys) - 1) & "];
+                                for (var i = 0, marker; i < positions" & i & " .length; i++) {
+        marker = new AMap.Marker({
+            map: map,
+            position: positions" & i & " [i],
+            icon: 'https://webapi.amap.com/theme/v1.3/markers/n/mid.png'
+        });
+        markers" & i & ".push(marker);
+    };"
+                    End If
+                    If Not IsNumeric(a) Or Not IsNumeric(b) Or Not IsNumeric(c) Or Not IsNumeric(d) Then
+                        sheet.Range("L" & i).Value = "Lng or Lat is not Numeric,"
+                    ElseIf sheet.Range("H" & i).Text = "" Then
+                        ' "Send" is written before the search runs. The search is asynchronous,
+                        ' and its callback passes the row number i so the result can be matched to
+                        ' its row.
+                        sheet.Range("L" & i).Value = "Send"
+                        PolysString = "
+                        var driving" & i & " = new AMap.Driving({policy: AMap.DrivingPolicy['" & JsString(sheet.Range("D3").Text) & "']});
+                        driving" & i & ".search([" & JsNumber(a) & "," & JsNumber(b) & "],[" & JsNumber(c) & "," & JsNumber(d) & "],{" & waypoints & "}, function(status, result) {
+                        if (status === 'complete' && result.info === 'OK') {                       
+                        geoDistanceM(" & i & ",result.routes[0].distance,result.routes[0].time,result.routes[0].tolls,result.routes[0].tolls_distance,'完成');drawRoute(result.routes[0]);" & polys & "};
+                        if (status === 'error') {geoDistanceM(" & i & ",'','','','','','','','','',errorCodes[result]);};
+                        if (status === 'no_data') {geoDistanceM(" & i & ",'','','','','','','','','','无数据');};
+                        }); 
+    function drawRoute (route) {
+        var path = parseRouteToPath(route)
+                 var startMarker = new AMap.Marker({
+            position: path[0],
+            icon: 'https://webapi.amap.com/theme/v1.3/markers/n/start.png',
+            map: map
+        })
+        var endMarker = new AMap.Marker({
+            position: path[path.length - 1],
+            icon: 'https://webapi.amap.com/theme/v1.3/markers/n/end.png',
+            map: map
+        })
+        var routeLine = new AMap.Polyline({
+            path: path,
+            isOutline: true,
+            outlineColor: '#ffeeee',
+            borderWeight: 2,
+            strokeWeight: 8,
+            strokeColor: '" & lines & "',
+            lineJoin: 'round'
+        })
+        routeLine.setMap(map)
+        map.setFitView([ startMarker, endMarker, routeLine ])
+    }
+    function parseRouteToPath(route) {
+        var path = []
+        for (var i = 0, l = route.steps.length; i < l; i++) {
+            var step = route.steps[i]
+
+            for (var j = 0, n = step.path.length; j < n; j++) {
+              path.push(step.path[j])
+            }
+        }
+        return path
+    }"
+                        WebBrowser.EvalScript(PolysString)
+                        ' Runs after every sent row, before the next row is read.
+                        Call moduleMap.mDelay(moduleMap.SpeedGeoPath)
+                        ' Exit Sub skips the reset after the loop, so the button stays pressed.
+                        If Btn_Stop.Pressed Then Exit Sub
+                    End If
+                Catch ex As Exception
+                    ' A failure is reported in L2, not the row's L cell. The button is released
+                    ' and the loop goes on with the next row.
+                    Btn_Stop.Pressed = False
+                    sheet.Range("L" & 2).Value = "Error: " & ex.Message
+                End Try
+                ' Lets Excel process input during the loop, which is how a Stop click can take
+                ' effect.
+                System.Windows.Forms.Application.DoEvents()
+            Next
+            Btn_Stop.Pressed = False
+        End If
+    End Sub
+
+    Private Shared Function JsString(ByVal value As Object) As String
+        Dim s As String = Convert.ToString(value)
+        Dim sb As New System.Text.StringBuilder(s.Length)
+        For Each ch As Char In s
+            Select Case ch
+                Case "\"c
+                    sb.Append("\\")
+                Case "'"c
+                    sb.Append("\'")
+                Case """"c
+                    sb.Append("\""")
+                Case Else
+                    If AscW(ch) < 32 OrElse ch = "<"c OrElse ch = ">"c OrElse AscW(ch) = &H2028 OrElse AscW(ch) = &H2029 Then
+                        sb.Append("\u").Append(AscW(ch).ToString("x4"))
+                    Else
+                        sb.Append(ch)
+                    End If
+            End Select
+        Next
+        Return sb.ToString()
+    End Function
+
+    Private Shared Function JsNumber(ByVal value As Object) As String
+        ' Cell text stays inside a string literal. "116.4" becomes Number('116.4'), and text that
+        ' is not a number gives NaN in the script.
+        Return "Number('" & JsString(value) & "')"
+    End Function
+
+
+End Class

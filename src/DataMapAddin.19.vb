@@ -1,0 +1,65 @@
+#Region "Interop Namespaces"
+Imports Excel = Microsoft.Office.Interop.Excel
+Imports ADXExcel = AddinExpress.XL
+Imports VB = Microsoft.VisualBasic
+Imports System.Data.OleDb
+Imports System.Runtime.InteropServices
+#End Region
+
+Partial Public Class DataMapAddin
+    Inherits AddinExpress.MSO.ADXAddinModule
+
+    Private Sub Btn_selectGegion_OnClick(sender As Object, control As AddinExpress.MSO.IRibbonControl, pressed As Boolean) Handles Btn_selectGegion.OnClick
+        Try
+            Me.sheet = ExcelApp.ActiveSheet
+            ' The resource folder must be set before either button does anything.
+            If moduleMap.FilePath = "" Then
+                VB.MsgBox("本地资源文件夹未设置，请到转到【账户】】菜单中【用户参数】页面，设置本地资源文件夹路径！", 0, "DataMap For Excel")
+                Exit Sub
+            End If
+            ' Only the displayed text "EA001" in B3 triggers any action; other values do nothing.
+            moduleMap.Type_ID = sheet.Range("B3").Text
+            Select Case moduleMap.Type_ID
+                Case "EA001"
+                    Dim str_emid() As String  '将区域内EMID放到这个数组内
+                    Dim ShapeX As Excel.Shape
+                    ' GroupItems only works when the selection is one grouped shape; any other
+                    ' selection throws, and the Catch below shows the message.
+                    Dim length As Integer = ExcelApp.Selection.ShapeRange.GroupItems.Count
+                    ReDim str_emid(length)
+                    ' Slot i-1 holds group item i, and items whose names lack an underscore leave
+                    ' their slot empty.
+                    For i = 1 To length
+                        ShapeX = ExcelApp.Selection.ShapeRange.GroupItems(i)
+                        If InStr(ShapeX.Name, "_") > 0 Then
+                            str_emid(i - 1) = ShapeX.Name
+                        End If
+                        Application.DoEvents()
+                    Next
+                    sheet.Shapes.Range(str_emid).Select()
+            End Select
+        Catch ex As Exception
+            VB.MsgBox(ex.Message, 0, "DataMap For Excel")
+        End Try
+    End Sub
+    Private Sub Btn_d2emp_OnClick(sender As Object, control As AddinExpress.MSO.IRibbonControl, pressed As Boolean) Handles Btn_d2emp.OnClick
+        Try
+            Me.sheet = ExcelApp.ActiveSheet
+            If moduleMap.FilePath = "" Then
+                VB.MsgBox("本地资源文件夹未设置，请到转到【账户】】菜单中【用户参数】页面，设置本地资源文件夹路径！", 0, "DataMap For Excel")
+                Exit Sub
+            End If
+            moduleMap.Type_ID = sheet.Range("B3").Text
+            Select Case moduleMap.Type_ID
+                Case "EA001"
+                    Dim ShapeX As Integer
+                    ShapeX = ExcelApp.Selection.ShapeRange.GroupItems.Count
+                    ' An empty group exits silently without loading data.
+                    If ShapeX = 0 Then Exit Sub
+                    LoadSelectEMData(ExcelApp.Selection.name)
+            End Select
+        Catch ex As Exception
+            VB.MsgBox(ex.Message, 0, "DataMap For Excel")
+        End Try
+    End Sub
+End Class

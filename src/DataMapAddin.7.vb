@@ -1,0 +1,191 @@
+Imports Microsoft.VisualBasic.ControlChars
+Imports System.Environment
+Imports Microsoft.Office.Interop
+Imports AddinExpress.MSO
+Imports EO.WebBrowser
+Imports Newtonsoft.Json
+
+Partial Public Class DataMapAddin
+    Inherits AddinExpress.MSO.ADXAddinModule
+
+#Region "时间距离"
+
+    ''' <summary>
+    ''' Finds a train transit route between the B/C and F/G coordinates. With showStatus it draws
+    ''' the route for rowNum only; otherwise it sends rows 5 to DataNum one at a time.
+    ''' </summary>
+    Private Sub Type_BB003(ByVal showStatus As Boolean, ByVal rowNum As Integer)
+
+        Dim i = "", jsStr = "", lng1, lat1, lng2, lat2
+        If showStatus = True Then
+            i = "renderOptions: {map: map, autoViewport: true},"
+            lng1 = sheet.Range("B" & rowNum).Text
+            lat1 = sheet.Range("C" & rowNum).Text
+            lng2 = sheet.Range("F" & rowNum).Text
+            lat2 = sheet.Range("G" & rowNum).Text
+            ' Clearing overlays first removes the previously drawn route. SerializeObject makes D3
+            ' a quoted, escaped JS string: "LEAST_TIME" becomes "BMAP_TRANSIT_POLICY_LEAST_TIME"
+            ' in quotes.
+            jsStr = "map.clearOverlays();var p1 = new BMap.Point(" & JsNumber(lng1) & ", " & JsNumber(lat1) & ");
+                                    var p2 = new BMap.Point(" & JsNumber(lng2) & ", " & JsNumber(lat2) & ");
+                                    var policystr = " & JsonConvert.SerializeObject("BMAP_TRANSIT_POLICY_" & sheet.Range("D3").Text) & ";
+                                    var transit = new BMap.TransitRoute(map, {
+                                        " & i & "
+                                        intercityPolicy: policystr,
+                                        transitTypePolicy: BMAP_TRANSIT_TYPE_POLICY_TRAIN
+                                    });
+                                    transit.search(p1, p2);
+                                   "
+            WebBrowser.EvalScript(jsStr)
+        Else
+            ' Without renderOptions the batch searches draw nothing on the map.
+            i = ""
+            ' The script's callback calls geoDistance, so it must be registered before any row is
+            ' sent.
+            WebBrowser.RegisterJSExtensionFunction("geoDistance", New EO.WebBrowser.JSExtInvokeHandler(AddressOf WebView_JSgeobDistance))
+            For i2 = 5 To DataNum
+                Try
+                    lng1 = sheet.Range("B" & i2).Text
+                    lat1 = sheet.Range("C" & i2).Text
+                    lng2 = sheet.Range("F" & i2).Text
+                    lat2 = sheet.Range("G" & i2).Text
+                    ' Rows with non-numeric coordinates are marked and never sent.
+                    If IsNumeric(lng1) = False Or IsNumeric(lat1) = False Or IsNumeric(lng2) = False Or IsNumeric(lat2) = False Then
+                        sheet.Range("N" & i2).Value = "Lng or Lat is not Numeric,"
+                    ElseIf sheet.Range("J" & i2).Text = "" Then
+                        ' The callback fires only when the search succeeds, so a failed search
+                        ' leaves the row at "Send".
+                        sheet.Range("N" & i2).Value = "Send"
+                        ' The row number is embedded as id so the callback can report which row
+                        ' the result belongs to.
+                        jsStr = "var p1 = new BMap.Point(" & JsNumber(lng1) & ", " & JsNumber(lat1) & ");
+                                    var p2 = new BMap.Point(" & JsNumber(lng2) & ", " & JsNumber(lat2) & ");
+                                    var id = " & i2 & ";
+                                    var policystr = " & JsonConvert.SerializeObject("BMAP_TRANSIT_POLICY_" & sheet.Range("D3").Text) & ";
+                                    var searchComplete = function(results) {
+                                        if (transit.getStatus() != BMAP_STATUS_SUCCESS) {
+                                            return;
+                                        }
+                                        var plan = results.getPlan(0);
+                                        geoDistance(id, plan.getDistance(true), plan.getDuration(true), '', '完成');
+                                    };
+                                    var transit = new BMap.TransitRoute(map, {
+                                        " & i & "
+                                        onSearchComplete: searchComplete,
+                                        intercityPolicy: policystr,
+                                        transitTypePolicy: BMAP_TRANSIT_TYPE_POLICY_TRAIN
+                                    });
+                                    transit.search(p1, p2);
+                                   "
+                        WebBrowser.EvalScript(jsStr)
+                        ' Waits SpeedGeoPath plus one second between requests, then checks for a
+                        ' stop request before the next row.
+                        moduleMap.mDelay(moduleMap.SpeedGeoPath + 1000)
+                        If Btn_Stop.Pressed = True Then Return
+                    End If
+                Catch ex As Exception
+                    Btn_Stop.Pressed = False
+                    ' Every row's error goes to N2, so only the latest error is kept. The loop
+                    ' goes on with the next row.
+                    sheet.Range("N" & 2).Value = "Error: " & ex.Message
+
+                End Try
+                ' Lets the stop button and the web view's callbacks be handled between rows.
+                System.Windows.Forms.Application.DoEvents()
+            Next
+
+            Btn_Stop.Pressed = False
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Same as Type_BB003, but the search uses the airplane transit type.
+    ''' </summary>
+    Private Sub Type_BB004(ByVal showStatus As Boolean, ByVal rowNum As Integer)
+
+        Dim i = "", jsStr = "", lng1, lat1, lng2, lat2
+        If showStatus = True Then
+            i = "renderOptions: {map: map, autoViewport: true},"
+            lng1 = sheet.Range("B" & rowNum).Text
+            lat1 = sheet.Range("C" & rowNum).Text
+            lng2 = sheet.Range("F" & rowNum).Text
+            lat2 = sheet.Range("G" & rowNum).Text
+            jsStr = "map.clearOverlays();var p1 = new BMap.Point(" & JsNumber(lng1) & ", " & JsNumber(lat1) & ");
+                                    var p2 = new BMap.Point(" & JsNumber(lng2) & ", " & JsNumber(lat2) & ");
+                                    var policystr = " & JsonConvert.SerializeObject("BMAP_TRANSIT_POLICY_" & sheet.Range("D3").Text) & ";
+                                    var transit = new BMap.TransitRoute(map, {
+                                        " & i & "
+                                        intercityPolicy: policystr,
+                                        transitTypePolicy: BMAP_TRANSIT_TYPE_POLICY_AIRPLANE
+                                    });
+                                    transit.search(p1, p2);
+                                   "
+            WebBrowser.EvalScript(jsStr)
+        Else
+            i = ""
+            WebBrowser.RegisterJSExtensionFunction("geoDistance", New EO.WebBrowser.JSExtInvokeHandler(AddressOf WebView_JSgeobDistance))
+            For i2 = 5 To DataNum
+                Try
+                    lng1 = sheet.Range("B" & i2).Text
+                    lat1 = sheet.Range("C" & i2).Text
+                    lng2 = sheet.Range("F" & i2).Text
+                    lat2 = sheet.Range("G" & i2).Text
+                    If IsNumeric(lng1) = False Or IsNumeric(lat1) = False Or IsNumeric(lng2) = False Or IsNumeric(lat2) = False Then
+                        sheet.Range("N" & i2).Value = "Lng or Lat is not Numeric,"
+                    ElseIf sheet.Range("J" & i2).Text = "" Then
+                        sheet.Range("N" & i2).Value = "Send"
+                        jsStr = "var p1 = new BMap.Point(" & JsNumber(lng1) & ", " & JsNumber(lat1) & ");
+                                    var p2 = new BMap.Point(" & JsNumber(lng2) & ", " & JsNumber(lat2) & ");
+                                    var id = " & i2 & ";
+                                    var policystr = " & JsonConvert.SerializeObject("BMAP_TRANSIT_POLICY_" & sheet.Range("D3").Text) & ";
+                                    var searchComplete = function(results) {
+                                        if (transit.getStatus() != BMAP_STATUS_SUCCESS) {
+                                            return;
+                                        }
+                                        var plan = results.getPlan(0);
+                                        geoDistance(id, plan.getDistance(true), plan.getDuration(true), '', '完成');
+                                    };
+                                    var transit = new BMap.TransitRoute(map, {
+                                        " & i & "
+                                        onSearchComplete: searchComplete,
+                                        intercityPolicy: policystr,
+                                        transitTypePolicy: BMAP_TRANSIT_TYPE_POLICY_AIRPLANE
+                                    });
+                                    transit.search(p1, p2);
+                                   "
+                        WebBrowser.EvalScript(jsStr)
+                        moduleMap.mDelay(moduleMap.SpeedGeoPath + 1000)
+                        If Btn_Stop.Pressed = True Then Return
+                    End If
+                Catch ex As Exception
+                    Btn_Stop.Pressed = False
+                    sheet.Range("N" & 2).Value = "Error: " & ex.Message
+
+                End Try
+                System.Windows.Forms.Application.DoEvents()
+            Next
+
+            Btn_Stop.Pressed = False
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Converts a cell's text into a JavaScript numeric literal. The invariant culture is tried
+    ''' first so "116.4" parses whatever the locale; otherwise the current culture is tried, so
+    ''' "116,4" in a comma-decimal locale also gives "116.4". Anything else gives "NaN", so the
+    ''' generated script still parses.
+    ''' </summary>
+    Private Shared Function JsNumber(ByVal text As Object) As String
+        Dim value As Double
+        Dim s As String = CStr(text)
+        If Double.TryParse(s, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, value) Then
+            ' The "R" format round-trips the double, so coordinates keep their full precision.
+            Return value.ToString("R", System.Globalization.CultureInfo.InvariantCulture)
+        End If
+        If IsNumeric(s) Then Return CDbl(s).ToString("R", System.Globalization.CultureInfo.InvariantCulture)
+        Return "NaN"
+    End Function
+
+#End Region
+
+End Class

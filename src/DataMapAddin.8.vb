@@ -1,0 +1,188 @@
+Imports EO.WebBrowser
+Imports EO.WebEngine
+Imports DevExpress.XtraEditors
+Imports Newtonsoft.Json
+Imports System.Data.OleDb
+Imports Microsoft.Office.Core
+Imports Microsoft.Office.Interop
+Imports DevExpress.XtraBars
+Imports Excel = Microsoft.Office.Interop.Excel
+Imports System.Security.Cryptography
+Imports System.Drawing.Imaging
+
+
+Imports AddinExpress.MSO
+Imports AddinExpress.XL
+
+Partial Public Class DataMapAddin
+    Inherits AddinExpress.MSO.ADXAddinModule
+
+    Private Sub Type_BB005(showStatus As Boolean, rowNum As Integer)
+        Dim evstr As String = "", paras As String = ""
+        If showStatus Then
+            paras = "renderOptions: {map: map, autoViewport: true},"
+            Dim P1 = sheet.Range("B" & rowNum).Text
+            Dim P2 = sheet.Range("C" & rowNum).Text
+            Dim P3 = sheet.Range("F" & rowNum).Text
+            Dim P4 = sheet.Range("G" & rowNum).Text
+            ' Clearing old overlays first means only this row's route stays on the map. Nothing is
+            ' written back to the sheet in this mode.
+            evstr = "map.clearOverlays();var p1 = new BMap.Point(" & JsNumber(P1) & ", " & JsNumber(P2) & ");
+                                    var p2 = new BMap.Point(" & JsNumber(P3) & ", " & JsNumber(P4) & ");
+                                    var riding= new BMap.RidingRoute(map, {
+                                        " & paras & "
+                                    });
+                                    riding.search(p1, p2);
+                                   "
+            WebBrowser.EvalScript(evstr)
+            Exit Sub
+        End If
+        paras = ""
+        ' Results come back asynchronously through this callback, so it must be registered before
+        ' the first search is sent.
+        WebBrowser.RegisterJSExtensionFunction("geoDistance", New EO.WebBrowser.JSExtInvokeHandler(AddressOf WebView_JSgeobDistance))
+        For i As Integer = 5 To DataNum
+            Try
+                Dim P1 = sheet.Range("B" & i).Text
+                Dim P2 = sheet.Range("C" & i).Text
+                Dim P3 = sheet.Range("F" & i).Text
+                Dim P4 = sheet.Range("G" & i).Text
+                If Not IsNumeric(P1) Or Not IsNumeric(P2) Or Not IsNumeric(P3) Or Not IsNumeric(P4) Then
+                    sheet.Range("N" & i).Value = "Lng or Lat is not Numeric,"
+                Else
+                    ' Rows that already have a distance in column J are skipped, so running again
+                    ' only resends rows without a result.
+                    If sheet.Range("J" & i).Text = "" Then
+                        sheet.Range("N" & i).Value = "Send"
+
+                        ' geoDistance receives (row, distance, duration, cost, status). Cost is
+                        ' always empty for riding. A failed search returns without calling it, so
+                        ' the row stays at "Send" with J empty.
+                        evstr = "var p1 = new BMap.Point(" & JsNumber(P1) & ", " & JsNumber(P2) & ");
+                                    var p2 = new BMap.Point(" & JsNumber(P3) & ", " & JsNumber(P4) & ");
+                                    var id = " & i & ";
+                                    var searchComplete = function(results) {
+                                        if (riding.getStatus() != BMAP_STATUS_SUCCESS) {
+                                            return;
+                                        }
+                                        var plan = results.getPlan(0);
+                                        geoDistance(id, plan.getDistance(true), plan.getDuration(true), '', '完成');
+                                    };
+                                    var riding = new BMap.RidingRoute(map, {
+                                        " & paras & "
+                                        onSearchComplete: searchComplete
+                                    });
+                                    riding.search(p1, p2);
+                                   "
+                        WebBrowser.EvalScript(evstr)
+                        ' mDelay spaces the requests. Stop is checked only after a request is
+                        ' sent, so skipped or invalid rows don't check it.
+                        mDelay(SpeedGeoPath)
+                        If Btn_Stop.Pressed Then Exit Sub
+                    End If
+                End If
+            Catch ex As Exception
+                Btn_Stop.Pressed = False
+                sheet.Range("N" & 2).Value = "Error: " & ex.Message
+            End Try
+            ' DoEvents lets the Stop click and the browser callbacks run while this loop is still
+            ' going.
+            System.Windows.Forms.Application.DoEvents()
+        Next
+        Btn_Stop.Pressed = False
+
+    End Sub
+
+    Private Sub WebView_JSgeobDistance(sender As Object, e As EO.WebBrowser.JSExtInvokeArgs)
+        Dim j As Integer
+        ' Argument 0 is the sheet row number the script was built with.
+        j = e.Arguments(0)
+        Try
+            sheet.Range("J" & j).Value = e.Arguments(1)
+            sheet.Range("K" & j).Value = e.Arguments(2)
+            ' Argument 3 (cost) is never written by this handler.
+            sheet.Range("N" & j).Value = e.Arguments(4)
+            ' Keeps the updated row near the top of the window. For example, row 20 scrolls to row
+            ' 16.
+            ExcelApp.ActiveWindow.ScrollRow = j - 4
+        Catch ex As Exception
+        End Try
+
+    End Sub
+
+    Private Sub Type_GB002(showStatus As Boolean, rowNum As Integer)
+        Dim evstr As String = "", paras As String = ""
+        ' H3 is optional and only adds cityd when filled. F3 is required, and D3 is used as a key
+        ' into AMap.TransferPolicy.
+        If sheet.Range("H3").Text = "" Then
+            paras = ""
+        Else
+            paras = "cityd:" & JsString(sheet.Range("H3").Text) & ","
+        End If
+
+        ' This check also runs before the single-route display.
+        If sheet.Range("F3").Text = "" Then
+            MsgBox("城市为必填项！", MsgBoxStyle.OkOnly, "DataMap For Excel")
+            Exit Sub
+        End If
+        If showStatus Then
+            Dim P1 = sheet.Range("B" & rowNum).Text
+            Dim P2 = sheet.Range("C" & rowNum).Text
+            Dim P3 = sheet.Range("F" & rowNum).Text
+            Dim P4 = sheet.Range("G" & rowNum).Text
+            evstr = "map.clearMap();
+                        var transfer = new AMap.Transfer ({map: map,city: " & JsString(sheet.Range("F3").Text) & "," & paras & "policy: AMap.TransferPolicy[" & JsString(sheet.Range("D3").Text) & "]});
+                        transfer.search([" & JsNumber(P1) & "," & JsNumber(P2) & "],[" & JsNumber(P3) & "," & JsNumber(P4) & "]); "
+            WebBrowser.EvalScript(evstr)
+            Exit Sub
+        End If
+        WebBrowser.RegisterJSExtensionFunction("geoDistance", New EO.WebBrowser.JSExtInvokeHandler(AddressOf WebView_JSgeoDistance))
+        For i As Integer = 5 To DataNum
+            Try
+                Dim P1 = sheet.Range("B" & i).Text
+                Dim P2 = sheet.Range("C" & i).Text
+                Dim P3 = sheet.Range("F" & i).Text
+                Dim P4 = sheet.Range("G" & i).Text
+                If Not IsNumeric(P1) Or Not IsNumeric(P2) Or Not IsNumeric(P3) Or Not IsNumeric(P4) Then
+                    sheet.Range("N" & i).Value = "Lng or Lat is not Numeric,"
+                Else
+                    If sheet.Range("J" & i).Text = "" Then
+                        sheet.Range("N" & i).Value = "Send"
+                        ' On success the status is argument 4. On error or no data the message is
+                        ' argument 9.
+                        evstr = "
+                        var transfer  = new AMap.Transfer ({city: " & JsString(sheet.Range("F3").Text) & "," & paras & "policy: AMap.TransferPolicy[" & JsString(sheet.Range("D3").Text) & "]});
+                        transfer.search([" & JsNumber(P1) & "," & JsNumber(P2) & "],[" & JsNumber(P3) & "," & JsNumber(P4) & "], function(status, result) {
+                        if (status === 'complete' && result.info === 'OK') {
+                        geoDistance(" & i & ",result.plans[0].distance,result.plans[0].time,result.plans[0].cost,'','完成');
+                        };
+                        if (status === 'error') {geoDistance(" & i & ",'','','','','','','','',errorCodes[result]);};
+                        if (status === 'no_data') {geoDistance(" & i & ",'','','','','','','','','无数据');};
+                        }); "
+                        WebBrowser.EvalScript(evstr)
+                        mDelay(SpeedGeoPath)
+                        If Btn_Stop.Pressed Then Exit Sub
+                    End If
+                End If
+            Catch ex As Exception
+                Btn_Stop.Pressed = False
+                sheet.Range("B" & 2).Value = "Error: " & ex.Message
+            End Try
+            System.Windows.Forms.Application.DoEvents()
+        Next
+        Btn_Stop.Pressed = False
+    End Sub
+
+    Private Shared Function JsString(value As Object) As String
+        ' JsonConvert.ToString returns a quoted, escaped literal. Quotes or line breaks in a cell
+        ' therefore can't end the string early inside the script.
+        Return JsonConvert.ToString(Convert.ToString(value))
+    End Function
+
+    Private Shared Function JsNumber(value As Object) As String
+        ' For example, "116.4" becomes Number("116.4"). Text that is not numeric evaluates to NaN
+        ' in the browser.
+        Return "Number(" & JsString(value) & ")"
+    End Function
+
+End Class

@@ -1,0 +1,3 @@
+Public Class processWin
+
+End Class

@@ -1,0 +1,46 @@
+Imports System.Xml
+
+Public Class tbl_updateInfo
+
+    Private Sub tbl_updateInfo_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Try
+
+
+            Dim reader As Xml.XmlReader
+            Dim url As String = "http://updates.example/datamap/version"
+            reader = XmlReader.Create(url)
+
+
+            Dim data As String = ""
+
+            While reader.Read
+                If reader.NodeType = XmlNodeType.Text Then
+                    ' An underscore inside any value shifts the later fields.
+                    data &= reader.Value & "_"
+                End If
+            End While
+
+            Dim latestVersion As String = Split(data, "_")(0) '最新版本号
+            ' Third text node; the second is skipped. Fewer than three nodes throws, and the catch
+            ' shows the message.
+            Dim newInfo As String = Split(data, "_")(2) '新版信息
+
+            Dim infoLines() As String = Split(newInfo, ";")
+
+            Dim len As Integer = infoLines.Length
+
+            Dim txtTemp As String = ""
+
+            ' Prepending from the end keeps the source order.
+            For i As Integer = len - 1 To 0 Step -1
+                txtTemp = infoLines(i) & vbNewLine & txtTemp
+            Next
+
+            Me.Lbl_Version.Text = latestVersion
+            Me.Lbl_VersionOld.Text = moduleMap.version
+            Me.TBox_DownloadUrl.Text = txtTemp
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "Datamap For Excel")
+        End Try
+    End Sub
+End Class
