@@ -22,7 +22,7 @@ Partial Public Class DataMapAddin
             b = sheet.Range("D" & rowNum).Text
             c = sheet.Range("F" & rowNum).Text
             d = sheet.Range("G" & rowNum).Text
-            lines = JsString(sheet.Range("M" & rowNum).Text)
+            lines = JsEscape(sheet.Range("M" & rowNum).Text)
             ' CountA counts non-empty cells, but the loop reads the first "way" columns from N.
             ' Waypoints must therefore be filled from N onward with no gaps.
             way = CInt(ExcelApp.WorksheetFunction.CountA(sheet.Range("N" & rowNum & ":W" & rowNum)))
@@ -37,15 +37,15 @@ Partial Public Class DataMapAddin
                     ' Each waypoint cell must hold "lng,lat", because the code indexes the part
                     ' after the comma. Prepending reverses the column order: N="1,2" and O="3,4"
                     ' give "LngLat(3,4),LngLat(1,2),".
-                    waypoints = "new AMap.LngLat(" & JsNumber(Split(Ranges(1, i + 1), ",")(0)) & "," & JsNumber(Split(Ranges(1, i + 1), ",")(1)) & ")," & waypoints
-                    polys = "[" & JsNumber(Split(Ranges(1, i + 1), ",")(0)) & "," & JsNumber(Split(Ranges(1, i + 1), ",")(1)) & "]," & polys
+                    waypoints = "new AMap.LngLat(" & JsNumberOfText(Split(Ranges(1, i + 1), ",")(0)) & "," & JsNumberOfText(Split(Ranges(1, i + 1), ",")(1)) & ")," & waypoints
+                    polys = "[" & JsNumberOfText(Split(Ranges(1, i + 1), ",")(0)) & "," & JsNumberOfText(Split(Ranges(1, i + 1), ",")(1)) & "]," & polys
                 Next
                 ' Left drops the trailing comma left by the loop.
                 waypoints = "waypoints:[" & Left(waypoints, Len(waypoints) - 1) & "]"
             End If
             PolysString = "map.clearMap();
-                        var driving = new AMap.Driving({map: map,policy: AMap.DrivingPolicy['" & JsString(sheet.Range("D3").Text) & "']});
-                        driving.search([" & JsNumber(a) & "," & JsNumber(b) & "],[" & JsNumber(c) & "," & JsNumber(d) & "],{" & waypoints & "}); 
+                        var driving = new AMap.Driving({map: map,policy: AMap.DrivingPolicy['" & JsEscape(sheet.Range("D3").Text) & "']});
+                        driving.search([" & JsNumberOfText(a) & "," & JsNumberOfText(b) & "],[" & JsNumberOfText(c) & "," & JsNumberOfText(d) & "],{" & waypoints & "}); 
     function drawRoute (route) {
         var path = parseRouteToPath(route)
                  var startMarker = new AMap.Marker({
@@ -91,7 +91,7 @@ Partial Public Class DataMapAddin
                     b = sheet.Range("D" & i).Text
                     c = sheet.Range("F" & i).Text
                     d = sheet.Range("G" & i).Text
-                    lines = JsString(sheet.Range("M" & i).Text)
+                    lines = JsEscape(sheet.Range("M" & i).Text)
                     way = CInt(ExcelApp.WorksheetFunction.CountA(sheet.Range("N" & i & ":W" & i)))
                     If way = 0 Then
                         waypoints = ""
@@ -101,8 +101,8 @@ Partial Public Class DataMapAddin
                         waypoints = ""
                         polys = ""
                         For j As Integer = 0 To way - 1
-                            waypoints = "new AMap.LngLat(" & JsNumber(Split(Ranges(1, j + 1), ",")(0)) & "," & JsNumber(Split(Ranges(1, j + 1), ",")(1)) & ")," & waypoints
-                            polys = "[" & JsNumber(Split(Ranges(1, j + 1), ",")(0)) & "," & JsNumber(Split(Ranges(1, j + 1), ",")(1)) & "]," & polys
+                            waypoints = "new AMap.LngLat(" & JsNumberOfText(Split(Ranges(1, j + 1), ",")(0)) & "," & JsNumberOfText(Split(Ranges(1, j + 1), ",")(1)) & ")," & waypoints
+                            polys = "[" & JsNumberOfText(Split(Ranges(1, j + 1), ",")(0)) & "," & JsNumberOfText(Split(Ranges(1, j + 1), ",")(1)) & "]," & polys
                         Next
                         waypoints = "waypoints:[" & Left(waypoints, Len(waypoints) - 1) & "]"
                         ' Names carry the row number, so each row's script declares its own
@@ -125,8 +125,8 @@ Partial Public Class DataMapAddin
                         ' its row.
                         sheet.Range("L" & i).Value = "Send"
                         PolysString = "
-                        var driving" & i & " = new AMap.Driving({policy: AMap.DrivingPolicy['" & JsString(sheet.Range("D3").Text) & "']});
-                        driving" & i & ".search([" & JsNumber(a) & "," & JsNumber(b) & "],[" & JsNumber(c) & "," & JsNumber(d) & "],{" & waypoints & "}, function(status, result) {
+                        var driving" & i & " = new AMap.Driving({policy: AMap.DrivingPolicy['" & JsEscape(sheet.Range("D3").Text) & "']});
+                        driving" & i & ".search([" & JsNumberOfText(a) & "," & JsNumberOfText(b) & "],[" & JsNumberOfText(c) & "," & JsNumberOfText(d) & "],{" & waypoints & "}, function(status, result) {
                         if (status === 'complete' && result.info === 'OK') {                       
                         geoDistanceM(" & i & ",result.routes[0].distance,result.routes[0].time,result.routes[0].tolls,result.routes[0].tolls_distance,'完成');drawRoute(result.routes[0]);" & polys & "};
                         if (status === 'error') {geoDistanceM(" & i & ",'','','','','','','','','',errorCodes[result]);};
@@ -187,7 +187,7 @@ Partial Public Class DataMapAddin
         End If
     End Sub
 
-    Private Shared Function JsString(ByVal value As Object) As String
+    Private Shared Function JsEscape(ByVal value As Object) As String
         Dim s As String = Convert.ToString(value)
         Dim sb As New System.Text.StringBuilder(s.Length)
         For Each ch As Char In s
@@ -209,10 +209,10 @@ Partial Public Class DataMapAddin
         Return sb.ToString()
     End Function
 
-    Private Shared Function JsNumber(ByVal value As Object) As String
+    Private Shared Function JsNumberOfText(ByVal value As Object) As String
         ' Cell text stays inside a string literal. "116.4" becomes Number('116.4'), and text that
         ' is not a number gives NaN in the script.
-        Return "Number('" & JsString(value) & "')"
+        Return "Number('" & JsEscape(value) & "')"
     End Function
 
 

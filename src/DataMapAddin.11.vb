@@ -35,10 +35,10 @@ Partial Public Class DataMapAddin
             Dim Olat As Object = sheet.Range("C" & rowNum).Text
             Dim Dlng As Object = sheet.Range("F" & rowNum).Text
             Dim Dlat As Object = sheet.Range("G" & rowNum).Text
-            Olng = JsNumber(Olng)
-            Olat = JsNumber(Olat)
-            Dlng = JsNumber(Dlng)
-            Dlat = JsNumber(Dlat)
+            Olng = JsNumberOrBlank(Olng)
+            Olat = JsNumberOrBlank(Olat)
+            Dlng = JsNumberOrBlank(Dlng)
+            Dlat = JsNumberOrBlank(Dlat)
             JsScript = "map.clearMap();
                         new AMap.Marker({map: map,position: [" & Olng & ", " & Olat & "]});
                               new AMap.Marker({map: map,position: [" & Dlng & ", " & Dlat & "]});  
@@ -58,8 +58,8 @@ Partial Public Class DataMapAddin
                     ElseIf sheet.Range("J" & i).Text = "" Then
                         sheet.Range("L" & i).Value = "Send"
                         JsScript = "
-                                    var lnglat = new AMap.LngLat(" & JsNumber(Olng) & ", " & JsNumber(Olat) & ");
-                                    geoDistanceD(" & i & ",lnglat.distance([" & JsNumber(Dlng) & ", " & JsNumber(Dlat) & "]),'','完成');map.setFitView();"
+                                    var lnglat = new AMap.LngLat(" & JsNumberOrBlank(Olng) & ", " & JsNumberOrBlank(Olat) & ");
+                                    geoDistanceD(" & i & ",lnglat.distance([" & JsNumberOrBlank(Dlng) & ", " & JsNumberOrBlank(Dlat) & "]),'','完成');map.setFitView();"
                         WebBrowser.EvalScript(JsScript)
                         ' Stop is checked only after a row has been dispatched. Rows already sent
                         ' still report back through the callback.
@@ -130,7 +130,7 @@ Partial Public Class DataMapAddin
             If cpoint = "" And distance = "" And owncity = "" Then
                 cpoint = JsString(searchWord) & "," & JsString(Region) & "," & JsString(type)
             Else
-                cpoint = JsString(searchWord) & "," & JsString(Region) & "," & JsString(type) & ",[" & JsNumber(cpoint) & "," & JsNumber(distance) & "]," & JsNumber(owncity)
+                cpoint = JsString(searchWord) & "," & JsString(Region) & "," & JsString(type) & ",[" & JsNumberOrBlank(cpoint) & "," & JsNumberOrBlank(distance) & "]," & JsNumberOrBlank(owncity)
             End If
             ' Earlier results in rows 5 to 1000 are wiped, and N3 is reset before geoPOInum writes
             ' the new total.
@@ -274,7 +274,7 @@ Partial Public Class DataMapAddin
         Return sb.ToString()
     End Function
 
-    Private Shared Function JsNumber(value As Object) As String
+    Private Shared Function JsNumberOrBlank(value As Object) As String
         Dim text As String = If(value Is Nothing, "", value.ToString().Trim())
         ' An empty or missing cell yields an empty string, so nothing is written into the script
         ' at that spot.

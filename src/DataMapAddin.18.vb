@@ -153,152 +153,10 @@ Partial Public Class DataMapAddin
             End If
             Dim shp1 As Object
 
-            Select Case Typeval1
-                Case "安徽省"
-                    ProName = "安徽省"
-                    ProValue = 1
-                    Pro_Name = "AnHui"
-                Case "澳门"
-                    ProName = "澳门"
-                    ProValue = 1
-                    Pro_Name = "AoMen"
-                Case "北京市"
-                    ProName = "北京市"
-                    ProValue = 2
-                    Pro_Name = "BeiJing"
-                Case "中国"
-                    ProName = "中国"
-                    ProValue = 1
-                    Pro_Name = "China"
-                Case "重庆市"
-                    ProName = "重庆市"
-                    ProValue = 2
-                    Pro_Name = "ChongQing"
-                Case "福建省"
-                    ProName = "福建省"
-                    ProValue = 1
-                    Pro_Name = "FuJian"
-                Case "甘肃省"
-                    ProName = "甘肃省"
-                    ProValue = 1
-                    Pro_Name = "GanSu"
-                Case "广东省"
-                    ProName = "广东省"
-                    ProValue = 1
-                    Pro_Name = "GuangDong"
-                ' Some cell texts are short forms, and ProName holds the full official name for
-                ' them.
-                Case "广西"
-                    ProName = "广西壮族自治区"
-                    ProValue = 1
-                    Pro_Name = "GuangXi"
-                Case "贵州省"
-                    ProName = "贵州省"
-                    ProValue = 1
-                    Pro_Name = "GuiZhou"
-                Case "海南省"
-                    ProName = "海南省"
-                    ProValue = 1
-                    Pro_Name = "HaiNan"
-                Case "河北省"
-                    ProName = "河北省"
-                    ProValue = 1
-                    Pro_Name = "HeBei"
-                Case "黑龙江省"
-                    ProName = "黑龙江省"
-                    ProValue = 1
-                    Pro_Name = "HeiLongJiang"
-                Case "河南省"
-                    ProName = "河南省"
-                    ProValue = 1
-                    Pro_Name = "HeNan"
-                Case "湖北省"
-                    ProName = "湖北省"
-                    ProValue = 1
-                    Pro_Name = "HuBei"
-                Case "湖南省"
-                    ProName = "湖南省"
-                    ProValue = 1
-                    Pro_Name = "HuNan"
-                Case "江苏省"
-                    ProName = "江苏省"
-                    ProValue = 1
-                    Pro_Name = "JiangSu"
-                Case "江西省"
-                    ProName = "江西省"
-                    ProValue = 1
-                    Pro_Name = "JiangXi"
-                Case "吉林省"
-                    ProName = "吉林省"
-                    ProValue = 1
-                    Pro_Name = "JiLin"
-                Case "辽宁省"
-                    ProName = "辽宁省"
-                    ProValue = 1
-                    Pro_Name = "LiaoNing"
-                Case "内蒙古"
-                    ProName = "内蒙古自治区"
-                    ProValue = 1
-                    Pro_Name = "NeiMengGu"
-                Case "宁夏"
-                    ProName = "宁夏回族自治区"
-                    ProValue = 1
-                    Pro_Name = "NingXia"
-                Case "青海省"
-                    ProName = "青海省"
-                    ProValue = 1
-                    Pro_Name = "QingHai"
-                Case "山东省"
-                    ProName = "山东省"
-                    ProValue = 1
-                    Pro_Name = "ShanDong"
-                Case "上海市"
-                    ProName = "上海市"
-                    ProValue = 2
-                    Pro_Name = "ShangHai"
-                ' 山西 and 陕西 share the same pinyin, so the file names carry a suffix (ShanXi1,
-                ' ShanXi3) to keep the two apart.
-                Case "山西省" ' only 一区
-                    ProName = "山西省"
-                    ProValue = 1
-                    Pro_Name = "ShanXi1"
-                Case "陕西省" ' 三区
-                    ProName = "陕西省"
-                    ProValue = 1
-                    Pro_Name = "ShanXi3"
-                Case "四川省"
-                    ProName = "四川省"
-                    ProValue = 1
-                    Pro_Name = "SiChuan"
-                Case "天津市"
-                    ProName = "天津市"
-                    ProValue = 1
-                    Pro_Name = "TianJin"
-                Case "香港"
-                    ProName = "香港特别行政区"
-                    ProValue = 1
-                    Pro_Name = "XiangGang"
-                Case "新疆"
-                    ProName = "新疆维吾尔自治区"
-                    ProValue = 1
-                    Pro_Name = "XinJiang"
-                Case "西藏"
-                    ProName = "西藏自治区"
-                    ProValue = 1
-                    Pro_Name = "XiZang"
-                Case "云南省"
-                    ProName = "云南省"
-                    ProValue = 1
-                    Pro_Name = "YunNan"
-                Case "浙江省"
-                    ProName = "浙江省"
-                    ProValue = 1
-                    Pro_Name = "ZheJiang"
-                ' A region without a map file mapping exits silently.
-                Case Else
-                    Exit Sub
-
-            End Select
+            Pro_Name = EmfMapName(Typeval1)
+            If Pro_Name = "" Then
+                Exit Sub
+            End If
 
             ' The picture is looked up as <FilePath>\emf\<Pro_Name>.emf, for example
             ' ...\emf\AnHui.emf.
@@ -334,6 +192,161 @@ Partial Public Class DataMapAddin
         End Try
 
     End Sub
+
+    ''' <summary>
+    ''' The EMF map file name (without .emf) of a D3 region name, or "" when the region has no map
+    ''' file. Btn_InsertMap and LoadEMData share this table.
+    ''' </summary>
+    Private Function EmfMapName(ByVal Typeval1 As String) As String
+        Dim ProName, ProValue, Pro_Name As String
+        Select Case Typeval1
+            Case "安徽省"
+                ProName = "安徽省"
+                ProValue = 1
+                Pro_Name = "AnHui"
+            Case "澳门"
+                ProName = "澳门"
+                ProValue = 1
+                Pro_Name = "AoMen"
+            Case "北京市"
+                ProName = "北京市"
+                ProValue = 2
+                Pro_Name = "BeiJing"
+            Case "中国"
+                ProName = "中国"
+                ProValue = 1
+                Pro_Name = "China"
+            Case "重庆市"
+                ProName = "重庆市"
+                ProValue = 2
+                Pro_Name = "ChongQing"
+            Case "福建省"
+                ProName = "福建省"
+                ProValue = 1
+                Pro_Name = "FuJian"
+            Case "甘肃省"
+                ProName = "甘肃省"
+                ProValue = 1
+                Pro_Name = "GanSu"
+            Case "广东省"
+                ProName = "广东省"
+                ProValue = 1
+                Pro_Name = "GuangDong"
+            ' Some cell texts are short forms, and ProName holds the full official name for
+            ' them.
+            Case "广西"
+                ProName = "广西壮族自治区"
+                ProValue = 1
+                Pro_Name = "GuangXi"
+            Case "贵州省"
+                ProName = "贵州省"
+                ProValue = 1
+                Pro_Name = "GuiZhou"
+            Case "海南省"
+                ProName = "海南省"
+                ProValue = 1
+                Pro_Name = "HaiNan"
+            Case "河北省"
+                ProName = "河北省"
+                ProValue = 1
+                Pro_Name = "HeBei"
+            Case "黑龙江省"
+                ProName = "黑龙江省"
+                ProValue = 1
+                Pro_Name = "HeiLongJiang"
+            Case "河南省"
+                ProName = "河南省"
+                ProValue = 1
+                Pro_Name = "HeNan"
+            Case "湖北省"
+                ProName = "湖北省"
+                ProValue = 1
+                Pro_Name = "HuBei"
+            Case "湖南省"
+                ProName = "湖南省"
+                ProValue = 1
+                Pro_Name = "HuNan"
+            Case "江苏省"
+                ProName = "江苏省"
+                ProValue = 1
+                Pro_Name = "JiangSu"
+            Case "江西省"
+                ProName = "江西省"
+                ProValue = 1
+                Pro_Name = "JiangXi"
+            Case "吉林省"
+                ProName = "吉林省"
+                ProValue = 1
+                Pro_Name = "JiLin"
+            Case "辽宁省"
+                ProName = "辽宁省"
+                ProValue = 1
+                Pro_Name = "LiaoNing"
+            Case "内蒙古"
+                ProName = "内蒙古自治区"
+                ProValue = 1
+                Pro_Name = "NeiMengGu"
+            Case "宁夏"
+                ProName = "宁夏回族自治区"
+                ProValue = 1
+                Pro_Name = "NingXia"
+            Case "青海省"
+                ProName = "青海省"
+                ProValue = 1
+                Pro_Name = "QingHai"
+            Case "山东省"
+                ProName = "山东省"
+                ProValue = 1
+                Pro_Name = "ShanDong"
+            Case "上海市"
+                ProName = "上海市"
+                ProValue = 2
+                Pro_Name = "ShangHai"
+            ' 山西 and 陕西 share the same pinyin, so the file names carry a suffix (ShanXi1,
+            ' ShanXi3) to keep the two apart.
+            Case "山西省" ' only 一区
+                ProName = "山西省"
+                ProValue = 1
+                Pro_Name = "ShanXi1"
+            Case "陕西省" ' 三区
+                ProName = "陕西省"
+                ProValue = 1
+                Pro_Name = "ShanXi3"
+            Case "四川省"
+                ProName = "四川省"
+                ProValue = 1
+                Pro_Name = "SiChuan"
+            Case "天津市"
+                ProName = "天津市"
+                ProValue = 1
+                Pro_Name = "TianJin"
+            Case "香港"
+                ProName = "香港特别行政区"
+                ProValue = 1
+                Pro_Name = "XiangGang"
+            Case "新疆"
+                ProName = "新疆维吾尔自治区"
+                ProValue = 1
+                Pro_Name = "XinJiang"
+            Case "西藏"
+                ProName = "西藏自治区"
+                ProValue = 1
+                Pro_Name = "XiZang"
+            Case "云南省"
+                ProName = "云南省"
+                ProValue = 1
+                Pro_Name = "YunNan"
+            Case "浙江省"
+                ProName = "浙江省"
+                ProValue = 1
+                Pro_Name = "ZheJiang"
+            ' A region without a map file mapping exits silently.
+            Case Else
+                Return ""
+
+        End Select
+        Return Pro_Name
+    End Function
 
     Private Sub Btn_selectText_OnClick(ByVal sender As System.Object, ByVal control As AddinExpress.MSO.IRibbonControl, ByVal pressed As Boolean) Handles Btn_selectText.OnClick
         Try

@@ -62,4 +62,31 @@ Partial Public Class DataMapAddin
             VB.MsgBox(ex.Message, 0, "DataMap For Excel")
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Colours an inserted EMF map from the data rows: row r fills freeform <name>_<r-1> of the
+    ''' group named name (Btn_InsertMap numbers the freeforms from 4) with the colour number in
+    ''' column D.
+    ''' </summary>
+    Private Sub LoadSelectEMData(ByVal name As String)
+        DataNum = ExcelApp.WorksheetFunction.CountA(sheet.Range("A:A"))
+        Dim group As Excel.Shape = sheet.Shapes.Item(name)
+        For i = 5 To DataNum
+            group.GroupItems.Item(name & "_" & (i - 1)).Fill.ForeColor.RGB = sheet.Range("D" & i).Value
+            Application.DoEvents()
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Embed mode's Btn_CarryOut: colours the map that Btn_InsertMap inserted for the D3 region.
+    ''' </summary>
+    Private Sub LoadEMData(ByVal region As String)
+        Dim Pro_Name As String = EmfMapName(region)
+        If Pro_Name = "" Then Exit Sub
+        Try
+            LoadSelectEMData(Pro_Name)
+        Catch ex As Exception
+            VB.MsgBox(ex.Message, 0, "DataMap For Excel")
+        End Try
+    End Sub
 End Class

@@ -26,8 +26,8 @@ Partial Public Class DataMapAddin
             ' Clearing overlays first removes the previously drawn route. SerializeObject makes D3
             ' a quoted, escaped JS string: "LEAST_TIME" becomes "BMAP_TRANSIT_POLICY_LEAST_TIME"
             ' in quotes.
-            jsStr = "map.clearOverlays();var p1 = new BMap.Point(" & JsNumber(lng1) & ", " & JsNumber(lat1) & ");
-                                    var p2 = new BMap.Point(" & JsNumber(lng2) & ", " & JsNumber(lat2) & ");
+            jsStr = "map.clearOverlays();var p1 = new BMap.Point(" & JsNumberOrNaN(lng1) & ", " & JsNumberOrNaN(lat1) & ");
+                                    var p2 = new BMap.Point(" & JsNumberOrNaN(lng2) & ", " & JsNumberOrNaN(lat2) & ");
                                     var policystr = " & JsonConvert.SerializeObject("BMAP_TRANSIT_POLICY_" & sheet.Range("D3").Text) & ";
                                     var transit = new BMap.TransitRoute(map, {
                                         " & i & "
@@ -58,8 +58,8 @@ Partial Public Class DataMapAddin
                         sheet.Range("N" & i2).Value = "Send"
                         ' The row number is embedded as id so the callback can report which row
                         ' the result belongs to.
-                        jsStr = "var p1 = new BMap.Point(" & JsNumber(lng1) & ", " & JsNumber(lat1) & ");
-                                    var p2 = new BMap.Point(" & JsNumber(lng2) & ", " & JsNumber(lat2) & ");
+                        jsStr = "var p1 = new BMap.Point(" & JsNumberOrNaN(lng1) & ", " & JsNumberOrNaN(lat1) & ");
+                                    var p2 = new BMap.Point(" & JsNumberOrNaN(lng2) & ", " & JsNumberOrNaN(lat2) & ");
                                     var id = " & i2 & ";
                                     var policystr = " & JsonConvert.SerializeObject("BMAP_TRANSIT_POLICY_" & sheet.Range("D3").Text) & ";
                                     var searchComplete = function(results) {
@@ -110,8 +110,8 @@ Partial Public Class DataMapAddin
             lat1 = sheet.Range("C" & rowNum).Text
             lng2 = sheet.Range("F" & rowNum).Text
             lat2 = sheet.Range("G" & rowNum).Text
-            jsStr = "map.clearOverlays();var p1 = new BMap.Point(" & JsNumber(lng1) & ", " & JsNumber(lat1) & ");
-                                    var p2 = new BMap.Point(" & JsNumber(lng2) & ", " & JsNumber(lat2) & ");
+            jsStr = "map.clearOverlays();var p1 = new BMap.Point(" & JsNumberOrNaN(lng1) & ", " & JsNumberOrNaN(lat1) & ");
+                                    var p2 = new BMap.Point(" & JsNumberOrNaN(lng2) & ", " & JsNumberOrNaN(lat2) & ");
                                     var policystr = " & JsonConvert.SerializeObject("BMAP_TRANSIT_POLICY_" & sheet.Range("D3").Text) & ";
                                     var transit = new BMap.TransitRoute(map, {
                                         " & i & "
@@ -134,8 +134,8 @@ Partial Public Class DataMapAddin
                         sheet.Range("N" & i2).Value = "Lng or Lat is not Numeric,"
                     ElseIf sheet.Range("J" & i2).Text = "" Then
                         sheet.Range("N" & i2).Value = "Send"
-                        jsStr = "var p1 = new BMap.Point(" & JsNumber(lng1) & ", " & JsNumber(lat1) & ");
-                                    var p2 = new BMap.Point(" & JsNumber(lng2) & ", " & JsNumber(lat2) & ");
+                        jsStr = "var p1 = new BMap.Point(" & JsNumberOrNaN(lng1) & ", " & JsNumberOrNaN(lat1) & ");
+                                    var p2 = new BMap.Point(" & JsNumberOrNaN(lng2) & ", " & JsNumberOrNaN(lat2) & ");
                                     var id = " & i2 & ";
                                     var policystr = " & JsonConvert.SerializeObject("BMAP_TRANSIT_POLICY_" & sheet.Range("D3").Text) & ";
                                     var searchComplete = function(results) {
@@ -175,7 +175,7 @@ Partial Public Class DataMapAddin
     ''' "116,4" in a comma-decimal locale also gives "116.4". Anything else gives "NaN", so the
     ''' generated script still parses.
     ''' </summary>
-    Private Shared Function JsNumber(ByVal text As Object) As String
+    Private Shared Function JsNumberOrNaN(ByVal text As Object) As String
         Dim value As Double
         Dim s As String = CStr(text)
         If Double.TryParse(s, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, value) Then

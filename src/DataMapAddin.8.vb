@@ -27,8 +27,8 @@ Partial Public Class DataMapAddin
             Dim P4 = sheet.Range("G" & rowNum).Text
             ' Clearing old overlays first means only this row's route stays on the map. Nothing is
             ' written back to the sheet in this mode.
-            evstr = "map.clearOverlays();var p1 = new BMap.Point(" & JsNumber(P1) & ", " & JsNumber(P2) & ");
-                                    var p2 = new BMap.Point(" & JsNumber(P3) & ", " & JsNumber(P4) & ");
+            evstr = "map.clearOverlays();var p1 = new BMap.Point(" & JsNumberExpr(P1) & ", " & JsNumberExpr(P2) & ");
+                                    var p2 = new BMap.Point(" & JsNumberExpr(P3) & ", " & JsNumberExpr(P4) & ");
                                     var riding= new BMap.RidingRoute(map, {
                                         " & paras & "
                                     });
@@ -58,8 +58,8 @@ Partial Public Class DataMapAddin
                         ' geoDistance receives (row, distance, duration, cost, status). Cost is
                         ' always empty for riding. A failed search returns without calling it, so
                         ' the row stays at "Send" with J empty.
-                        evstr = "var p1 = new BMap.Point(" & JsNumber(P1) & ", " & JsNumber(P2) & ");
-                                    var p2 = new BMap.Point(" & JsNumber(P3) & ", " & JsNumber(P4) & ");
+                        evstr = "var p1 = new BMap.Point(" & JsNumberExpr(P1) & ", " & JsNumberExpr(P2) & ");
+                                    var p2 = new BMap.Point(" & JsNumberExpr(P3) & ", " & JsNumberExpr(P4) & ");
                                     var id = " & i & ";
                                     var searchComplete = function(results) {
                                         if (riding.getStatus() != BMAP_STATUS_SUCCESS) {
@@ -117,7 +117,7 @@ Partial Public Class DataMapAddin
         If sheet.Range("H3").Text = "" Then
             paras = ""
         Else
-            paras = "cityd:" & JsString(sheet.Range("H3").Text) & ","
+            paras = "cityd:" & JsJsonString(sheet.Range("H3").Text) & ","
         End If
 
         ' This check also runs before the single-route display.
@@ -131,8 +131,8 @@ Partial Public Class DataMapAddin
             Dim P3 = sheet.Range("F" & rowNum).Text
             Dim P4 = sheet.Range("G" & rowNum).Text
             evstr = "map.clearMap();
-                        var transfer = new AMap.Transfer ({map: map,city: " & JsString(sheet.Range("F3").Text) & "," & paras & "policy: AMap.TransferPolicy[" & JsString(sheet.Range("D3").Text) & "]});
-                        transfer.search([" & JsNumber(P1) & "," & JsNumber(P2) & "],[" & JsNumber(P3) & "," & JsNumber(P4) & "]); "
+                        var transfer = new AMap.Transfer ({map: map,city: " & JsJsonString(sheet.Range("F3").Text) & "," & paras & "policy: AMap.TransferPolicy[" & JsJsonString(sheet.Range("D3").Text) & "]});
+                        transfer.search([" & JsNumberExpr(P1) & "," & JsNumberExpr(P2) & "],[" & JsNumberExpr(P3) & "," & JsNumberExpr(P4) & "]); "
             WebBrowser.EvalScript(evstr)
             Exit Sub
         End If
@@ -151,8 +151,8 @@ Partial Public Class DataMapAddin
                         ' On success the status is argument 4. On error or no data the message is
                         ' argument 9.
                         evstr = "
-                        var transfer  = new AMap.Transfer ({city: " & JsString(sheet.Range("F3").Text) & "," & paras & "policy: AMap.TransferPolicy[" & JsString(sheet.Range("D3").Text) & "]});
-                        transfer.search([" & JsNumber(P1) & "," & JsNumber(P2) & "],[" & JsNumber(P3) & "," & JsNumber(P4) & "], function(status, result) {
+                        var transfer  = new AMap.Transfer ({city: " & JsJsonString(sheet.Range("F3").Text) & "," & paras & "policy: AMap.TransferPolicy[" & JsJsonString(sheet.Range("D3").Text) & "]});
+                        transfer.search([" & JsNumberExpr(P1) & "," & JsNumberExpr(P2) & "],[" & JsNumberExpr(P3) & "," & JsNumberExpr(P4) & "], function(status, result) {
                         if (status === 'complete' && result.info === 'OK') {
                         geoDistance(" & i & ",result.plans[0].distance,result.plans[0].time,result.plans[0].cost,'','完成');
                         };
@@ -173,16 +173,16 @@ Partial Public Class DataMapAddin
         Btn_Stop.Pressed = False
     End Sub
 
-    Private Shared Function JsString(value As Object) As String
+    Private Shared Function JsJsonString(value As Object) As String
         ' JsonConvert.ToString returns a quoted, escaped literal. Quotes or line breaks in a cell
         ' therefore can't end the string early inside the script.
         Return JsonConvert.ToString(Convert.ToString(value))
     End Function
 
-    Private Shared Function JsNumber(value As Object) As String
+    Private Shared Function JsNumberExpr(value As Object) As String
         ' For example, "116.4" becomes Number("116.4"). Text that is not numeric evaluates to NaN
         ' in the browser.
-        Return "Number(" & JsString(value) & ")"
+        Return "Number(" & JsJsonString(value) & ")"
     End Function
 
 End Class

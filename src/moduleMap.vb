@@ -70,12 +70,12 @@ Module moduleMap
     Public SpeedGeo As Integer = 200 '动态分布图速度
     Public SpeedGeoPath As Integer = 200 '动态路径图速度
     ''' <summary>
-    ''' timeGetTime returns milliseconds since Windows started. Its granularity follows the system
-    ''' timer resolution, so short delays can end a few milliseconds later than requested. CharSet
-    ''' has no effect here because no strings cross the call.
+    ''' timeGetTime returns milliseconds since the system started, from .NET's Environment.TickCount.
+    ''' Its granularity follows the system timer resolution, so short delays can end a few
+    ''' milliseconds later than requested.
     ''' </summary>
-    <DllImport("winmm.dll", EntryPoint:="timeGetTime", CharSet:=CharSet.Ansi, SetLastError:=True, ExactSpelling:=True)>
     Private Function timeGetTime() As Integer
+        Return Environment.TickCount
     End Function
     ''' <summary>
     ''' mSecond is in milliseconds. The wait runs on the calling thread, which returns only after
