@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports Excel = Microsoft.Office.Interop.Excel
 
 ' Starts the add-in the way the host does (stubs/Host): the replacement services with the setting
@@ -11,4 +12,60 @@ Public Module Addin
         addinModule.RaiseAddinInitialize()
         Return addinModule
     End Function
+
+    ' The active sheet, filled from rows of cells starting at A1 (Nothing leaves a cell empty).
+    Public Function Sheet(addinModule As DataMap.DataMapAddin, ParamArray rows As Object()()) As Excel.Worksheet
+        Dim ws As Excel.Worksheet = addinModule.ExcelApp.ActiveSheet
+        For r = 0 To rows.Length - 1
+            For c = 0 To rows(r).Length - 1
+                If rows(r)(c) IsNot Nothing Then ws.Cells(r + 1, c + 1).Value = rows(r)(c)
+            Next
+        Next
+        Return ws
+    End Function
+
+    ' Calls one of the add-in's own (private) members by name, as the code inside it does.
+    Public Function Run(target As Object, name As String, ParamArray args As Object()) As Object
+        Try
+            Return target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(target, args)
+        Catch ex As TargetInvocationException
+            Throw ex.InnerException
+        End Try
+    End Function
 End Module
+
+' The user's part while the code under test shows message boxes or modal forms: a WinForms timer
+' on the test's thread keeps ticking inside their modal loops. Each message box is recorded as
+' "caption: text" and answered with Answer; each queued step runs once its form is open.
+Public Class User
+    Implements IDisposable
+
+    Public ReadOnly Messages As New List(Of String)
+    Public Answer As DialogResult = DialogResult.OK
+    Private ReadOnly steps As New Queue(Of KeyValuePair(Of String, Action(Of Form)))
+    Private WithEvents ticker As New Timer With {.Interval = 20, .Enabled = True}
+
+    ' Runs the step on the open form named formName, after the steps queued before it.
+    Public Sub OnForm(formName As String, stepOnForm As Action(Of Form))
+        steps.Enqueue(New KeyValuePair(Of String, Action(Of Form))(formName, stepOnForm))
+    End Sub
+
+    Private Sub Tick(sender As Object, e As EventArgs) Handles ticker.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If f.GetType().FullName = "System.Windows.Forms.MessageBox+MessageBoxForm" AndAlso f.Visible Then
+                Dim text = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)
+                Messages.Add(f.Text & ": " & text)
+                f.DialogResult = Answer
+                f.Close()
+                Return
+            End If
+        Next
+        If steps.Count = 0 Then Return
+        Dim target = Application.OpenForms(steps.Peek().Key)
+        If target IsNot Nothing AndAlso target.Visible Then steps.Dequeue().Value.Invoke(target)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ticker.Dispose()
+    End Sub
+End Class

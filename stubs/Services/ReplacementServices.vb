@@ -49,6 +49,9 @@ Public NotInheritable Class ReplacementServices
             loopThread.IsBackground = True
             loopThread.Start(listener)
             target = baseUrlValue
+            ' Every remote host now shares this one endpoint, and the code leaves some readers
+            ' open, so the per-endpoint connection limit must not be the bottleneck.
+            ServicePointManager.DefaultConnectionLimit = 64
             PointHostsAt()
         End SyncLock
     End Sub
