@@ -224,7 +224,7 @@ Partial Public Class DataMapAddin
 
     Private Sub WebView_JSgeoCell(ByVal sender As Object, ByVal e As JSExtInvokeArgs)
         Dim row As Integer
-        ' The page passes the record position. An argument of 3 highlights A8 and scrolls row 3 to
+        ' The page passes the record position. An argument of 3 highlights A8 and scrolls row 4 to
         ' the top.
         row = e.Arguments(0) + 4
         Try
@@ -234,7 +234,7 @@ Partial Public Class DataMapAddin
                 DataNum = ExcelApp.WorksheetFunction.CountA(sheet.Range("A:A"))
                 sheet.Range("A5:A" & DataNum).Interior.Pattern = Excel.XlPattern.xlPatternNone
                 sheet.Range("A" & row + 1).Interior.Color = 16764672
-                ExcelApp.ActiveWindow.ScrollRow = row - 4
+                ExcelApp.ActiveWindow.ScrollRow = row - 3
             End If
         Catch ex As Exception
             MsgBox(ex.Message, , "DataMap For Excel")
