@@ -129,8 +129,8 @@ Partial Public Class DataMapAddin
                         driving" & i & ".search([" & JsNumberOfText(a) & "," & JsNumberOfText(b) & "],[" & JsNumberOfText(c) & "," & JsNumberOfText(d) & "],{" & waypoints & "}, function(status, result) {
                         if (status === 'complete' && result.info === 'OK') {                       
                         geoDistanceM(" & i & ",result.routes[0].distance,result.routes[0].time,result.routes[0].tolls,result.routes[0].tolls_distance,'完成');drawRoute(result.routes[0]);" & polys & "};
-                        if (status === 'error') {geoDistanceM(" & i & ",'','','','','','','','','',errorCodes[result]);};
-                        if (status === 'no_data') {geoDistanceM(" & i & ",'','','','','','','','','','无数据');};
+                        if (status === 'error') {geoDistanceM(" & i & ",'','','','',errorCodes[result]);};
+                        if (status === 'no_data') {geoDistanceM(" & i & ",'','','','','无数据');};
                         }); 
     function drawRoute (route) {
         var path = parseRouteToPath(route)

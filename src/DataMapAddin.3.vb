@@ -195,8 +195,8 @@ Partial Public Class DataMapAddin
                         if (status === 'complete' && result.info === 'OK') {
                         geoConvert(" & i & ",lng,lat,result.regeocode.formattedAddress,result.regeocode.addressComponent.province,result.regeocode.addressComponent.city,result.regeocode.addressComponent.district,'','完成');
                         }}); 
-                        if (status === 'error') {geoConvert(" & i & ",'','','','','','','','','',errorCodes[result]);};
-                        if (status === 'no_data') {geoConvert(" & i & ",'','','','','','','','','','无数据');};
+                        if (status === 'error') {geoConvert(" & i & ",'','','','','','','',errorCodes[result]);};
+                        if (status === 'no_data') {geoConvert(" & i & ",'','','','','','','','无数据');};
                         });"
                     WebBrowser.EvalScript(StrScript)
 

@@ -178,8 +178,8 @@ Partial Public Class DataMapAddin
                         if (status === 'complete' && result.info === 'OK') {
                         geoDistance(" & i & ",result.routes[0].distance,result.routes[0].time,result.routes[0].tolls,result.routes[0].tolls_distance,'完成');
                         };
-                        if (status === 'error') {geoDistance(" & i & ",'','','','','','','','','',errorCodes[result]);};
-                        if (status === 'no_data') {geoDistance(" & i & ",'','','','','','','','','','无数据');};
+                        if (status === 'error') {geoDistance(" & i & ",'','','','',errorCodes[result]);};
+                        if (status === 'no_data') {geoDistance(" & i & ",'','','','','无数据');};
                         }); "
                         WebBrowser.EvalScript(RegionStatus)
 

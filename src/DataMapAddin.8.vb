@@ -148,16 +148,16 @@ Partial Public Class DataMapAddin
                 Else
                     If sheet.Range("J" & i).Text = "" Then
                         sheet.Range("N" & i).Value = "Send"
-                        ' On success the status is argument 4. On error or no data the message is
-                        ' argument 9.
+                        ' The status, or the error or no-data message, is argument 5, which the
+                        ' handler writes to N.
                         evstr = "
                         var transfer  = new AMap.Transfer ({city: " & JsJsonString(sheet.Range("F3").Text) & "," & paras & "policy: AMap.TransferPolicy[" & JsJsonString(sheet.Range("D3").Text) & "]});
                         transfer.search([" & JsNumberExpr(P1) & "," & JsNumberExpr(P2) & "],[" & JsNumberExpr(P3) & "," & JsNumberExpr(P4) & "], function(status, result) {
                         if (status === 'complete' && result.info === 'OK') {
                         geoDistance(" & i & ",result.plans[0].distance,result.plans[0].time,result.plans[0].cost,'','完成');
                         };
-                        if (status === 'error') {geoDistance(" & i & ",'','','','','','','','',errorCodes[result]);};
-                        if (status === 'no_data') {geoDistance(" & i & ",'','','','','','','','','无数据');};
+                        if (status === 'error') {geoDistance(" & i & ",'','','','',errorCodes[result]);};
+                        if (status === 'no_data') {geoDistance(" & i & ",'','','','','无数据');};
                         }); "
                         WebBrowser.EvalScript(evstr)
                         mDelay(SpeedGeoPath)

@@ -44,11 +44,11 @@ Partial Public Class DataMapAddin
                     Script = "
                         var walking = new AMap.Walking();
                         walking.search([" & ToJsLiteral(A) & "," & ToJsLiteral(B) & "],[" & ToJsLiteral(C) & "," & ToJsLiteral(D) & "], function(status, result) {
-                        if (status === 'complete' && result.info === 'ok') {
+                        if (status === 'complete' && result.info === 'OK') {
                         geoDistance(" & i & ",result.routes[0].distance,result.routes[0].time,'','','完成');
                         };
-                        if (status === 'error') {geoDistance(" & i & ",'','','','','','','','','','',errorCodes[result]);};
-                        if (status === 'no_data') {geoDistance(" & i & ",'','','','','','','','','','','无数据');};
+                        if (status === 'error') {geoDistance(" & i & ",'','','','',errorCodes[result]);};
+                        if (status === 'no_data') {geoDistance(" & i & ",'','','','','无数据');};
                         }); "
                     WebBrowser.EvalScript(Script)
                     ' The search is asynchronous and its result arrives later through
@@ -100,8 +100,8 @@ Partial Public Class DataMapAddin
                         if (status === 'complete' && result.info === 'OK') {
                         geoDistance(" & i & ",result.routes[0].distance,result.routes[0].time,'','','完成');
                         };
-                        if (status === 'error') {geoDistance(" & i & ",'','','','','','','','','','',errorCodes[result]);};
-                        if (status === 'no_data') {geoDistance(" & i & ",'','','','','','','','','','','无数据');};
+                        if (status === 'error') {geoDistance(" & i & ",'','','','',errorCodes[result]);};
+                        if (status === 'no_data') {geoDistance(" & i & ",'','','','','无数据');};
                         }); "
                     WebBrowser.EvalScript(Script)
                     moduleMap.mDelay(moduleMap.SpeedGeoPath)
