@@ -189,8 +189,8 @@ Public Class Login
 
     Private Sub CBox_AutoLogIn_CheckedChanged(sender As Object, e As EventArgs) Handles CBox_AutoLogIn.CheckedChanged
         If CBox_AutoLogIn.Checked = False Then
-            DeleteSetting("DataMap", "myProfile", "name")
-            DeleteSetting("DataMap", "myProfile", "pwd")
+            If GetSetting("DataMap", "myProfile", "name") <> "" Then DeleteSetting("DataMap", "myProfile", "name")
+            If GetSetting("DataMap", "myProfile", "pwd") <> "" Then DeleteSetting("DataMap", "myProfile", "pwd")
         End If
     End Sub
 

@@ -279,6 +279,8 @@ Module Host
         ElseIf c.GetType().GetProperty("Value") IsNot Nothing Then
             Dim p As PropertyInfo = c.GetType().GetProperty("Value")
             p.SetValue(c, Convert.ChangeType(value, p.PropertyType, CultureInfo.InvariantCulture))
+            ' A slider moved by the user also raises Scroll.
+            If TypeOf c Is TrackBar Then c.GetType().GetMethod("OnScroll", AnyMember, Nothing, {GetType(EventArgs)}, Nothing).Invoke(c, {EventArgs.Empty})
         Else
             c.Text = value
         End If
