@@ -1,5 +1,8 @@
-' The parts the add-in called but did not have: AboutBox, the Tracert selection handler,
-' LoadSelectEMData and LoadEMData.
+' A1, A7: the parts the add-in called but did not have: AboutBox, the Tracert selection handler,
+' LoadSelectEMData (R24) and LoadEMData (Btn_CarryOut in Embed mode).
+Imports AddinExpress.MSO
+Imports Excel = Microsoft.Office.Interop.Excel
+
 Public Class MissingPartsTests
 
     <Fact>
@@ -26,4 +29,103 @@ Public Class MissingPartsTests
         End Using
         Assert.False(addinModule.Btn_Tracert.Pressed)
     End Sub
+
+    <Fact>
+    Public Sub Tracert_SelectingARowShowsItsTwoPoints()
+        Dim addinModule = Addin.Start()
+        Dim sheet = Addin.Sheet(addinModule, {"直线距离"}, {Nothing}, {"模板ID", "GB006"}, {"序号"},
+                                {1, 116.1, 39.1, Nothing, Nothing, 116.2, 39.2},
+                                {2, 121.3, 31.1, Nothing, Nothing, 121.4, 31.2})
+        DataMap.moduleMap.loginStatus = True
+        Try
+            addinModule.Btn_ShowMap.Click()
+            addinModule.Btn_Tracert.Click()
+            Dim view = addinModule.MapPane.WebBrowser
+            SelectAsHost(addinModule, sheet, "B6")
+            Assert.Contains("[[121.3, 31.1], [121.4, 31.2]]", view.Scripts.Last())
+            Assert.DoesNotContain("116.1", view.Scripts.Last())
+
+            DataMap.moduleMap.loginStatus = False
+            Dim sent = view.Scripts.Count
+            SelectAsHost(addinModule, sheet, "B5")
+            Assert.Equal(sent, view.Scripts.Count)
+        Finally
+            DataMap.moduleMap.loginStatus = False
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub D2emp_ColoursTheSelectedMapFromColumnD()
+        Using user As New User()
+            Dim addinModule = InsertedMap()
+            Dim sheet As Excel.Worksheet = addinModule.ExcelApp.ActiveSheet
+            sheet.Shapes.Item("BeiJing").Select()
+            addinModule.Btn_d2emp.Click()
+            Assert.Empty(user.Messages)
+            Assert.Equal({255, 65280, 16777215}, {4, 5, 6}.Select(Function(n) sheet.Shapes.Item("BeiJing_" & n).Fill.ForeColor.RGB))
+        End Using
+        DataMap.moduleMap.FilePath = ""
+    End Sub
+
+    <Fact>
+    Public Sub LoadEMData_ColoursTheMapNamedInD3()
+        DataMap.moduleMap.loginStatus = True
+        Try
+            Using user As New User()
+                Dim addinModule = InsertedMap()
+                addinModule.Type_eMbed.Click()
+                addinModule.sheet = addinModule.ExcelApp.ActiveSheet
+                Addin.Run(addinModule, "LoadEMData", addinModule.sheet.Range("D3").Text)
+                Assert.Empty(user.Messages)
+                Assert.Equal({255, 65280}, {4, 5}.Select(Function(n) addinModule.sheet.Shapes.Item("BeiJing_" & n).Fill.ForeColor.RGB))
+            End Using
+        Finally
+            DataMap.moduleMap.loginStatus = False
+            DataMap.moduleMap.Type_Base = "aMap"
+            DataMap.moduleMap.FilePath = ""
+        End Try
+    End Sub
+
+    ' Selects the range and raises the module's application event, as the host's "select" does.
+    Private Sub SelectAsHost(addinModule As DataMap.DataMapAddin, sheet As Excel.Worksheet, address As String)
+        Dim target = sheet.Range(address)
+        target.Select()
+        For Each events In addinModule.GetContainer().Components.OfType(Of ADXExcelAppEvents)()
+            events.RaiseSheetSelectionChange(sheet, target)
+        Next
+    End Sub
+
+    ' An EA001 sheet for 北京市 with two data rows (D: red, green), and its map inserted from a
+    ' hand-made EMF of three polygons in <FilePath>\emf\BeiJing.emf.
+    Private Function InsertedMap() As DataMap.DataMapAddin
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        IO.Directory.CreateDirectory(IO.Path.Combine(folder, "emf"))
+        IO.File.WriteAllBytes(IO.Path.Combine(folder, "emf", "BeiJing.emf"), PolygonsEmf(3))
+        Dim addinModule = Addin.Start()
+        DataMap.moduleMap.FilePath = folder
+        Addin.Sheet(addinModule, {"区域地图"}, {"说明"}, {"模板ID", "EA001", Nothing, "北京市"}, {"序号", "区域", "值", "颜色"},
+                    {1, "东城区", 1, 255}, {2, "西城区", 2, 65280})
+        addinModule.Btn_InsertMap.Click()
+        Return addinModule
+    End Function
+
+    ' EMR_HEADER (88 bytes), one EMR_POLYGON16 triangle per polygon, EMR_EOF.
+    Private Function PolygonsEmf(polygons As Integer) As Byte()
+        Using stream As New IO.MemoryStream(), w As New IO.BinaryWriter(stream)
+            Dim size = 88 + polygons * 40 + 20
+            For Each v In {1, 88, 0, 0, 30, 30, 0, 0, 800, 800, &H464D4520, &H10000, size, polygons + 2, 1, 0, 0, 0, 1024, 768, 320, 240}
+                w.Write(v)
+            Next
+            For i = 1 To polygons
+                w.Write(86) : w.Write(40) : w.Write(0) : w.Write(0) : w.Write(30) : w.Write(30) : w.Write(3)
+                For Each v As Short In {0, 0, 30, 0, CShort(i * 10), 30}
+                    w.Write(v)
+                Next
+            Next
+            For Each v In {14, 20, 0, 16, 20}
+                w.Write(v)
+            Next
+            Return stream.ToArray()
+        End Using
+    End Function
 End Class
