@@ -247,6 +247,7 @@ var myDrag = new BMapLib.RectangleZoom(map, {
         End If
 
         If Btn_ShowMap.Pressed = False And Btn_MapWin.Pressed = False Then
+            Btn_MLngLat.Pressed = False
             MsgBox("需要打开面板显示绘图区！", 0, "DataMap For Excel")
             Exit Sub
         Else
@@ -564,6 +565,7 @@ map.add(googleLayer);"
             MsgBox("需要打开面板显示绘图区！", 0, "DataMap For Excel")
             Exit Sub
         End If
+        If Btn_MapWin.Pressed = False Then WebBrowser = TryCast(MPCollectionItem.TaskPaneInstance, mapPane).WebBrowser
 
         Try
             Select Case moduleMap.Type_Base
@@ -580,8 +582,7 @@ map.add(googleLayer);"
                         End If
 
                     Else
-                        ' This branch uses the WebBrowser field as it was last set by another
-                        ' handler, because this method never assigns it.
+                        ' This branch uses the pane's view, taken above.
                         If ControlShowStatus = True Then
                             WebBrowser.EvalScript("maptype.hide();document.getElementById('open-sb').style.display = 'none';")
                             Btn_CtrlShow.Caption = "显示控件"

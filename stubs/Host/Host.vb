@@ -169,6 +169,15 @@ Module Host
                     box.Close()
                 Case "close"
                     FindForm(rest).Close()
+                Case "file"
+                    ' Mono shows a file dialog as an unnamed form whose owner is the dialog: the name is
+                    ' typed into its file name box and its Save/Open button pressed.
+                    Dim box As Form = OpenForms().LastOrDefault(Function(f) TypeOf DialogOf(f) Is FileDialog)
+                    If box Is Nothing Then Throw New Exception("no file dialog is open")
+                    Dim dialog As FileDialog = DialogOf(box)
+                    CType(GetType(FileDialog).GetField("fileNameComboBox", AnyMember).GetValue(dialog), ComboBox).Text = rest
+                    Dim save As Button = GetType(FileDialog).GetField("openSaveButton", AnyMember).GetValue(dialog)
+                    save.GetType().GetMethod("OnClick", AnyMember, Nothing, {GetType(EventArgs)}, Nothing).Invoke(save, {EventArgs.Empty})
                 Case "print"
                     Dim r As Excel.Range = sheet.Range(rest)
                     For i As Integer = 1 To r.Rows.Count
@@ -246,6 +255,11 @@ Module Host
 
     Private Function OpenForms() As Form()
         Return Application.OpenForms.Cast(Of Form)().ToArray()
+    End Function
+
+    Private Function DialogOf(f As Form) As Object
+        Dim owner As FieldInfo = f.GetType().GetField("owner", AnyMember)
+        Return If(owner Is Nothing, Nothing, owner.GetValue(f))
     End Function
 
     Private Function IsMsgBox(f As Form) As Boolean
