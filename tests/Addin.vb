@@ -7,6 +7,12 @@ Imports Excel = Microsoft.Office.Interop.Excel
 Public Module Addin
     Public Function Start() As DataMap.DataMapAddin
         DataMap.Services.ReplacementServices.Start()
+        ' A fresh load of the add-in: moduleMap's globals back to their initial values.
+        Dim globals = GetType(DataMap.DataMapAddin).Assembly.GetType("DataMap.moduleMap")
+        For Each field In globals.GetFields(BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic)
+            If Not field.IsLiteral AndAlso Not field.IsInitOnly Then field.SetValue(Nothing, Nothing)
+        Next
+        globals.TypeInitializer.Invoke(Nothing, Nothing)
         Dim addinModule As DataMap.DataMapAddin = CreateObject("DataMap.AddinModule")
         addinModule.ConnectHost(New Excel.Application())
         addinModule.RaiseAddinInitialize()

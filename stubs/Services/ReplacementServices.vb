@@ -51,7 +51,7 @@ Public NotInheritable Class ReplacementServices
             target = baseUrlValue
             ' Every remote host now shares this one endpoint, and the code leaves some readers
             ' open, so the per-endpoint connection limit must not be the bottleneck.
-            ServicePointManager.DefaultConnectionLimit = 64
+            ServicePointManager.DefaultConnectionLimit = 1000
             PointHostsAt()
         End SyncLock
     End Sub
