@@ -124,6 +124,12 @@ Module Host
                     Console.WriteLine(rest & ": " & String.Join(", ", shown))
                     Return
                 Case "select"
+                    ' A shape's name selects that shape (such as an inserted map); anything else is a range.
+                    Dim shape As Excel.Shape = sheet.Shapes.Cast(Of Excel.Shape)().FirstOrDefault(Function(sh) sh.Name = rest)
+                    If shape IsNot Nothing Then
+                        shape.Select()
+                        Exit Select
+                    End If
                     Dim target As Excel.Range = sheet.Range(rest)
                     target.Select()
                     For Each comp As Object In addin.GetContainer().Components
@@ -170,14 +176,34 @@ Module Host
                 Case "close"
                     FindForm(rest).Close()
                 Case "file"
-                    ' Mono shows a file dialog as an unnamed form whose owner is the dialog: the name is
-                    ' typed into its file name box and its Save/Open button pressed.
-                    Dim box As Form = OpenForms().LastOrDefault(Function(f) TypeOf DialogOf(f) Is FileDialog)
+                    ' Mono shows a file or folder dialog as an unnamed form whose owner is the dialog: the
+                    ' name is typed into its file name box and its Save/Open button pressed, or the
+                    ' folder chosen and OK pressed.
+                    Dim box As Form = OpenForms().LastOrDefault(Function(f) TypeOf DialogOf(f) Is FileDialog OrElse TypeOf DialogOf(f) Is FolderBrowserDialog)
                     If box Is Nothing Then Throw New Exception("no file dialog is open")
+                    If TypeOf DialogOf(box) Is FolderBrowserDialog Then
+                        CType(DialogOf(box), FolderBrowserDialog).SelectedPath = rest
+                        box.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+                        Exit Select
+                    End If
                     Dim dialog As FileDialog = DialogOf(box)
                     CType(GetType(FileDialog).GetField("fileNameComboBox", AnyMember).GetValue(dialog), ComboBox).Text = rest
                     Dim save As Button = GetType(FileDialog).GetField("openSaveButton", AnyMember).GetValue(dialog)
                     save.GetType().GetMethod("OnClick", AnyMember, Nothing, {GetType(EventArgs)}, Nothing).Invoke(save, {EventArgs.Empty})
+                Case "shapes"
+                    ' The sheet's shapes as the user sees them: each name and fill colour, a group's members indented.
+                    For Each shape As Excel.Shape In sheet.Shapes
+                        Console.WriteLine(shape.Name & " " & shape.Fill.ForeColor.RGB)
+                        Dim members As IEnumerable = New Excel.Shape() {}
+                        Try
+                            members = shape.GroupItems
+                        Catch ex As InvalidOperationException
+                        End Try
+                        For Each member As Excel.Shape In members
+                            Console.WriteLine("  " & member.Name & " " & member.Fill.ForeColor.RGB)
+                        Next
+                    Next
+                    Return
                 Case "print"
                     Dim r As Excel.Range = sheet.Range(rest)
                     For i As Integer = 1 To r.Rows.Count
