@@ -221,7 +221,10 @@ Namespace Microsoft.Office.Interop.Excel
                     Throw New InvalidOperationException("This member can only be accessed for a group.")
                 End If
             Next
-            Return New ShapeRange(result)
+            Dim ungrouped As New ShapeRange(result)
+            ' Excel leaves what it ungrouped selected.
+            If result.Count > 0 Then result(0).xlSheet.Application.xlSelection = New DrawingObjects(ungrouped)
+            Return ungrouped
         End Function
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
