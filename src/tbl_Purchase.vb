@@ -26,7 +26,7 @@ Public Class tbl_Purchase
         WebView.Url = urlPath & "/support/support.html"
 
     End Sub
-    Private Sub WebView_BeforeContextMenu(ByVal sender As Object, ByVal e As EO.WebBrowser.BeforeContextMenuEventArgs)
+    Private Sub WebView_BeforeContextMenu(ByVal sender As Object, ByVal e As EO.WebBrowser.BeforeContextMenuEventArgs) Handles WebView.BeforeContextMenu
         e.Menu.Items.Clear()
     End Sub
 
