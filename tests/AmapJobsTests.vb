@@ -23,12 +23,6 @@ Public Class AmapJobsTests
                    R(2, Nothing, 113.264, 23.129, Nothing, 113.3, 23.1, Nothing, Nothing, Nothing, Nothing, Nothing, "#00FF00")}},
         {"GB006", {R(), R(1, 116.397, 39.908, Nothing, Nothing, 116.481, 39.99), R(2, 113.264, 23.129, Nothing, Nothing, 113.3, 23.1)}}}
 
-    Public Sub New()
-        DataMap.moduleMap.SpeedGeo = 1
-        DataMap.moduleMap.SpeedGeoPath = 1
-        DataMap.moduleMap.loginStatus = True
-    End Sub
-
     Public Sub Dispose() Implements IDisposable.Dispose
         EO.WebBrowser.WebView.PageHook = Nothing
         DataMap.moduleMap.loginStatus = False
@@ -40,6 +34,9 @@ Public Class AmapJobsTests
     ' headers included), Type_ID (B3) and the pane's web view.
     Private Function Prepare(id As String, params As Object(), ParamArray rows As Object()()) As Excel.Worksheet
         m = Addin.Start()
+        DataMap.moduleMap.SpeedGeo = 1
+        DataMap.moduleMap.SpeedGeoPath = 1
+        DataMap.moduleMap.loginStatus = True
         Dim all As New List(Of Object()) From {R("标题"), R("说明"), R("模板ID", id).Concat(params).ToArray(), R("序号")}
         all.AddRange(rows)
         Dim ws = Addin.Sheet(m, all.ToArray())
