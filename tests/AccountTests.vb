@@ -170,8 +170,7 @@ Public Class AccountTests
     <Fact>
     Public Sub SvgSupport_SavedAtOnceSwitchesButtonsAndReloadsTheChart()
         Dim addinModule = Addin.Start()
-        addinModule.Type_eCharts.Pressed = True
-        addinModule.WebBrowser = New EO.WebBrowser.WebView()
+        addinModule.Type_eCharts.Click()
         Dim seen As New List(Of String)
         OnLogin(addinModule, Sub(f)
                                  For i = 1 To 2

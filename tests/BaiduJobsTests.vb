@@ -148,7 +148,10 @@ Friend Module Behind
         m.sheet = Addin.Sheet(m, rows.Select(Function(r) If(r, New Object() {})).ToArray())
         m.DataNum = m.ExcelApp.WorksheetFunction.CountA(m.sheet.Range("A:A"))
         DataMap.moduleMap.Type_ID = m.sheet.Range("B3").Text
-        m.WebBrowser = New EO.WebBrowser.WebView()
+        ' The map or chart page of the template's kind, open in the pane.
+        CType({m.Type_aMap, m.Type_bMap, m.Type_eCharts}("GBN".IndexOf(DataMap.moduleMap.Type_ID(0))), AddinExpress.MSO.ADXRibbonCheckBox).Click()
+        m.Btn_ShowMap.Click()
+        m.WebBrowser = m.MapPane.WebBrowser
         DataMap.moduleMap.SpeedGeo = 1
         DataMap.moduleMap.SpeedGeoPath = 1
         Return m
