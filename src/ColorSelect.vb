@@ -8,7 +8,7 @@ Public Class ColorSelect
         ' The fill has no alpha, so transparency is dropped here and only kept in the text.
         ExcelApp.Selection.Interior.Color = RGB(My.R, My.G, My.B)
         If My.A = 255 Then
-            ExcelApp.Selection.value = ExcelColor2HEX(RGB(My.R, My.G, My.B))
+            ExcelApp.Selection.value = ExcelColor2HEXE(RGB(My.R, My.G, My.B))
         Else
             ' Alpha is scaled to 0..1 and rounded, e.g. A=128 gives 0.5.
             ExcelApp.Selection.value = "rgba(" & My.R & "," & My.G & ", " & My.B & "," & ExcelApp.WorksheetFunction.Round(My.A / 255, 2) & ")"
