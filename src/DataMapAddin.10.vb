@@ -35,10 +35,9 @@ Partial Public Class DataMapAddin
                 polys = ""
                 For i = 0 To way - 1
                     ' Each waypoint cell must hold "lng,lat", because the code indexes the part
-                    ' after the comma. Prepending reverses the column order: N="1,2" and O="3,4"
-                    ' give "LngLat(3,4),LngLat(1,2),".
-                    waypoints = "new AMap.LngLat(" & JsNumberOfText(Split(Ranges(1, i + 1), ",")(0)) & "," & JsNumberOfText(Split(Ranges(1, i + 1), ",")(1)) & ")," & waypoints
-                    polys = "[" & JsNumberOfText(Split(Ranges(1, i + 1), ",")(0)) & "," & JsNumberOfText(Split(Ranges(1, i + 1), ",")(1)) & "]," & polys
+                    ' after the comma.
+                    waypoints = waypoints & "new AMap.LngLat(" & JsNumberOfText(Split(Ranges(1, i + 1), ",")(0)) & "," & JsNumberOfText(Split(Ranges(1, i + 1), ",")(1)) & "),"
+                    polys = polys & "[" & JsNumberOfText(Split(Ranges(1, i + 1), ",")(0)) & "," & JsNumberOfText(Split(Ranges(1, i + 1), ",")(1)) & "],"
                 Next
                 ' Left drops the trailing comma left by the loop.
                 waypoints = "waypoints:[" & Left(waypoints, Len(waypoints) - 1) & "]"
@@ -101,8 +100,8 @@ Partial Public Class DataMapAddin
                         waypoints = ""
                         polys = ""
                         For j As Integer = 0 To way - 1
-                            waypoints = "new AMap.LngLat(" & JsNumberOfText(Split(Ranges(1, j + 1), ",")(0)) & "," & JsNumberOfText(Split(Ranges(1, j + 1), ",")(1)) & ")," & waypoints
-                            polys = "[" & JsNumberOfText(Split(Ranges(1, j + 1), ",")(0)) & "," & JsNumberOfText(Split(Ranges(1, j + 1), ",")(1)) & "]," & polys
+                            waypoints = waypoints & "new AMap.LngLat(" & JsNumberOfText(Split(Ranges(1, j + 1), ",")(0)) & "," & JsNumberOfText(Split(Ranges(1, j + 1), ",")(1)) & "),"
+                            polys = polys & "[" & JsNumberOfText(Split(Ranges(1, j + 1), ",")(0)) & "," & JsNumberOfText(Split(Ranges(1, j + 1), ",")(1)) & "],"
                         Next
                         waypoints = "waypoints:[" & Left(waypoints, Len(waypoints) - 1) & "]"
                         ' Names carry the row number, so each row's script declares its own

@@ -190,13 +190,14 @@ Partial Public Class DataMapAddin
                     sheet.Range("N" & i).Value = "Send"
                     ' The point is converted from the system named in D3, then the converted point
                     ' is reverse-geocoded.
-                    StrScript = "AMap.convertFrom('" & Str(Val(Lng)) & "," & Str(Val(Lat)) & "','" & gpsType & "',function(status, result){var lng =result.locations[0].getLng(); var lat =result.locations[0].getLat();var geocoder = new AMap.Geocoder(); 
+                    StrScript = "AMap.convertFrom('" & Str(Val(Lng)) & "," & Str(Val(Lat)) & "','" & gpsType & "',function(status, result){
+                        if (status === 'error') {geoConvert(" & i & ",'','','','','','','',errorCodes[result]);};
+                        if (status === 'no_data') {geoConvert(" & i & ",'','','','','','','','无数据');};
+                        if (status === 'complete') {var lng =result.locations[0].getLng(); var lat =result.locations[0].getLat();var geocoder = new AMap.Geocoder(); 
                         geocoder.getAddress([lng,lat], function(status, result) {
                         if (status === 'complete' && result.info === 'OK') {
                         geoConvert(" & i & ",lng,lat,result.regeocode.formattedAddress,result.regeocode.addressComponent.province,result.regeocode.addressComponent.city,result.regeocode.addressComponent.district,'','完成');
-                        }}); 
-                        if (status === 'error') {geoConvert(" & i & ",'','','','','','','',errorCodes[result]);};
-                        if (status === 'no_data') {geoConvert(" & i & ",'','','','','','','','无数据');};
+                        }});}
                         });"
                     WebBrowser.EvalScript(StrScript)
 

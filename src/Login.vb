@@ -85,7 +85,7 @@ Public Class Login
                 Dim LogINFO As String = ""
                 purchaseStatus = 2
                 loginStatus = False
-                DeleteSetting("DataMap", "myProfile", "pwd") '删除密码设置
+                If GetSetting("DataMap", "myProfile", "pwd") <> "" Then DeleteSetting("DataMap", "myProfile", "pwd") '删除密码设置
                 TBox_MobileNumLogIn.Text = UserID
                 Btn_Registor.Enabled = True
                 TBox_MobileNumLogIn.Enabled = True

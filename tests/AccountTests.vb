@@ -87,6 +87,21 @@ Public Class AccountTests
     End Sub
 
     <Fact>
+    Public Sub SignOut_UnlocksTheFormWhenNoPasswordWasSaved()
+        Dim addinModule = Addin.Start()
+        DataMap.moduleMap.loginStatus = True ' behind the check: signed in without automatic sign-in
+        DataMap.moduleMap.UserID = "13800138000"
+        addinModule.Btn_Profile.Glyph = Nothing ' the guest glyph is put back by the sign-out
+        Dim state = ""
+        OnLogin(addinModule, Sub(f)
+                                 Raise(f.Btn_LogOut)
+                                 state = f.TBox_MobileNumLogIn.Text & "|" & f.TBox_MobileNumLogIn.Enabled & "|" & f.Btn_LogIn.Enabled & "|" & f.TBox_Info.Text
+                             End Sub)
+        Assert.Equal("13800138000|True|True|已经登陆！可用天数： " & DataMap.moduleMap.remainderDays, state)
+        Assert.NotNull(addinModule.Btn_Profile.Glyph)
+    End Sub
+
+    <Fact>
     Public Sub UncheckingAutoSignIn_RemovesTheSavedNameAndPassword()
         Dim saved = "?"
         OnLogin(Addin.Start(), Sub(f)

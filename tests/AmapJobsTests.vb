@@ -129,6 +129,7 @@ Public Class AmapJobsTests
         Go()
         Assert.Contains("AMap.convertFrom(' 116.397, 39.908','gps'", view.Scripts(0))
         Assert.Contains("AMap.convertFrom(' 113.264, 23.129','gps'", view.Scripts(1))
+        Assert.Contains("if (status === 'complete') {var lng =result.locations[0].getLng()", view.Scripts(1)) ' an error's result has no locations
         Play(view.Scripts(1), "result.info === 'OK'", "geoConvert", 113.27, 23.13, "广州市越秀区府前路1号", "广东省", "广州市", "越秀区")
         Assert.Equal("113.27|23.13|广州市越秀区府前路1号|广东省|广州市|越秀区|完成", Cells(ws, 6, "D,E,F,G,H,I,N"))
         Assert.IsType(Of Date)(ws.Range("L6").Value)
@@ -358,9 +359,9 @@ Public Class AmapJobsTests
     Public Sub GB005_WaypointsAndLineColour()
         Prepare("GB005")
         Go()
-        ' Waypoints N, O are sent in reverse column order, as markers and as the route's waypoints.
-        Assert.Contains("{waypoints:[new AMap.LngLat(Number('116.45'),Number('39.95')),new AMap.LngLat(Number('116.42'),Number('39.92'))]}", view.Scripts(0))
-        Assert.Contains("var positions5  =[[Number('116.45'),Number('39.95')],[Number('116.42'),Number('39.92')]];", view.Scripts(0))
+        ' Waypoints N, O are sent in column order, as markers and as the route's waypoints.
+        Assert.Contains("{waypoints:[new AMap.LngLat(Number('116.42'),Number('39.92')),new AMap.LngLat(Number('116.45'),Number('39.95'))]}", view.Scripts(0))
+        Assert.Contains("var positions5  =[[Number('116.42'),Number('39.92')],[Number('116.45'),Number('39.95')]];", view.Scripts(0))
         Assert.Contains("strokeColor: '#FF0000'", view.Scripts(0))
         Assert.Contains("[Number('113.3'),Number('23.1')],{}, function", view.Scripts(1))
         Assert.DoesNotContain("positions6", view.Scripts(1))
