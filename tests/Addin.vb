@@ -30,6 +30,37 @@ Public Module Addin
         Return ws
     End Function
 
+    ' An EMF file: EMR_HEADER (88 bytes); per member in order an EMR_POLYGON16 triangle (Nothing) or an
+    ' EMR_EXTTEXTOUTW record with the text; EMR_EOF.
+    Public Function Emf(ParamArray members As String()) As Byte()
+        Using stream As New IO.MemoryStream(), w As New IO.BinaryWriter(stream)
+            For Each v In {1, 88, 0, 0, 30, 30, 0, 0, 800, 800, &H464D4520, &H10000, 0, members.Length + 2, 1, 0, 0, 0, 1024, 768, 320, 240}
+                w.Write(v)
+            Next
+            For Each label In members
+                If label Is Nothing Then
+                    w.Write(86) : w.Write(40) : w.Write(0) : w.Write(0) : w.Write(30) : w.Write(30) : w.Write(3)
+                    For Each v As Short In {0, 0, 30, 0, 10, 30}
+                        w.Write(v)
+                    Next
+                Else
+                    Dim chars = Text.Encoding.Unicode.GetBytes(label), size = 76 + ((chars.Length + 3) \ 4) * 4
+                    For Each v In {84, size, 0, 0, 30, 30, 1, 0, 0, 10, 10, label.Length, 76, 0, 0, 0, 30, 30, 0}
+                        w.Write(v)
+                    Next
+                    w.Write(chars)
+                    w.Write(New Byte(size - 77 - chars.Length) {})
+                End If
+            Next
+            For Each v In {14, 20, 0, 16, 20}
+                w.Write(v)
+            Next
+            stream.Position = 48
+            w.Write(CInt(stream.Length))
+            Return stream.ToArray()
+        End Using
+    End Function
+
     ' Calls one of the add-in's own (private) members by name, as the code inside it does.
     Public Function Run(target As Object, name As String, ParamArray args As Object()) As Object
         Try

@@ -100,32 +100,12 @@ Public Class MissingPartsTests
     Private Function InsertedMap() As DataMap.DataMapAddin
         Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
         IO.Directory.CreateDirectory(IO.Path.Combine(folder, "emf"))
-        IO.File.WriteAllBytes(IO.Path.Combine(folder, "emf", "BeiJing.emf"), PolygonsEmf(3))
+        IO.File.WriteAllBytes(IO.Path.Combine(folder, "emf", "BeiJing.emf"), Addin.Emf(Nothing, Nothing, Nothing))
         Dim addinModule = Addin.Start()
         DataMap.moduleMap.FilePath = folder
         Addin.Sheet(addinModule, {"区域地图"}, {"说明"}, {"模板ID", "EA001", Nothing, "北京市"}, {"序号", "区域", "值", "颜色"},
                     {1, "东城区", 1, 255}, {2, "西城区", 2, 65280})
         addinModule.Btn_InsertMap.Click()
         Return addinModule
-    End Function
-
-    ' EMR_HEADER (88 bytes), one EMR_POLYGON16 triangle per polygon, EMR_EOF.
-    Private Function PolygonsEmf(polygons As Integer) As Byte()
-        Using stream As New IO.MemoryStream(), w As New IO.BinaryWriter(stream)
-            Dim size = 88 + polygons * 40 + 20
-            For Each v In {1, 88, 0, 0, 30, 30, 0, 0, 800, 800, &H464D4520, &H10000, size, polygons + 2, 1, 0, 0, 0, 1024, 768, 320, 240}
-                w.Write(v)
-            Next
-            For i = 1 To polygons
-                w.Write(86) : w.Write(40) : w.Write(0) : w.Write(0) : w.Write(30) : w.Write(30) : w.Write(3)
-                For Each v As Short In {0, 0, 30, 0, CShort(i * 10), 30}
-                    w.Write(v)
-                Next
-            Next
-            For Each v In {14, 20, 0, 16, 20}
-                w.Write(v)
-            Next
-            Return stream.ToArray()
-        End Using
     End Function
 End Class

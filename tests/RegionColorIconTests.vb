@@ -153,10 +153,7 @@ Public Class RegionColorIconTests
             m.Btn_GlyMarkers.Click()
             Dim f = m.tbl_Icons
             Assert.Contains("/icon/icon.html?accountId=", f.WebView_WEB.Url)
-            ' The stand-in loads a page as soon as New sets its Url, before Load reads the folder;
-            ' the gallery pages finish loading once the form is up, which Reload plays.
-            f.WebView_PNG.Reload()
-            f.WebView_SVG.Reload()
+            Application.RaiseIdle(EventArgs.Empty) ' the pages New opened finish loading once the form is up
             Dim start As String = "filePath = '" & folder & "/images/';" & vbCrLf
             Assert.Equal({start & "var files ={'pin.png':1};creatdiv(files);"}, f.WebView_PNG.Scripts)
             Assert.Equal({start & "var files ={'star.svg':0.5};creatdiv(files);"}, f.WebView_SVG.Scripts)

@@ -49,7 +49,7 @@ Public Class RibbonMapToolsTests
 
             m.Type_bMap.Click()
             Assert.Equal("bMap", DataMap.moduleMap.Type_Base)
-            Assert.True(pane.Visible)
+            Assert.False(pane.Visible) ' the pane's ADXBeforeTaskPaneShow keeps it hidden while Btn_ShowMap is released
             Assert.Same(pane.WebBrowser, m.WebBrowser)
             Assert.EndsWith("/bMap.html", m.WebBrowser.Url)
             Assert.True(m.grpmapTools.Visible And m.Gly_bTheme.Visible And m.Btn_DataTemplate.Visible)
@@ -88,8 +88,6 @@ Public Class RibbonMapToolsTests
         Dim pane = m.MapPane
         Assert.True(pane.Visible)
         Assert.EndsWith("/eChartsc.html", pane.WebBrowser.Url)
-        pane.RaiseBeforeTaskPaneShow()
-        Assert.True(pane.Visible)
 
         pane.Width += 40
         Dim waited = Stopwatch.StartNew()
@@ -100,7 +98,7 @@ Public Class RibbonMapToolsTests
 
         m.Btn_ShowMap.Click()
         Assert.False(pane.Visible)
-        pane.RaiseBeforeTaskPaneShow()
+        pane.Show()
         Assert.False(pane.Visible)
     End Sub
 
@@ -257,12 +255,14 @@ Public Class RibbonMapToolsTests
     <Fact>
     Public Sub Reload_ReloadsThePageAndReleasesTheTools()
         PaneIn("aMap")
+        Application.RaiseIdle(EventArgs.Empty) ' the page has loaded
         Dim loads = 0
         AddHandler m.WebBrowser.LoadCompleted, Sub(s, e) loads += 1
         m.Btn_Zoom.Click()
         m.Btn_Area.Click()
         m.Gly_aTheme.SelectItem(5)
         m.Btn_Reload.Click()
+        Application.RaiseIdle(EventArgs.Empty)
         Assert.Equal(1, loads)
         Assert.False(m.Btn_Zoom.Pressed Or m.Btn_Area.Pressed)
         Assert.Equal(0, m.Gly_aTheme.SelectedItemIndex)

@@ -12,31 +12,6 @@ Public Class TemplateToolsTests
         Return folder
     End Function
 
-    ' An EMF file: EMR_HEADER (88 bytes), one EMR_POLYGON16 triangle per polygon, EMR_EOF.
-    Private Shared Sub WriteEmf(file As String, polygons As Integer)
-        Dim total As Integer = 88 + polygons * 40 + 20
-        Using w As New BinaryWriter(IO.File.Create(file))
-            For Each v As Integer In {1, 88, 0, 0, 10, 10, 0, 0, 100, 100, &H464D4520, &H10000, total, polygons + 2}
-                w.Write(v)
-            Next
-            w.Write(CShort(0)) : w.Write(CShort(0))
-            For Each v As Integer In {0, 0, 0, 1024, 768, 320, 240}
-                w.Write(v)
-            Next
-            For p As Integer = 1 To polygons
-                For Each v As Integer In {86, 40, 0, 0, 10, 10, 3}
-                    w.Write(v)
-                Next
-                For Each v As Short In {0, 0, 10, 0, 0, 10}
-                    w.Write(v)
-                Next
-            Next
-            For Each v As Integer In {14, 20, 0, 16, 20}
-                w.Write(v)
-            Next
-        End Using
-    End Sub
-
     <Fact>
     Public Sub DataTemplate_PageCallWritesTemplateAndCancelKeepsSheet()
         Dim m = Addin.Start()
@@ -166,7 +141,7 @@ Public Class TemplateToolsTests
         Dim m = Addin.Start()
         Dim folder = ResourceFolder()
         Directory.CreateDirectory(Path.Combine(folder, "emf"))
-        WriteEmf(Path.Combine(folder, "emf", "BeiJing.emf"), 3)
+        File.WriteAllBytes(Path.Combine(folder, "emf", "BeiJing.emf"), Addin.Emf(Nothing, Nothing, Nothing))
         Dim ws = Addin.Sheet(m, {Nothing}, {Nothing}, {Nothing, "EA001", Nothing, "北京市"})
         Using user As New User()
             m.Btn_InsertMap.Click()
@@ -196,19 +171,18 @@ Public Class TemplateToolsTests
         Dim m = Addin.Start()
         Dim folder = ResourceFolder()
         Directory.CreateDirectory(Path.Combine(folder, "emf"))
-        WriteEmf(Path.Combine(folder, "emf", "BeiJing.emf"), 3)
+        ' Two regions and a label between them; the label becomes a text box when the map is ungrouped.
+        File.WriteAllBytes(Path.Combine(folder, "emf", "BeiJing.emf"), Addin.Emf(Nothing, "东城区", Nothing))
         Dim ws = Addin.Sheet(m, {Nothing}, {Nothing}, {Nothing, "EA001", Nothing, "北京市"})
         Using user As New User()
             m.Btn_InsertMap.Click()
-            ' A label box of the map, as the maker's maps carry them.
-            ws.Shapes.Item("BeiJing_5").Name = "Rectangle 9"
             ws.Shapes.Item("BeiJing").Select()
             m.Btn_selectGegion.Click()
-            Assert.Equal({"BeiJing_4", "BeiJing_6"}, CType(m.ExcelApp.Selection.ShapeRange, System.Collections.IEnumerable).Cast(Of Excel.Shape).Select(Function(s) s.Name))
+            Assert.Equal({"BeiJing_4", "BeiJing_5"}, CType(m.ExcelApp.Selection.ShapeRange, System.Collections.IEnumerable).Cast(Of Excel.Shape).Select(Function(s) s.Name))
             ws.Shapes.Item("BeiJing").Select()
             m.Btn_selectText.Click()
             Assert.Empty(user.Messages)
         End Using
-        Assert.Equal({"Rectangle 9"}, CType(m.ExcelApp.Selection.ShapeRange, System.Collections.IEnumerable).Cast(Of Excel.Shape).Select(Function(s) s.Name))
+        Assert.Equal({"Rectangle 2 东城区"}, CType(m.ExcelApp.Selection.ShapeRange, System.Collections.IEnumerable).Cast(Of Excel.Shape).Select(Function(s) s.Name & " " & s.TextFrame.Characters().Text))
     End Sub
 End Class

@@ -1,5 +1,5 @@
 ' Stand-in for Add-in Express AddinExpress.XL: the Excel task pane manager, its item and the task pane form it creates.
-' The pane is an ordinary Form; ADXBeforeTaskPaneShow comes only from the host's RaiseBeforeTaskPaneShow, never from Show.
+' The pane is an ordinary Form that raises ADXBeforeTaskPaneShow each time it is about to be shown.
 
 Imports AddinExpress.MSO
 
@@ -44,9 +44,21 @@ Namespace AddinExpress.XL
 
         Public Event ADXBeforeTaskPaneShow(sender As Object, e As ADXBeforeTaskPaneShowEventArgs)
 
-        ' Host side: Excel is about to show the pane.
-        Public Sub RaiseBeforeTaskPaneShow()
-            RaiseEvent ADXBeforeTaskPaneShow(Me, New ADXBeforeTaskPaneShowEventArgs())
+        Private deciding As Boolean
+
+        ' A hidden pane about to be shown raises ADXBeforeTaskPaneShow first, and a handler decides:
+        ' a Show from it shows the pane, with no second event; a Hide keeps it hidden.
+        Protected Overrides Sub SetVisibleCore(value As Boolean)
+            If value AndAlso Not Visible AndAlso Not deciding AndAlso ADXBeforeTaskPaneShowEvent IsNot Nothing Then
+                deciding = True
+                Try
+                    RaiseEvent ADXBeforeTaskPaneShow(Me, New ADXBeforeTaskPaneShowEventArgs())
+                Finally
+                    deciding = False
+                End Try
+                Return
+            End If
+            MyBase.SetVisibleCore(value)
         End Sub
     End Class
 

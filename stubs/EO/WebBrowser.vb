@@ -1,5 +1,7 @@
 ' Stand-in for EO.WebBrowser (the renderer's web view): runs no JavaScript; keeps the Url, records
 ' each script and answers it through a page hook, and keeps the page-callable functions by name.
+Imports System.Threading
+
 Namespace Global.EO.WebBrowser
 
     Public Delegate Sub JSExtInvokeHandler(sender As Object, e As JSExtInvokeArgs)
@@ -51,19 +53,27 @@ Namespace Global.EO.WebBrowser
         ' Every script sent to this view, in order.
         Public ReadOnly Property Scripts As New List(Of String)
 
-        ' Setting the Url "loads" the page at once and raises LoadCompleted.
+        ' Setting the Url "loads" the page: LoadCompleted is raised once the setting thread's message
+        ' loop is idle again, after the setter's caller has returned to it, as a renderer does.
         Public Property Url As String
             Get
                 Return pageUrl
             End Get
             Set(value As String)
                 pageUrl = value
-                RaiseEvent LoadCompleted(Me, New LoadCompletedEventArgs())
+                Reload()
             End Set
         End Property
 
         Public Sub Reload()
-            RaiseEvent LoadCompleted(Me, New LoadCompletedEventArgs())
+            Dim loading As Thread = Thread.CurrentThread
+            Dim loaded As EventHandler = Nothing
+            loaded = Sub(sender, e)
+                         If Thread.CurrentThread IsNot loading Then Return
+                         RemoveHandler Application.Idle, loaded
+                         RaiseEvent LoadCompleted(Me, New LoadCompletedEventArgs())
+                     End Sub
+            AddHandler Application.Idle, loaded
         End Sub
 
         Public Function EvalScript(script As String) As Object

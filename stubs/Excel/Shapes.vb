@@ -1,4 +1,4 @@
-' Stand-in for Microsoft.Office.Interop.Excel (the host program Excel): the sheet's shapes, pictures inserted from EMF files, groups of freeforms, and shape selections.
+' Stand-in for Microsoft.Office.Interop.Excel (the host program Excel): the sheet's shapes, pictures inserted from EMF files, groups of freeforms and text boxes, and shape selections.
 
 Namespace Microsoft.Office.Interop.Excel
 
@@ -42,14 +42,16 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
     End Class
 
-    ' A picture, a group, or a freeform inside a group.
+    ' A picture, a group, or a freeform or text box inside a group.
     Public Class Shape
         Friend ReadOnly xlSheet As Worksheet
         Friend ReadOnly xlKind As String
         Friend xlParent As Shape
         Friend ReadOnly xlItems As New List(Of Shape)
-        ' For a picture: the number of polygon records in its EMF file, or -1 when it is no EMF.
-        Friend xlPolygons As Integer = -1
+        ' For a picture: its EMF file's polygon (Nothing) and text records in file order, or Nothing
+        ' when it is no EMF.
+        Friend xlEmf As List(Of String)
+        Friend xlText As String
         Private ReadOnly xlFill As New FillFormat()
 
         Friend Sub New(sheet As Worksheet, kind As String, shapeName As String)
@@ -63,6 +65,13 @@ Namespace Microsoft.Office.Interop.Excel
         Public ReadOnly Property Fill As FillFormat
             Get
                 Return xlFill
+            End Get
+        End Property
+
+        ' A text box's text is TextFrame.Characters().Text.
+        Public ReadOnly Property TextFrame As TextFrame
+            Get
+                Return New TextFrame(xlText)
             End Get
         End Property
 
@@ -100,6 +109,22 @@ Namespace Microsoft.Office.Interop.Excel
             Next
             Return Nothing
         End Function
+    End Class
+
+    Public Class TextFrame
+        Private ReadOnly xlText As String
+
+        Friend Sub New(text As String)
+            xlText = text
+        End Sub
+
+        Public Function Characters(Optional Start As Object = Nothing, Optional Length As Object = Nothing) As Characters
+            Return New Characters With {.Text = xlText}
+        End Function
+    End Class
+
+    Public Class Characters
+        Public Property Text As String
     End Class
 
     Public Class FillFormat
@@ -194,19 +219,21 @@ Namespace Microsoft.Office.Interop.Excel
             xlShapes(0).xlSheet.Application.xlSelection = New DrawingObjects(Me)
         End Sub
 
-        ' A picture made from an EMF becomes a group of freeforms, "Freeform 1", "Freeform 2", …,
-        ' one per polygon record in file order, and takes the picture's place; the result holds
-        ' that group. A group gives way to its members, and the result holds them.
+        ' A picture made from an EMF becomes a group, one member per polygon or text record in file
+        ' order, numbered by place: "Freeform 1", "Rectangle 2" (a text box holding the text), …;
+        ' it takes the picture's place and the result holds it. A group gives way to its members,
+        ' and the result holds them.
         Public Function Ungroup() As ShapeRange
             Dim result As New List(Of Shape)
             For Each s As Shape In xlShapes
                 Dim siblings As List(Of Shape) = If(s.xlParent Is Nothing, s.xlSheet.xlShapes, s.xlParent.xlItems)
                 Dim at As Integer = siblings.IndexOf(s)
-                If s.xlKind = "Picture" AndAlso s.xlPolygons >= 0 Then
+                If s.xlKind = "Picture" AndAlso s.xlEmf IsNot Nothing Then
                     s.xlSheet.xlShapeCount += 1
                     Dim group As New Shape(s.xlSheet, "Group", "Group " & s.xlSheet.xlShapeCount) With {.xlParent = s.xlParent}
-                    For i As Integer = 1 To s.xlPolygons
-                        group.xlItems.Add(New Shape(s.xlSheet, "Freeform", "Freeform " & i) With {.xlParent = group})
+                    For i As Integer = 1 To s.xlEmf.Count
+                        Dim kind As String = If(s.xlEmf(i - 1) Is Nothing, "Freeform", "Rectangle")
+                        group.xlItems.Add(New Shape(s.xlSheet, kind, kind & " " & i) With {.xlParent = group, .xlText = s.xlEmf(i - 1)})
                     Next
                     siblings(at) = group
                     result.Add(group)
@@ -283,30 +310,33 @@ Namespace Microsoft.Office.Interop.Excel
             xlSheet = sheet
         End Sub
 
-        ' Adds the picture in the file as "Picture N". An EMF file is read for its polygons, so
-        ' that Ungroup can turn it into freeforms.
+        ' Adds the picture in the file as "Picture N". An EMF file is read for its polygons and
+        ' texts, so that Ungroup can turn it into freeforms and text boxes.
         Public Function Insert(Filename As String, Optional Converter As Object = Nothing) As Picture
             Dim bytes() As Byte = File.ReadAllBytes(Filename)
             xlSheet.xlShapeCount += 1
-            Dim s As New Shape(xlSheet, "Picture", "Picture " & xlSheet.xlShapeCount) With {.xlPolygons = EmfPolygonCount(bytes)}
+            Dim s As New Shape(xlSheet, "Picture", "Picture " & xlSheet.xlShapeCount) With {.xlEmf = EmfMembers(bytes)}
             xlSheet.xlShapes.Add(s)
             Return New Picture(s)
         End Function
 
-        ' Counts the EMR_POLYGON, EMR_POLYPOLYGON, EMR_POLYGON16 and EMR_POLYPOLYGON16 records of an
-        ' EMF file; -1 when the bytes are no EMF (no EMR_HEADER with the " EMF" signature).
-        Private Shared Function EmfPolygonCount(bytes() As Byte) As Integer
-            If bytes.Length < 44 OrElse BitConverter.ToUInt32(bytes, 0) <> 1 OrElse BitConverter.ToUInt32(bytes, 40) <> &H464D4520UI Then Return -1
-            Dim n As Integer = 0
+        ' The EMR_POLYGON, EMR_POLYPOLYGON, EMR_POLYGON16 and EMR_POLYPOLYGON16 records (Nothing) and
+        ' the EMR_EXTTEXTOUTW records (their text) of an EMF file, in file order; Nothing when the
+        ' bytes are no EMF (no EMR_HEADER with the " EMF" signature).
+        Private Shared Function EmfMembers(bytes() As Byte) As List(Of String)
+            If bytes.Length < 44 OrElse BitConverter.ToUInt32(bytes, 0) <> 1 OrElse BitConverter.ToUInt32(bytes, 40) <> &H464D4520UI Then Return Nothing
+            Dim members As New List(Of String)
             Dim pos As Long = 0
             While pos + 8 <= bytes.Length
                 Dim recordType As UInteger = BitConverter.ToUInt32(bytes, CInt(pos))
                 Dim recordSize As UInteger = BitConverter.ToUInt32(bytes, CInt(pos) + 4)
                 If recordType = 14 OrElse recordSize < 8 Then Exit While
-                If recordType = 3 OrElse recordType = 8 OrElse recordType = 86 OrElse recordType = 91 Then n += 1
+                If recordType = 3 OrElse recordType = 8 OrElse recordType = 86 OrElse recordType = 91 Then members.Add(Nothing)
+                ' EMRTEXT: the character count at 44 and the UTF-16 string's offset at 48.
+                If recordType = 84 Then members.Add(System.Text.Encoding.Unicode.GetString(bytes, CInt(pos + BitConverter.ToUInt32(bytes, CInt(pos) + 48)), 2 * BitConverter.ToInt32(bytes, CInt(pos) + 44)))
                 pos += recordSize
             End While
-            Return n
+            Return members
         End Function
     End Class
 

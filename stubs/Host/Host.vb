@@ -21,6 +21,7 @@ Module Host
     Private app As Excel.Application
     Private sheet As Excel.Worksheet
     Private addin As DataMap.DataMapAddin
+    Private xll As ADXXLLModule
     Private csvFile As String
     Private ui As Control
 
@@ -69,15 +70,16 @@ Module Host
         Return If(text = "", Nothing, text)
     End Function
 
-    ' As Excel loads it: by ProgId, then the Application, then AddinInitialize (ThisAddIn_Startup).
-    ' Mono's CreateObject finds a class by its ProgIdAttribute among the loaded assemblies (checked
-    ' here), so DataMap.dll is loaded first.
+    ' As Excel loads it: by ProgId, then the Application, then AddinInitialize (ThisAddIn_Startup);
+    ' then the XLL module, whose class has no ProgId, by its full name. Mono's CreateObject finds a
+    ' class by its ProgIdAttribute or name among the loaded assemblies, so DataMap.dll is loaded first.
     Private Sub LoadAddin()
         Try
             Dim unused As Assembly = GetType(DataMap.DataMapAddin).Assembly
             addin = CreateObject("DataMap.AddinModule")
             addin.ConnectHost(app)
             addin.RaiseAddinInitialize()
+            xll = CreateObject("DataMap.gisFormula")
             Console.WriteLine("ready")
         Catch ex As Exception
             Console.WriteLine("error: " & Innermost(ex).Message)
@@ -137,6 +139,22 @@ Module Host
                     Next
                 Case "type"
                     sheet.Range(first).Value = CellValue(tail)
+                Case "formula"
+                    ' As Excel calls a worksheet function typed into a cell, =NAME(arguments): the function
+                    ' a descriptor of the XLL module registers, in its XLLContainer, with the arguments as
+                    ' JSON values; the result is the cell's value.
+                    Dim open As Integer = tail.IndexOf("("c)
+                    If Not tail.StartsWith("=") OrElse open < 0 OrElse Not tail.EndsWith(")") Then Throw New Exception("expected =NAME(arguments)")
+                    Dim name As String = tail.Substring(1, open - 1).Trim()
+                    Dim descriptor As ADXExcelFunctionDescriptor = xll.GetContainer().Components.OfType(Of ADXExcelFunctionDescriptor)().FirstOrDefault(Function(d) String.Equals(d.FunctionName, name, StringComparison.OrdinalIgnoreCase))
+                    If descriptor Is Nothing Then Throw New Exception("no registered function " & name)
+                    Dim fn As MethodInfo = xll.GetType().GetNestedType("XLLContainer", BindingFlags.Public Or BindingFlags.NonPublic).GetMethod(descriptor.FunctionName)
+                    Dim args As Object() = FromJson(JToken.Parse("[" & tail.Substring(open + 1, tail.Length - open - 2) & "]"))
+                    If args.Length <> fn.GetParameters().Length Then Throw New Exception(descriptor.FunctionName & " takes " & fn.GetParameters().Length & " arguments")
+                    For i As Integer = 0 To args.Length - 1
+                        args(i) = Convert.ChangeType(args(i), fn.GetParameters()(i).ParameterType, CultureInfo.InvariantCulture)
+                    Next
+                    sheet.Range(first).Value = fn.Invoke(Nothing, args)
                 Case "call"
                     Dim args As Object() = FromJson(JToken.Parse(If(tail = "", "[]", tail)))
                     Dim view As WebView = Views().FirstOrDefault(Function(v) v.InvokeJSFunction(first, args))
@@ -191,7 +209,8 @@ Module Host
                     Dim save As Button = GetType(FileDialog).GetField("openSaveButton", AnyMember).GetValue(dialog)
                     save.GetType().GetMethod("OnClick", AnyMember, Nothing, {GetType(EventArgs)}, Nothing).Invoke(save, {EventArgs.Empty})
                 Case "shapes"
-                    ' The sheet's shapes as the user sees them: each name and fill colour, a group's members indented.
+                    ' The sheet's shapes as the user sees them: each name and fill colour, a group's members
+                    ' indented, with a text box's text; then the selected shapes.
                     For Each shape As Excel.Shape In sheet.Shapes
                         Console.WriteLine(shape.Name & " " & shape.Fill.ForeColor.RGB)
                         Dim members As IEnumerable = New Excel.Shape() {}
@@ -200,9 +219,11 @@ Module Host
                         Catch ex As InvalidOperationException
                         End Try
                         For Each member As Excel.Shape In members
-                            Console.WriteLine("  " & member.Name & " " & member.Fill.ForeColor.RGB)
+                            Dim label As String = member.TextFrame.Characters().Text
+                            Console.WriteLine("  " & member.Name & " " & member.Fill.ForeColor.RGB & If(label Is Nothing, "", " " & label))
                         Next
                     Next
+                    If TypeOf app.Selection Is Excel.DrawingObjects Then Console.WriteLine("selected: " & String.Join(", ", From sh As Excel.Shape In CType(app.Selection, Excel.DrawingObjects).ShapeRange Select sh.Name))
                     Return
                 Case "print"
                     Dim r As Excel.Range = sheet.Range(rest)
@@ -316,6 +337,10 @@ Module Host
             CType(c, CheckBox).Checked = CBool(value)
         ElseIf TypeOf c Is RadioButton Then
             CType(c, RadioButton).Checked = CBool(value)
+        ElseIf TypeOf c Is DevExpress.XtraEditors.ColorPickEdit Then
+            ' #RRGGBB, or #AARRGGBB with the alpha first, picked as in the picker's dialog.
+            Dim argb As Integer = Convert.ToInt32(value.TrimStart("#"c), 16)
+            CType(c, DevExpress.XtraEditors.ColorPickEdit).Color = Color.FromArgb(If(value.Length = 7, argb Or &HFF000000, argb))
         ElseIf c.GetType().GetProperty("Value") IsNot Nothing Then
             Dim p As PropertyInfo = c.GetType().GetProperty("Value")
             p.SetValue(c, Convert.ChangeType(value, p.PropertyType, CultureInfo.InvariantCulture))
