@@ -150,7 +150,6 @@ Module Host
                     If descriptor Is Nothing Then Throw New Exception("no registered function " & name)
                     Dim fn As MethodInfo = xll.GetType().GetNestedType("XLLContainer", BindingFlags.Public Or BindingFlags.NonPublic).GetMethod(descriptor.FunctionName)
                     Dim args As Object() = FromJson(JToken.Parse("[" & tail.Substring(open + 1, tail.Length - open - 2) & "]"))
-                    If args.Length <> fn.GetParameters().Length Then Throw New Exception(descriptor.FunctionName & " takes " & fn.GetParameters().Length & " arguments")
                     For i As Integer = 0 To args.Length - 1
                         args(i) = Convert.ChangeType(args(i), fn.GetParameters()(i).ParameterType, CultureInfo.InvariantCulture)
                     Next
