@@ -248,11 +248,10 @@ Public Class AccountTests
     ' symbols.ini: each SVG with a class="st0" path gives name:'path://<d>', the others are skipped.
     <Fact>
     Public Sub SymbolsList_TakesThePathOfEachSvg()
-        Dim folder = Path.Combine(Path.GetTempPath(), "datamap-svg-" & Guid.NewGuid().ToString("N"))
+        Dim folder = Addin.ResourceFolder()
         Directory.CreateDirectory(Path.Combine(folder, "images"))
         File.WriteAllText(Path.Combine(folder, "images", "arrow.svg"), "<svg><path class=""st0"" d=""M0 0L10 5L0 10z""/></svg>")
         File.WriteAllText(Path.Combine(folder, "images", "blank.svg"), "<svg/>")
-        DataMap.moduleMap.FilePath = folder
         Try
             Addin.Run(New DataMap.Login(), "SymbolsList")
             Assert.Equal("{arrow:'path://M0 0L10 5L0 10z',}", File.ReadAllText(Path.Combine(folder, "symbols.ini")))

@@ -30,6 +30,14 @@ Public Module Addin
         Return ws
     End Function
 
+    ' A fresh resource folder, set as the add-in's FilePath (as Login's folder button leaves it).
+    Public Function ResourceFolder() As String
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "datamap-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(folder)
+        DataMap.moduleMap.FilePath = folder
+        Return folder
+    End Function
+
     ' An EMF file: EMR_HEADER (88 bytes); per member in order an EMR_POLYGON16 triangle (Nothing) or an
     ' EMR_EXTTEXTOUTW record with the text; EMR_EOF.
     Public Function Emf(ParamArray members As String()) As Byte()

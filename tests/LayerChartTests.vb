@@ -37,7 +37,7 @@ Public Class LayerChartTests
     <Fact>
     Public Sub Chart_DrawsChartWithFontsSymbolsAndColours()
         Dim m = Behind.CarryOut({"柱状图（eCharts）"}, {"说明"}, {"模板ID", "NB001", "单位", "万元"}, {"类别", "数值"}, {"一月", 120}, {"二月", 200})
-        Dim folder = NewResourceFolder()
+        Dim folder = Addin.ResourceFolder()
         File.WriteAllText(Path.Combine(folder, "symbols.ini"), "{'pin':'path://M0 0L1 1'}")
         File.WriteAllText(Path.Combine(folder, "colors.ini"), "['#c23531','#2f4554']")
         Addin.Run(m, "Type_CHART", "NB001")
@@ -53,7 +53,7 @@ Public Class LayerChartTests
     <Fact>
     Public Sub Chart_NM002EmbedsTheShapeImage()
         Dim m = Behind.CarryOut({"形状词云（eCharts）"}, {"说明"}, {"模板ID", "NM002", "形状", "maskHeart"}, {"词语", "权重"}, {"地图", 90}, {"数据", 80})
-        Dim folder = NewResourceFolder()
+        Dim folder = Addin.ResourceFolder()
         Directory.CreateDirectory(Path.Combine(folder, "images"))
         Using heart As New Bitmap(4, 4)
             heart.SetPixel(1, 1, Color.Red)
@@ -115,12 +115,4 @@ Public Class LayerChartTests
         Assert.Equal("D3ΩBΩmyChart.on('click', function (p) { geoCell(p.dataIndex); });", Addin.Run(m, "functionStr", "NB001APP"))
         Assert.Equal("", Addin.Run(m, "functionStr", "BA001"))
     End Sub
-
-    ' A fresh resource folder, set as the add-in's FilePath.
-    Private Shared Function NewResourceFolder() As String
-        Dim folder = Path.Combine(Path.GetTempPath(), "datamap-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(folder)
-        DataMap.moduleMap.FilePath = folder
-        Return folder
-    End Function
 End Class

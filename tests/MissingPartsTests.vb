@@ -98,11 +98,10 @@ Public Class MissingPartsTests
     ' An EA001 sheet for 北京市 with two data rows (D: red, green), and its map inserted from a
     ' hand-made EMF of three polygons in <FilePath>\emf\BeiJing.emf.
     Private Function InsertedMap() As DataMap.DataMapAddin
-        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        Dim addinModule = Addin.Start()
+        Dim folder = Addin.ResourceFolder()
         IO.Directory.CreateDirectory(IO.Path.Combine(folder, "emf"))
         IO.File.WriteAllBytes(IO.Path.Combine(folder, "emf", "BeiJing.emf"), Addin.Emf(Nothing, Nothing, Nothing))
-        Dim addinModule = Addin.Start()
-        DataMap.moduleMap.FilePath = folder
         Addin.Sheet(addinModule, {"区域地图"}, {"说明"}, {"模板ID", "EA001", Nothing, "北京市"}, {"序号", "区域", "值", "颜色"},
                     {1, "东城区", 1, 255}, {2, "西城区", 2, 65280})
         addinModule.Btn_InsertMap.Click()

@@ -5,10 +5,9 @@ Public Class RegionColorIconTests
 
     ' A new resource folder set as Login's folder button leaves it, with the areas file Login releases.
     Private Shared Function ResourceFolder() As String
-        Dim folder As String = Path.Combine(Path.GetTempPath(), "dm-" & Guid.NewGuid().ToString("N"))
+        Dim folder As String = Addin.ResourceFolder()
         Directory.CreateDirectory(Path.Combine(folder, "images"))
         File.WriteAllText(Path.Combine(folder, "regeions.ini"), "{""Japan"":[""Tokyo"",""Osaka""],""Korea"":[""Seoul"",""Busan"",""Incheon""]}")
-        DataMap.moduleMap.FilePath = folder
         Return folder
     End Function
 

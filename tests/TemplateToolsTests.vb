@@ -4,14 +4,6 @@ Imports Excel = Microsoft.Office.Interop.Excel
 
 Public Class TemplateToolsTests
 
-    ' A new resource folder set as Login's folder button leaves it.
-    Private Shared Function ResourceFolder() As String
-        Dim folder As String = Path.Combine(Path.GetTempPath(), "dm-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(folder)
-        DataMap.moduleMap.FilePath = folder
-        Return folder
-    End Function
-
     <Fact>
     Public Sub DataTemplate_PageCallWritesTemplateAndCancelKeepsSheet()
         Dim m = Addin.Start()
@@ -96,7 +88,7 @@ Public Class TemplateToolsTests
     <Fact>
     Public Sub DataSample_FromResourceFileElseFromService()
         Dim m = Addin.Start()
-        Dim folder = ResourceFolder()
+        Dim folder = Addin.ResourceFolder()
         Directory.CreateDirectory(Path.Combine(folder, "resources"))
         File.WriteAllText(Path.Combine(folder, "resources", "GB006sampleStr.txt"), "{""code"":0,""data"":{""A5"":""1"",""D5"":"" 本地 ""}}")
         Dim ws = Addin.Sheet(m, {Nothing}, {Nothing}, {Nothing, "GB006"})
@@ -139,7 +131,7 @@ Public Class TemplateToolsTests
     <Fact>
     Public Sub InsertMap_NamesGroupAndRenamesFreeformsFromFour()
         Dim m = Addin.Start()
-        Dim folder = ResourceFolder()
+        Dim folder = Addin.ResourceFolder()
         Directory.CreateDirectory(Path.Combine(folder, "emf"))
         File.WriteAllBytes(Path.Combine(folder, "emf", "BeiJing.emf"), Addin.Emf(Nothing, Nothing, Nothing))
         Dim ws = Addin.Sheet(m, {Nothing}, {Nothing}, {Nothing, "EA001", Nothing, "北京市"})
@@ -155,7 +147,7 @@ Public Class TemplateToolsTests
     <Fact>
     Public Sub InsertMap_MissingFileGivesMessageAndUnknownRegionDoesNothing()
         Dim m = Addin.Start()
-        Dim folder = ResourceFolder()
+        Dim folder = Addin.ResourceFolder()
         Dim ws = Addin.Sheet(m, {Nothing}, {Nothing}, {Nothing, "EA001", Nothing, "上海市"})
         Using user As New User()
             m.Btn_InsertMap.Click()
@@ -169,7 +161,7 @@ Public Class TemplateToolsTests
     <Fact>
     Public Sub SelectRegionsAndLabels_InInsertedMap()
         Dim m = Addin.Start()
-        Dim folder = ResourceFolder()
+        Dim folder = Addin.ResourceFolder()
         Directory.CreateDirectory(Path.Combine(folder, "emf"))
         ' Two regions and a label between them; the label becomes a text box when the map is ungrouped.
         File.WriteAllBytes(Path.Combine(folder, "emf", "BeiJing.emf"), Addin.Emf(Nothing, "东城区", Nothing))

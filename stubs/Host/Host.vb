@@ -150,8 +150,9 @@ Module Host
                     If descriptor Is Nothing Then Throw New Exception("no registered function " & name)
                     Dim fn As MethodInfo = xll.GetType().GetNestedType("XLLContainer", BindingFlags.Public Or BindingFlags.NonPublic).GetMethod(descriptor.FunctionName)
                     Dim args As Object() = FromJson(JToken.Parse("[" & tail.Substring(open + 1, tail.Length - open - 2) & "]"))
+                    Dim parameters As ParameterInfo() = fn.GetParameters()
                     For i As Integer = 0 To args.Length - 1
-                        args(i) = Convert.ChangeType(args(i), fn.GetParameters()(i).ParameterType, CultureInfo.InvariantCulture)
+                        args(i) = Convert.ChangeType(args(i), parameters(i).ParameterType, CultureInfo.InvariantCulture)
                     Next
                     sheet.Range(first).Value = fn.Invoke(Nothing, args)
                 Case "call"
