@@ -85,7 +85,8 @@ Partial Public Class DataMapAddin
             WebBrowser.EvalScript(AddInfo)
             processWin.Close()
         Catch ex As Exception
-            processWin.Close()
+            processWin?.Close()
+            MsgBox(ex.Message, , "DataMap For Excel")
         End Try
     End Sub
 
@@ -190,7 +191,8 @@ Partial Public Class DataMapAddin
             WebBrowser.EvalScript(AddInfo)
             processWin.Close()
         Catch ex As Exception
-            processWin.Close()
+            processWin?.Close()
+            MsgBox(ex.Message, , "DataMap For Excel")
         End Try
     End Sub
 

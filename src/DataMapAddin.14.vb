@@ -219,7 +219,7 @@ Partial Public Class DataMapAddin
 
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, , "DataMap For Excel")
         End Try
 
     End Sub
@@ -243,7 +243,7 @@ Partial Public Class DataMapAddin
             End If
 
             Dim req As HttpWebRequest = WebRequest.Create("https://service.example/dmapapi/templatefromat/info/" & Type_ID)
-            ' A network or HTTP failure ends in the empty Catch, so the user sees nothing.
+            ' A network or HTTP failure ends in the Catch, which shows its message.
             Dim jsonreader As New System.IO.StreamReader(req.GetResponse().GetResponseStream())
             Dim json As String = jsonreader.ReadToEnd()
             jsonreader.Close()
@@ -252,7 +252,7 @@ Partial Public Class DataMapAddin
 
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, , "DataMap For Excel")
         End Try
     End Sub
 

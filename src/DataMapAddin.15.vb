@@ -33,7 +33,7 @@ Partial Public Class DataMapAddin
             objStreamTitle.Close()
             tbl_Title_Load(responseTitle, ID)
         Catch ex As System.Exception
-
+            MsgBox(ex.Message, , "DataMap For Excel")
         End Try
     End Sub
     Private Sub tbl_Title_Load(TitleStr As String, ID As String) '标头模板load
@@ -129,7 +129,9 @@ Partial Public Class DataMapAddin
             sheet.Range(chttitle.Replace("1", "4")).Font.Color = &HFFFFFF
             sheet.Range(chttitle.Replace("1", "4")).Font.Bold = True
             sheet.Range(chttitle.Replace("1", "4")).HorizontalAlignment = -4108
-            sheet.Range(chttitle).ColumnWidth = width.Split(",")
+            For k = 0 To UBound(width.Split(","))
+                sheet.Range(chttitle).Columns(k + 1).ColumnWidth = width.Split(",")(k)
+            Next
             If must <> "" Then
                 sheet.Range(must).Interior.ColorIndex = 45
             End If

@@ -62,6 +62,8 @@ Partial Public Class DataMapAddin
                     Dim imageData As IO.Stream = New IO.MemoryStream(System.Convert.FromBase64String(imagedataStr))
                     Dim img As New Bitmap(imageData)
                     img.Save(NewPicNameStr, Imaging.ImageFormat.Png)
+                    img.Dispose()
+                    imageData.Dispose()
                 ElseIf IO.Path.GetExtension(NewPicNameStr) = ".jpg" Then
                     ' JPEG has no transparency, so a white background is set. This export always
                     ' uses pixel ratio 2, whatever the saved setting.
@@ -78,6 +80,8 @@ Partial Public Class DataMapAddin
                     Dim img As New Bitmap(imageData)
                     img.Save(NewPicNameStr, Imaging.ImageFormat.Jpeg)
                     img.Save(NewPicNameStr)
+                    img.Dispose()
+                    imageData.Dispose()
                 End If
             Else : Return
             End If
@@ -114,32 +118,36 @@ Partial Public Class DataMapAddin
             sheet.Range("C5:C" & DataNum).FormatConditions.AddColorScale(3)
             FormatCol2Num(DataNum)
         Else
-            ' Without FilePath the sample always comes online. Otherwise a local resources file is
-            ' preferred, with the online source as fallback.
-            If FilePath = "" Then
-                Dim httpRequest As HttpWebRequest = WebRequest.Create("https://dmap.example/dmapapi/templatesample/info/" & Type_ID)
-                Dim sr As StreamReader = New StreamReader(httpRequest.GetResponse().GetResponseStream)
-                Dim DataStr As String = sr.ReadToEnd
-                sr.Close()
-                tbl_SampleData_Load(DataStr)
-            Else
-                Dim dataFileExists As Boolean = True
-                Try
-                    dataFileExists = My.Computer.FileSystem.FileExists(FilePath & "\resources\" & Type_ID & "sampleStr.txt")
-                Catch ex As Exception
-                    dataFileExists = False
-                End Try
-                If dataFileExists = False Then
+            Try
+                ' Without FilePath the sample always comes online. Otherwise a local resources file
+                ' is preferred, with the online source as fallback.
+                If FilePath = "" Then
                     Dim httpRequest As HttpWebRequest = WebRequest.Create("https://dmap.example/dmapapi/templatesample/info/" & Type_ID)
                     Dim sr As StreamReader = New StreamReader(httpRequest.GetResponse().GetResponseStream)
                     Dim DataStr As String = sr.ReadToEnd
                     sr.Close()
                     tbl_SampleData_Load(DataStr)
                 Else
-                    Dim DataStr As String = My.Computer.FileSystem.ReadAllText(FilePath & "\resources\" & Type_ID & "sampleStr.txt")
-                    tbl_SampleData_Load(DataStr)
+                    Dim dataFileExists As Boolean = True
+                    Try
+                        dataFileExists = My.Computer.FileSystem.FileExists(FilePath & "\resources\" & Type_ID & "sampleStr.txt")
+                    Catch ex As Exception
+                        dataFileExists = False
+                    End Try
+                    If dataFileExists = False Then
+                        Dim httpRequest As HttpWebRequest = WebRequest.Create("https://dmap.example/dmapapi/templatesample/info/" & Type_ID)
+                        Dim sr As StreamReader = New StreamReader(httpRequest.GetResponse().GetResponseStream)
+                        Dim DataStr As String = sr.ReadToEnd
+                        sr.Close()
+                        tbl_SampleData_Load(DataStr)
+                    Else
+                        Dim DataStr As String = My.Computer.FileSystem.ReadAllText(FilePath & "\resources\" & Type_ID & "sampleStr.txt")
+                        tbl_SampleData_Load(DataStr)
+                    End If
                 End If
-            End If
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.OkOnly, "DataMap For Excel")
+            End Try
         End If
     End Sub
 
@@ -232,9 +240,9 @@ Partial Public Class DataMapAddin
         Tmp1 = myColor Mod 256
         Tmp2 = (myColor \ 256) Mod 256
         Tmp3 = ((myColor \ 256) \ 256)
-        Red1 = ExcelApp.WorksheetFunction.Text(Hex(Tmp1), "00")
-        Green1 = ExcelApp.WorksheetFunction.Text(Hex(Tmp2), "00")
-        Blue1 = ExcelApp.WorksheetFunction.Text(Hex(Tmp3), "00")
+        Red1 = Hex(Tmp1).PadLeft(2, "0"c)
+        Green1 = Hex(Tmp2).PadLeft(2, "0"c)
+        Blue1 = Hex(Tmp3).PadLeft(2, "0"c)
         ExcelColor2HEX = "#" + Red1 + Green1 + Blue1
     End Function
 

@@ -396,8 +396,8 @@ var myDrag = new BMapLib.RectangleZoom(map, {
         ruler = new AMap.RangingTool(map);
         AMap.event.addListener(ruler, 'End', function(e) {
         ruler.turnOff();
-        });})
-        ruler.turnOn();"
+        });
+        ruler.turnOn();})"
         ' myDis is page-global so the off branch can close the same tool.
         Dim StrScriptbMapDistance = "
 var myDis = new BMapLib.DistanceTool(map);myDis.open();

@@ -54,6 +54,7 @@ Partial Public Class DataMapAddin
             Btn_Area.Pressed = False
             Btn_Zoom.Pressed = False
         Catch ex As Exception
+            MsgBox(ex.Message, vbOKOnly, "DataMap For Excel")
         End Try
     End Sub
     ''' <summary>
@@ -126,6 +127,7 @@ Partial Public Class DataMapAddin
             Btn_Area.Pressed = False
             Btn_Zoom.Pressed = False
         Catch ex As Exception
+            MsgBox(ex.Message, vbOKOnly, "DataMap For Excel")
         End Try
     End Sub
     Private Sub Btn_InsertMap_OnClick(ByVal sender As System.Object, ByVal control As AddinExpress.MSO.IRibbonControl, ByVal pressed As Boolean) Handles Btn_InsertMap.OnClick
@@ -371,15 +373,18 @@ Partial Public Class DataMapAddin
             ReDim name_Array(shp_group_num)
             Dim shp1 As Excel.Shape
             Dim i As Integer = 1
-            ' GroupItems is 1-based, while the array is filled from index 0, so member i goes into
-            ' slot i-1.
+            Dim n As Integer = 0
+            ' The rectangles' names fill the array from index 0 with no gaps, and the array is then
+            ' cut to their number, so no empty name reaches the lookup.
             For i = 1 To shp_group_num
                 shp1 = ExcelApp.Selection.ShapeRange.GroupItems(i)
                 If InStr(shp1.Name, "Rectangle") > 0 Then
-                    name_Array(i - 1) = shp1.Name
+                    name_Array(n) = shp1.Name
+                    n = n + 1
                 End If
                 System.Windows.Forms.Application.DoEvents()
             Next
+            ReDim Preserve name_Array(n - 1)
 
             ' All the collected rectangles are selected together by name, so the template's label
             ' boxes can be formatted in one step.

@@ -27,15 +27,18 @@ Partial Public Class DataMapAddin
                     ' selection throws, and the Catch below shows the message.
                     Dim length As Integer = ExcelApp.Selection.ShapeRange.GroupItems.Count
                     ReDim str_emid(length)
-                    ' Slot i-1 holds group item i, and items whose names lack an underscore leave
-                    ' their slot empty.
+                    Dim n As Integer = 0
+                    ' The names with an underscore fill the array from slot 0 with no gaps, and the
+                    ' array is then cut to their number, so no empty name reaches the lookup.
                     For i = 1 To length
                         ShapeX = ExcelApp.Selection.ShapeRange.GroupItems(i)
                         If InStr(ShapeX.Name, "_") > 0 Then
-                            str_emid(i - 1) = ShapeX.Name
+                            str_emid(n) = ShapeX.Name
+                            n = n + 1
                         End If
                         Application.DoEvents()
                     Next
+                    ReDim Preserve str_emid(n - 1)
                     sheet.Shapes.Range(str_emid).Select()
             End Select
         Catch ex As Exception

@@ -9,10 +9,11 @@ Partial Public Class DataMapAddin
     Private WithEvents AdxExcelAppEvents_Map As AddinExpress.MSO.ADXExcelAppEvents
 
     Private Sub Btn_Tracert_OnClick(ByVal sender As Object, ByVal control As IRibbonControl, ByVal pressed As Boolean) Handles Btn_Tracert.OnClick
-        ' Tracking needs an open map panel or map window; otherwise un-press the toggle so it
-        ' doesn't appear on while no selection handler is attached.
+        ' Tracking needs an open map panel or map window; otherwise un-press the toggle and detach
+        ' the selection handler, so the toggle doesn't appear on while no handler is attached.
         If Not (Btn_ShowMap.Pressed Or Btn_MapWin.Pressed) Then
             Btn_Tracert.Pressed = False
+            RemoveHandler AdxExcelAppEvents_Map.SheetSelectionChange, AddressOf AdxExcelAppEvents_Map_SheetSelectionChange
             MsgBox("需要打开面板显示绘图区！", vbOKOnly, "DataMap For Excel")
             Exit Sub
         End If

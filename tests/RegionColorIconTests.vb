@@ -52,11 +52,13 @@ Public Class RegionColorIconTests
 
     <Fact>
     Public Sub ExcelColor2HEXE_GivesRedGreenBlueInTwoDigitsEach()
-        Addin.Start()
+        Dim m = Addin.Start()
         Using form As New DataMap.ColorSelect()
             Assert.Equal({"#000000", "#FF0000", "#00FF00", "#0000FF", "#010203", "#FFFFFF"},
                          {0, 255, 65280, 16711680, 197121, 16777215}.Select(Function(c) form.ExcelColor2HEXE(c)))
         End Using
+        ' The add-in's own ExcelColor2HEX pads a single hex letter too.
+        Assert.Equal("#0A0B0C", m.ExcelColor2HEX(789258))
     End Sub
 
     <Fact>

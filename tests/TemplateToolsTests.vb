@@ -102,6 +102,25 @@ Public Class TemplateToolsTests
         Assert.Equal({"广东省", "300"}, {ws.Range("A6").Text, ws.Range("B6").Text})
     End Sub
 
+    ' With the services down, the sample, format and template requests each show their failure.
+    <Fact>
+    Public Sub SampleFormatAndTemplate_ServiceDownGivesMessage()
+        Dim m = Addin.Start()
+        Addin.Sheet(m, {Nothing}, {Nothing}, {Nothing, "GB006"})
+        DataMap.Services.ReplacementServices.Stop()
+        Using user As New User()
+            Try
+                Dim down = "DataMap For Excel: " & Assert.Throws(Of Net.WebException)(Function() Net.WebRequest.Create("https://dmap.example/").GetResponse()).Message
+                m.Btn_DataSample.Click()
+                m.Btn_Format.Click()
+                m.glydtEmbed.SelectItem(0)
+                Assert.Equal({down, down, "Datamap For Excel: 当前sheet包含数据，是否清空当前sheet页内容重新生成数据模板？", down}, user.Messages)
+            Finally
+                DataMap.Services.ReplacementServices.Start()
+            End Try
+        End Using
+    End Sub
+
     <Fact>
     Public Sub DataSample_EA001_ChildRegionsRowNumbersAndShownColours()
         Dim m = Addin.Start()

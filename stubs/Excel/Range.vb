@@ -204,23 +204,15 @@ Namespace Microsoft.Office.Interop.Excel
             End Set
         End Property
 
-        ' The width of the range's whole columns. An array gives one width per column, from the
-        ' first column on.
+        ' The width of the range's whole columns: one width for all of them; Excel refuses an array.
         Public Property ColumnWidth As Object
             Get
                 Return GetFormat("ColumnWidth", 8.43)
             End Get
             Set(value As Object)
+                If TypeOf value Is Array Then Throw New System.Runtime.InteropServices.COMException("Unable to set the ColumnWidth property of the Range class", &H800A03EC)
                 For Each ar As Area In xlAreas
-                    For c As Integer = ar.C1 To ar.C2
-                        Dim w As Object = value
-                        If TypeOf value Is Array Then
-                            Dim widths As Array = value
-                            If c - ar.C1 >= widths.Length Then Exit For
-                            w = widths.GetValue(widths.GetLowerBound(0) + c - ar.C1)
-                        End If
-                        xlSheet.SetFormat({New Area(1, c, Worksheet.MaxRow, c)}, "ColumnWidth", CDbl(w))
-                    Next
+                    xlSheet.SetFormat({New Area(1, ar.C1, Worksheet.MaxRow, ar.C2)}, "ColumnWidth", CDbl(value))
                 Next
             End Set
         End Property

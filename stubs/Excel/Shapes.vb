@@ -26,12 +26,12 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
-        ' The shapes with the given names (or positions); a name that is Nothing is skipped, and an
-        ' unknown name fails as in Excel.
+        ' The shapes with the given names (or positions); an unknown or empty name (Nothing reaches
+        ' Excel as "") fails as in Excel.
         Public Function Range(Index As Object) As ShapeRange
             Dim found As New List(Of Shape)
             For Each i As Object In If(TypeOf Index Is Array, CType(Index, IEnumerable), {Index})
-                If i IsNot Nothing Then found.Add(Shape.Pick(xlSheet.xlShapes, i))
+                found.Add(Shape.Pick(xlSheet.xlShapes, If(i, "")))
             Next
             If found.Count = 0 Then Throw New ArgumentException("The index into the specified collection is out of bounds.")
             Return New ShapeRange(found)
