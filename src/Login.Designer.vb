@@ -105,7 +105,7 @@ Partial Class Login
         '
         Me.TBox_defaultPath.ImeMode = System.Windows.Forms.ImeMode.Disable
         Me.TBox_defaultPath.Location = New System.Drawing.Point(124, 9)
-        Me.TBox_defaultPath.MaxLength = 11
+        Me.TBox_defaultPath.MaxLength = 32767
         Me.TBox_defaultPath.Name = "TBox_defaultPath"
         Me.TBox_defaultPath.Size = New System.Drawing.Size(348, 21)
         Me.TBox_defaultPath.TabIndex = 25

@@ -223,9 +223,9 @@ function rectanglePoiSearch(searchWord,city,type,x1,y1,x2,y2) {
 						if (result.poiList.pois) {
 							for (var i=0;i < result.poiList.pois.length;i++) {
 								var poiData = result.poiList.pois[i];
-								if (poiData.hotel || poiData.groupbuy || poiData.dining) {
-									alert(JSON.stringify(poiData));
-								}
+								//if (poiData.hotel || poiData.groupbuy || poiData.dining) {
+								//	alert(JSON.stringify(poiData));
+								//}
 								var posDataStr= poiData.location.lng + '_'+poiData.location.lat + '_' + poiData.name + '_'+poiData.type +
 						'_' +poiData.address + '_' + poiData.tel +'_'+poiData.website + '_'+poiData.postcode + '_'+
                         poiData.cityname + '_'+poiData.adname + '_'+poiData.email + '_'+poiData.groupbuy + '_'+poiData.discount + '_'+poiData.id;
@@ -252,9 +252,9 @@ function rectanglePoiSearch(searchWord,city,type,x1,y1,x2,y2) {
 
 		var polygonArr = [//多边形覆盖物节点坐标数组
 				[oLeft,aTop],
+				[oRight, aTop],
 				[oRight,aBottom],
-				[oLeft, aBottom],
-				[oRight, aTop]
+				[oLeft, aBottom]
 			];
 
 		if (polygonArr) {
@@ -295,6 +295,9 @@ function rectanglePoiSearch(searchWord,city,type,x1,y1,x2,y2) {
 						];*/
 						batchPoiSearch(status, result, polygonArr, percent);
 					}
+				} else if (status === 'no_data') {
+					percentTotal = percent + percentTotal;
+					geoPOInum(percentTotal);
 				}
 			});
 			//loadPoisDataGrid(allData);
@@ -327,7 +330,7 @@ function rectanglePoiSearch(searchWord,city,type,x1,y1,x2,y2) {
                 Sheet.Range("A" & i + numPOI + 1).Value = i + numPOI - 4
                 ' The fields are joined with '_', so a value containing '_' moves later fields one
                 ' column right. A record with fewer than 14 parts throws, and the Catch drops the
-                ' rest of the batch.
+                ' rest of the batch and shows the error.
                 Sheet.Range("B" & i + numPOI + 1).Value = Split(e.Arguments(0)(i), "_")(0)
                 Sheet.Range("C" & i + numPOI + 1).Value = Split(e.Arguments(0)(i), "_")(1)
                 Sheet.Range("D" & i + numPOI + 1).Value = Split(e.Arguments(0)(i), "_")(2)
@@ -350,6 +353,7 @@ function rectanglePoiSearch(searchWord,city,type,x1,y1,x2,y2) {
             ' written, it shows 50.
             TBox_Info.Text = CStr(numPOI - 5 + totNuminP)
         Catch ex As Exception
+            TBox_Info.Text = "Error: " & ex.Message
         End Try
     End Sub
 

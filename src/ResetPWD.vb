@@ -17,6 +17,7 @@ Public Class ResetPWD
                         moreInfo += reader.Value + "_"
                     End If
                 End While
+                reader.Close()
                 ' 判断抓回结果
                 Dim tResult As String
                 Dim tInfo As String
@@ -81,6 +82,7 @@ Public Class ResetPWD
                     moreInfo += reader.Value + "_"
                 End If
             End While
+            reader.Close()
             ' 判断抓回结果
             Dim tResult As Integer
             Dim tInfo As String
@@ -108,6 +110,8 @@ Public Class ResetPWD
         Try
             If CDbl(Strings.Left(TBox_PWD.Text, 1)) = 0 Then
                 MsgBox("密码首位不可为0！", MsgBoxStyle.OkOnly, "DataMap For Excel")
+                TBox_PWD.Text = ""
+                Exit Sub
             End If
             Dim stmp As Integer
             stmp = CInt(Strings.Right(TBox_PWD.Text, 1))

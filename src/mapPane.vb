@@ -13,12 +13,12 @@ Public Class mapPane
         ' 调用此调用是 Windows 窗体设计器所必需的。
         EO.Base.Runtime.EnableEOWP = True
         EO.WebBrowser.Runtime.AddLicense("YOUR_EO_LICENSE_KEY")
-        '跳过合法性验证
+        '跳过本视图的合法性验证（页面要显示本地资源文件夹中的图片）
         Dim BrowserOptions As EO.WebEngine.BrowserOptions
         BrowserOptions = New EO.WebEngine.BrowserOptions()
-        '只需要将EnableWebSecurity设置为False即可永久性跳过合法性验证
+        '只对本视图将EnableWebSecurity设置为False，不作为其他视图的默认设置
         BrowserOptions.EnableWebSecurity = False
-        EO.WebEngine.EngineOptions.Default.SetDefaultBrowserOptions(BrowserOptions)
+        WebBrowser.SetOptions(BrowserOptions)
 
         Select Case Type_Base
             Case "aMap"
@@ -46,6 +46,9 @@ Public Class mapPane
         e.Menu.Items.Clear()
     End Sub
     Private Sub ExceptionEventHandler(ByVal sender As Object, ByVal e As ExceptionEventArgs)
+    End Sub
+    Private Sub MapPane_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        RemoveHandler EO.Base.Runtime.Exception, AddressOf Me.ExceptionEventHandler
     End Sub
     Private Sub Timer_Tick(sender As Object, e As EventArgs) Handles Timer.Tick
         Try

@@ -87,9 +87,9 @@ Module moduleMap
         ' DoEvents pumps Windows messages on every pass, so Excel and the add-in's forms keep
         ' repainting and responding during the wait. It also lets button, timer and other event
         ' handlers run, and even call mDelay again, before this call returns. The sum is worked
-        ' out as Single, so fractional milliseconds are accepted. A zero or negative delay fails
-        ' the first test and returns at once.
-        While timeGetTime() < start_time + mSecond
+        ' out as Double, so fractional milliseconds are accepted and large tick counts stay exact.
+        ' A zero or negative delay fails the first test and returns at once.
+        While timeGetTime() < start_time + CDbl(mSecond)
             Application.DoEvents()
         End While
     End Sub
@@ -141,10 +141,8 @@ Module moduleMap
                 ' Typel is assigned before the lookup. It takes the city name even when the name
                 ' is missing from the list below.
                 Typel = MapTypeC '高德标准 标注层级
-                ' Unlike the province branch, this Select has no Case Else. A city name not listed
-                ' below leaves Typem holding whatever an earlier call stored, so Typem can still
-                ' carry the previous area's code next to the new Typel. Names must match in full,
-                ' including the suffix such as 市, 盟, 地区, 县 or 自治州.
+                ' As in the province branch, a city name not listed below leaves Typem = "". Names
+                ' must match in full, including the suffix such as 市, 盟, 地区, 县 or 自治州.
                 Select Case MapTypeC
                     Case "濮阳市"
                         Typem = "0393"
@@ -887,7 +885,8 @@ Module moduleMap
                         Typem = "0358"
                     Case "大同市"
                         Typem = "0352"
-
+                    Case Else
+                        Typem = ""
                 End Select
             End If
         End If

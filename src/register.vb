@@ -49,6 +49,7 @@ Public Class register
                                 strXML = strXML + reader.Value + "_"
                             End If
                         End While
+                        reader.Close()
 
                         Dim msgstate, timeleft, client As Integer
                         Dim msginfo As String
@@ -106,6 +107,7 @@ Public Class register
                             strXML = strXML + reader.Value + "_"
                         End If
                     End While
+                    reader.Close()
 
                     Dim timeleft, client As Integer
                     Dim msgstate, msginfo As String
@@ -142,7 +144,7 @@ Public Class register
     Private Sub TBox_PWD_TextChanged(sender As Object, e As EventArgs) Handles TBox_PWD.TextChanged
         If TBox_PWD.Text = "" Then Return
         Try
-            If Strings.Left(TBox_PWD.Text, 1) = 0 Then MsgBox("密码首位不可为0！", , "DataMap For Excel")
+            If Strings.Left(TBox_PWD.Text, 1) = 0 Then MsgBox("密码首位不可为0！", , "DataMap For Excel") : TBox_PWD.Text = "" : Return
             Dim test As Integer = Strings.Right(TBox_PWD.Text, 1)
         Catch ex As Exception
             MsgBox("密码仅支持6位数字！", , "DataMap For Excel")

@@ -96,7 +96,7 @@ Public Class tbl_Sharing
             For i As Integer = 1 To lastLine - 4 '行
                 Dim str = ""
                 For j As Integer = 1 To TotleColumn '列
-                    str = str & ",'" & Sheet.Range(Chr(64 + j) & "4").Text & "':'" & rng(i, j) & "'"
+                    str = str & ",'" & Replace(Replace(Sheet.Range(Chr(64 + j) & "4").Text & "", "\", "\\"), "'", "\'") & "':'" & Replace(Replace(rng(i, j) & "", "\", "\\"), "'", "\'") & "'"
                 Next
                 strData = strData & ",{" & Strings.Right(str, Len(str) - 1) & "}"
                 DataMapAddin.CurrentInstance.processWin.ProgressBar.Value = i
@@ -129,12 +129,12 @@ Public Class tbl_Sharing
             End If
 
             Dim shareStr = "{
-""" & "name" & """: """ & charttitle & """,
-""" & "descrition" & """: """ & descrition & """,
-""" & "pubCreatePerson" & """: """ & UserID & """,
-""" & "templateId" & """: """ & Type_ID & """,
-""" & "data" & """: """ & strData & """,
-""" & "property" & """: """ & "var pm = '" & parameterValue & "'; " & symbolStr & colorStr & themeListEx & image64Str & datjs.Replace("""", "dqMakr") & """}"
+""" & "name" & """: " & JsonConvert.ToString(charttitle) & ",
+""" & "descrition" & """: " & JsonConvert.ToString(descrition) & ",
+""" & "pubCreatePerson" & """: " & JsonConvert.ToString(UserID) & ",
+""" & "templateId" & """: " & JsonConvert.ToString(Type_ID) & ",
+""" & "data" & """: " & JsonConvert.ToString(strData) & ",
+""" & "property" & """: " & JsonConvert.ToString("var pm = '" & Replace(Replace(parameterValue, "\", "\\"), "'", "\'") & "'; " & symbolStr & colorStr & themeListEx & image64Str & datjs.Replace("""", "dqMakr")) & "}"
             DataMapAddin.CurrentInstance.processWin.Close()
             '上传服务器
             postStr(Type_ID, shareStr, "shareStr", "templateshare")
@@ -154,6 +154,7 @@ Public Class tbl_Sharing
         myReq.ContentType = "application/json"
         Dim newStream As Stream = myReq.GetRequestStream()
         newStream.Write(bys, 0, bys.Length)
+        newStream.Close()
         myReq.Timeout = 90000
         myReq.Headers.Set("Pragma", "no-cache")
         Dim myResp As HttpWebResponse = DirectCast(myReq.GetResponse(), HttpWebResponse)

@@ -19,6 +19,7 @@ Public Class tbl_updateInfo
                     data &= reader.Value & "_"
                 End If
             End While
+            reader.Close()
 
             Dim latestVersion As String = Split(data, "_")(0) '最新版本号
             ' Third text node; the second is skipped. Fewer than three nodes throws, and the catch

@@ -50,6 +50,9 @@ Public Class SharingTests
                 Assert.Empty(ReplacementServices.Shares)
                 ws.Range("B3").Value = "BD001"
                 share.WebView_Sharing.InvokeJSFunction("callSharing")
+                ws.Range("A1").Value = "我的""旗舰""店"
+                ws.Range("B5").Value = "McDonald's"
+                share.WebView_Sharing.InvokeJSFunction("callSharing")
                 Assert.Empty(user.Messages)
             End Using
         Finally
@@ -57,10 +60,15 @@ Public Class SharingTests
             DataMap.moduleMap.Type_Base = "aMap"
             DataMap.moduleMap.loginStatus = False
         End Try
-        Dim body = JObject.Parse(ReplacementServices.Shares.Single())
+        Assert.Equal(2, ReplacementServices.Shares.Count)
+        Dim body = JObject.Parse(ReplacementServices.Shares(0))
         Assert.Equal({"我的门店", "门店分布", "13800138000", "BD001"}, {"name", "descrition", "pubCreatePerson", "templateId"}.Select(Function(k) CStr(body(k))))
         Assert.Equal("var datas = [{'序号':'1','名称':'北京','经度':'116.41','纬度':'39.91','数值':'2154'}," &
                      "{'序号':'2','名称':'广州','经度':'113.27','纬度':'23.13','数值':'1530'}];", CStr(body("data")))
         Assert.Equal("var pm = '是'; {dqMakrzoomdqMakr:5}", CStr(body("property")))
+        ' Quotes in the title and the cells keep the body valid JSON and the data valid script.
+        body = JObject.Parse(ReplacementServices.Shares(1))
+        Assert.Equal("我的""旗舰""店", CStr(body("name")))
+        Assert.Contains("{'序号':'1','名称':'McDonald\'s',", CStr(body("data")))
     End Sub
 End Class

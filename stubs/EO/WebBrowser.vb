@@ -83,6 +83,10 @@ Namespace Global.EO.WebBrowser
             Return hook(Me, script)
         End Function
 
+        ' This view's own browser options; the options do nothing here.
+        Public Sub SetOptions(options As EO.WebEngine.BrowserOptions)
+        End Sub
+
         Public Sub RegisterJSExtensionFunction(name As String, handler As JSExtInvokeHandler)
             functions(name) = handler
         End Sub
