@@ -20,7 +20,7 @@ Public Class ColorSelect
         my1 = myColor Mod 256
         my2 = (myColor \ 256) Mod 256
         my3 = (myColor \ 256) \ 256
-        ExcelColor2HEX = "#" & ExcelApp.WorksheetFunction.Text(Hex(my1).PadLeft(2, "0"c), "00") & ExcelApp.WorksheetFunction.Text(Hex(my2).PadLeft(2, "0"c), "00") & ExcelApp.WorksheetFunction.Text(Hex(my3).PadLeft(2, "0"c), "00")
+        ExcelColor2HEX = "#" & Hex(my1).PadLeft(2, "0"c) & Hex(my2).PadLeft(2, "0"c) & Hex(my3).PadLeft(2, "0"c)
 
     End Function
     ''' <summary>
@@ -28,7 +28,7 @@ Public Class ColorSelect
     ''' </summary>
     Public Function ExcelColor2HE(R As Integer, G As Integer, B As Integer, A As Integer) As String
 
-        ExcelColor2HE = "#" & ExcelApp.WorksheetFunction.Text(Hex(A).PadLeft(2, "0"c), "00") & ExcelApp.WorksheetFunction.Text(Hex(R).PadLeft(2, "0"c), "00") & ExcelApp.WorksheetFunction.Text(Hex(G).PadLeft(2, "0"c), "00") & ExcelApp.WorksheetFunction.Text(Hex(B).PadLeft(2, "0"c), "00")
+        ExcelColor2HE = "#" & Hex(A).PadLeft(2, "0"c) & Hex(R).PadLeft(2, "0"c) & Hex(G).PadLeft(2, "0"c) & Hex(B).PadLeft(2, "0"c)
 
     End Function
     Private Sub Btn_InCol216_Click(sender As Object, e As EventArgs) Handles Btn_InCol216.Click
