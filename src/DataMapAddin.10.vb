@@ -169,14 +169,14 @@ Partial Public Class DataMapAddin
                         WebBrowser.EvalScript(PolysString)
                         ' Runs after every sent row, before the next row is read.
                         Call moduleMap.mDelay(moduleMap.SpeedGeoPath)
-                        ' Exit Sub skips the reset after the loop, so the button stays pressed.
-                        If Btn_Stop.Pressed Then Exit Sub
+                        ' Exit Sub skips the reset after the loop, so the button is released first.
+                        If Btn_Stop.Pressed Then Btn_Stop.Pressed = False : Exit Sub
                     End If
                 Catch ex As Exception
-                    ' A failure is reported in L2, not the row's L cell. The button is released
-                    ' and the loop goes on with the next row.
-                    Btn_Stop.Pressed = False
+                    ' A failure is reported in L2, not the row's L cell, and the loop goes on
+                    ' with the next row unless Stop is pressed.
                     sheet.Range("L" & 2).Value = "Error: " & ex.Message
+                    If Btn_Stop.Pressed Then Exit For
                 End Try
                 ' Lets Excel process input during the loop, which is how a Stop click can take
                 ' effect.

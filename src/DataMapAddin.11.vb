@@ -29,12 +29,11 @@ Partial Public Class DataMapAddin
     Private Sub Type_GB006(showStatus As Boolean, rowNum As Integer)
         Dim JsScript As String
         If showStatus Then
-            ' Range.Text is the displayed text, so a cell formatted with fewer decimals sends
-            ' rounded coordinates.
-            Dim Olng As Object = sheet.Range("B" & rowNum).Text
-            Dim Olat As Object = sheet.Range("C" & rowNum).Text
-            Dim Dlng As Object = sheet.Range("F" & rowNum).Text
-            Dim Dlat As Object = sheet.Range("G" & rowNum).Text
+            ' Range.Value is the stored number, so a cell's format or width can't round or hide it.
+            Dim Olng As Object = sheet.Range("B" & rowNum).Value
+            Dim Olat As Object = sheet.Range("C" & rowNum).Value
+            Dim Dlng As Object = sheet.Range("F" & rowNum).Value
+            Dim Dlat As Object = sheet.Range("G" & rowNum).Value
             Olng = JsNumberOrBlank(Olng)
             Olat = JsNumberOrBlank(Olat)
             Dlng = JsNumberOrBlank(Dlng)
@@ -57,20 +56,24 @@ Partial Public Class DataMapAddin
                         sheet.Range("M" & i).Value = "Lng or Lat is not Numeric,"
                     ElseIf sheet.Range("J" & i).Text = "" Then
                         sheet.Range("L" & i).Value = "Send"
+                        ' The check reads the shown text, so error cells stay out; the script gets
+                        ' the stored numbers, which a cell's format can't round.
                         JsScript = "
-                                    var lnglat = new AMap.LngLat(" & JsNumberOrBlank(Olng) & ", " & JsNumberOrBlank(Olat) & ");
-                                    geoDistanceD(" & i & ",lnglat.distance([" & JsNumberOrBlank(Dlng) & ", " & JsNumberOrBlank(Dlat) & "]),'','完成');map.setFitView();"
+                                    var lnglat = new AMap.LngLat(" & JsNumberOrBlank(sheet.Range("B" & i).Value) & ", " & JsNumberOrBlank(sheet.Range("C" & i).Value) & ");
+                                    geoDistanceD(" & i & ",lnglat.distance([" & JsNumberOrBlank(sheet.Range("F" & i).Value) & ", " & JsNumberOrBlank(sheet.Range("G" & i).Value) & "]),'','完成');map.setFitView();"
                         WebBrowser.EvalScript(JsScript)
                         ' Stop is checked only after a row has been dispatched. Rows already sent
                         ' still report back through the callback.
                         If Btn_Stop.Pressed Then
+                            Btn_Stop.Pressed = False
                             Exit Sub
                         End If
                     End If
                 Catch ex As Exception
-                    ' An exception clears the stop state and the loop continues with the next row.
-                    Btn_Stop.Pressed = False
+                    ' An exception is reported in B2 and the loop continues with the next row,
+                    ' unless Stop is pressed.
                     sheet.Range("B" & 2).Value = "Error: " & ex.Message
+                    If Btn_Stop.Pressed Then Exit For
                 End Try
                 ' Pumps pending messages so the Stop click and the script callbacks can be handled
                 ' between rows.

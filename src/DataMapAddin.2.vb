@@ -69,6 +69,7 @@ Partial Public Class DataMapAddin
                     msg = msg + reader.Value + "_"
                 End If
             Loop
+            reader.Close()
             Dim versionInfo As String = Split(msg, "_")(0)
             If versionInfo <> version Then
                 Me.Btn_NewVersion.Visible = True
@@ -100,6 +101,7 @@ Partial Public Class DataMapAddin
                         msg = msg + reader.Value + "|"
                     End If
                 Loop
+                reader.Close()
                 Dim purchase As Integer = Split(msg, "|")(0)
                 Dim message As String = Split(msg, "|")(1)
                 If purchase = 0 Then
@@ -130,6 +132,8 @@ Partial Public Class DataMapAddin
                 MapPane.Hide()
             End If
         Catch ex As Exception
+            Btn_ShowMap.Pressed = False
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "DataMap For Excel")
         End Try
     End Sub
     Private Sub Btn_DataTemplate_OnClick(ByVal sender As Object, ByVal control As AddinExpress.MSO.IRibbonControl, ByVal pressed As Boolean) Handles Btn_DataTemplate.OnClick
@@ -165,9 +169,9 @@ Partial Public Class DataMapAddin
         For rID As Integer = 5 To DataNum
             Try
                 If sheet.Range("C" & rID).Text = "" Then
-                    geoScript = "ID001('" _
-                    & Replace(Replace(sheet.Range("B" & rID).Text, "\", "\\"), "'", "\'") _
-                    & "'," & rID & ");function ID001(address, num) {" & vbCrLf _
+                    geoScript = "ID001(" _
+                    & JsString(sheet.Range("B" & rID).Text) _
+                    & "," & rID & ");function ID001(address, num) {" & vbCrLf _
                     & "    var geocoder = new AMap.Geocoder();" & vbCrLf _
                     & "    var geocode;" & vbCrLf _
                     & "    geocoder.getLocation(address, function(status, result) {" & vbCrLf _
@@ -200,8 +204,8 @@ Partial Public Class DataMapAddin
                     mDelay(SpeedGeo)
                 End If
             Catch ex As Exception
-                Btn_Stop.Pressed = False
                 sheet.Range("M" & 2).Value = "Error: " & ex.Message
+                If Btn_Stop.Pressed Then Exit For
             End Try
             Application.DoEvents()
         Next
@@ -237,7 +241,7 @@ Partial Public Class DataMapAddin
 
                 If sheet.Range("C" & i).Text = "" Then
                     sheet.Range("L" & i).Value = "Send"
-                    geo_Script = "getAddress('" & Replace(Replace(addressText, "\", "\\"), "'", "\'") & "'," & i & ");function getAddress(address, num)" _
+                    geo_Script = "getAddress(" & JsString(addressText) & "," & i & ");function getAddress(address, num)" _
                                 & "{var geocoder = new BMap.Geocoder();" & vbCrLf _
                                 & "                                    geocoder.getPoint(address, function(point) {" & vbCrLf _
                                 & "                                    if (point) {" & vbCrLf _
@@ -256,8 +260,8 @@ Partial Public Class DataMapAddin
                     mDelay(SpeedGeo)
                 End If
             Catch ex As Exception
-                Btn_Stop.Pressed = False
                 sheet.Range("L" & 2).Value = "Error: " & ex.Message
+                If Btn_Stop.Pressed Then Exit For
             End Try
             Application.DoEvents()
         Next

@@ -68,9 +68,9 @@ Partial Public Class DataMapAddin
                 End If
             Catch ex As Exception
                 ' The error goes to the status column of row 2, and the loop moves on to the next
-                ' row.
-                Btn_Stop.Pressed = False
+                ' row unless Stop is pressed.
                 sheet.Range("P" & 2).Value = "Error: " & ex.Message
+                If Btn_Stop.Pressed Then Exit For
             End Try
             ' Lets Stop clicks and JavaScript callbacks be handled while the loop runs.
             System.Windows.Forms.Application.DoEvents()
@@ -142,8 +142,8 @@ Partial Public Class DataMapAddin
                     mDelay(SpeedGeo)
                 End If
             Catch ex As Exception
-                Btn_Stop.Pressed = False
                 sheet.Range("K" & 2).Value = "Error: " & ex.Message
+                If Btn_Stop.Pressed Then Exit For
             End Try
             System.Windows.Forms.Application.DoEvents()
         Next
@@ -209,8 +209,8 @@ Partial Public Class DataMapAddin
                     mDelay(SpeedGeo)
                 End If
             Catch ex As Exception
-                Btn_Stop.Pressed = False
                 sheet.Range("N" & 2).Value = "Error: " & ex.Message
+                If Btn_Stop.Pressed Then Exit For
             End Try
             System.Windows.Forms.Application.DoEvents()
         Next

@@ -52,12 +52,12 @@ convertor.translate(pointArr, Number(" & JsonConvert.SerializeObject(myCoordinat
                     ' EvalScript returns before the conversion finishes. The result arrives later
                     ' through geoConvertB, and only when status is 0.
                     WebBrowser.EvalScript(JS_Convertor)
-                    If Btn_Stop.Pressed Then Exit Sub
+                    If Btn_Stop.Pressed Then Btn_Stop.Pressed = False : Exit Sub
                     ' Pauses between requests so they go out at the SpeedGeo rate.
                     mDelay(SpeedGeo)
                 End If
             Catch ex As Exception
-                Btn_Stop.Pressed = False
+                If Btn_Stop.Pressed Then Exit For
             End Try
             ' Lets Excel process the Stop button and pending callbacks during the loop.
             Application.DoEvents()
@@ -190,13 +190,13 @@ function districtSearch(addr, subdistrict) {
                                     geoWeather(" & i & ",result.weather,result.temperature,result.windDirection,result.windPower,result.humidity,result.reportTime,'完成');           
                                     }});"
                     WebBrowser.EvalScript(JS_Convertor)
-                    If Btn_Stop.Pressed Then Exit Sub
+                    If Btn_Stop.Pressed Then Btn_Stop.Pressed = False : Exit Sub
                 End If
                 ' Also runs for rows that are skipped.
                 mDelay(SpeedGeo)
             Catch ex As Exception
-                Btn_Stop.Pressed = False
                 sheet.Range("B" & 2).Value = "Error: " & ex.Message
+                If Btn_Stop.Pressed Then Exit For
             End Try
             Application.DoEvents()
         Next i

@@ -73,14 +73,14 @@ Partial Public Class DataMapAddin
                                     geoPointInRing(" & i & ",AMap.GeometryUtil.isPointInRing(point,path));"
                         WebBrowser.EvalScript(sScript)
 
-                        If Btn_Stop.Pressed = True Then Exit Sub
+                        If Btn_Stop.Pressed = True Then Btn_Stop.Pressed = False : Exit Sub
 
                     End If
 
                 Catch ex As Exception
-                    ' A failing row clears Stop and reports in B2, then the loop moves on.
-                    Btn_Stop.Pressed = False
+                    ' A failing row reports in B2, then the loop moves on unless Stop is pressed.
                     sheet.Range("B" & 2).Value = "Error: " & ex.Message
+                    If Btn_Stop.Pressed Then Exit For
 
                 End Try
 
@@ -185,13 +185,13 @@ Partial Public Class DataMapAddin
 
                         mDelay(SpeedGeoPath)
 
-                        If Btn_Stop.Pressed = True Then Exit Sub
+                        If Btn_Stop.Pressed = True Then Btn_Stop.Pressed = False : Exit Sub
 
                     End If
 
                 Catch ex As Exception
-                    Btn_Stop.Pressed = False
                     sheet.Range("B" & 2).Value = "Error: " & ex.Message
+                    If Btn_Stop.Pressed Then Exit For
 
                 End Try
 

@@ -20,9 +20,9 @@ Partial Public Class DataMapAddin
                 sheet.Range("N" & rowNum).Value = "Lng or Lat is not Numeric,"
             Else
                 ' Overlays are cleared first so only this row's route stays on the map.
-                str = "map.clearOverlays();var p1 = new BMap.Point(" & p1 & ", " & p2 & ");
-                                    var p2 = new BMap.Point(" & p3 & ", " & p4 & ");
-                                    var policystr ='BMAP_DRIVING_POLICY_" & JsStringContent(CStr(sheet.Range("D3").Text)) & "';
+                str = "map.clearOverlays();var p1 = new BMap.Point(" & JsNumberOrNaN(p1) & ", " & JsNumberOrNaN(p2) & ");
+                                    var p2 = new BMap.Point(" & JsNumberOrNaN(p3) & ", " & JsNumberOrNaN(p4) & ");
+                                    var policystr = window['BMAP_DRIVING_POLICY_" & JsStringContent(CStr(sheet.Range("D3").Text)) & "'];
                                     var driving = new BMap.DrivingRoute(map, {
                                         " & renderOptions & "
                                     });
@@ -50,13 +50,13 @@ Partial Public Class DataMapAddin
                         ' there are skipped when the batch runs again.
                         If sheet.Range("J" & i).Text = "" Then
                             sheet.Range("N" & i).Value = "Send"
-                            str = "var p1 = new BMap.Point(" & p1 & ", " & p2 & ");
-                                    var p2 = new BMap.Point(" & p3 & ", " & p4 & ");
+                            str = "var p1 = new BMap.Point(" & JsNumberOrNaN(p1) & ", " & JsNumberOrNaN(p2) & ");
+                                    var p2 = new BMap.Point(" & JsNumberOrNaN(p3) & ", " & JsNumberOrNaN(p4) & ");
                                     var id = " & i & ";
-                                    var policystr ='BMAP_DRIVING_POLICY_" & JsStringContent(CStr(sheet.Range("D3").Text)) & "';
+                                    var policystr = window['BMAP_DRIVING_POLICY_" & JsStringContent(CStr(sheet.Range("D3").Text)) & "'];
                                     var searchComplete = function(results) {
                                             var plan = results.getPlan(0);
-                                            geoDistance(id, plan.getDistance(true), plan.getDuration(true), '', '完成');
+                                            geoDistance(" & i & ", plan.getDistance(true), plan.getDuration(true), '', '完成');
                                     };
                                     var driving = new BMap.DrivingRoute(map, {
                                         " & renderOptions & "
@@ -69,14 +69,14 @@ Partial Public Class DataMapAddin
                             ' Requests are spaced SpeedGeoPath plus 1000 apart. Stop is checked
                             ' only after a row has actually been sent.
                             Call mDelay(SpeedGeoPath + 1000)
-                            If Btn_Stop.Pressed = True Then Exit Sub
+                            If Btn_Stop.Pressed = True Then Btn_Stop.Pressed = False : Exit Sub
                         End If
                     End If
                 Catch ex As Exception
-                    ' An error in one row clears Stop, writes the message to N2 and moves on to
-                    ' the next row.
-                    Btn_Stop.Pressed = False
+                    ' An error in one row writes the message to N2 and, unless Stop is pressed,
+                    ' moves on to the next row.
                     sheet.Range("N" & 2).Value = "Error: " & ex.Message
+                    If Btn_Stop.Pressed Then Exit For
                 End Try
                 ' Lets the Stop button and the browser callbacks be handled while the loop runs.
                 Call System.Windows.Forms.Application.DoEvents()
@@ -97,9 +97,9 @@ Partial Public Class DataMapAddin
             If Not IsNumeric(p1) Or Not IsNumeric(p2) Or Not IsNumeric(p3) Or Not IsNumeric(p4) Then
                 sheet.Range("N" & rowNum).Value = "Lng or Lat is not Numeric,"
             Else
-                str = "map.clearOverlays();var p1 = new BMap.Point(" & p1 & ", " & p2 & ");
-                                    var p2 = new BMap.Point(" & p3 & ", " & p4 & ");
-                                    var policystr ='BMAP_TRANSIT_POLICY_" & JsStringContent(CStr(sheet.Range("D3").Text)) & "';
+                str = "map.clearOverlays();var p1 = new BMap.Point(" & JsNumberOrNaN(p1) & ", " & JsNumberOrNaN(p2) & ");
+                                    var p2 = new BMap.Point(" & JsNumberOrNaN(p3) & ", " & JsNumberOrNaN(p4) & ");
+                                    var policystr = window['BMAP_TRANSIT_POLICY_" & JsStringContent(CStr(sheet.Range("D3").Text)) & "'];
                                     var transit = new BMap.TransitRoute(map, {
                                         " & renderOptions & "
                                     });
@@ -122,13 +122,13 @@ Partial Public Class DataMapAddin
                     Else
                         If sheet.Range("J" & i).Text = "" Then
                             sheet.Range("N" & i).Value = "Send"
-                            str = "var p1 = new BMap.Point(" & p1 & ", " & p2 & ");
-                                    var p2 = new BMap.Point(" & p3 & ", " & p4 & ");
+                            str = "var p1 = new BMap.Point(" & JsNumberOrNaN(p1) & ", " & JsNumberOrNaN(p2) & ");
+                                    var p2 = new BMap.Point(" & JsNumberOrNaN(p3) & ", " & JsNumberOrNaN(p4) & ");
                                     var id = " & i & ";
-                                    var policystr ='BMAP_TRANSIT_POLICY_" & JsStringContent(CStr(sheet.Range("D3").Text)) & "';
+                                    var policystr = window['BMAP_TRANSIT_POLICY_" & JsStringContent(CStr(sheet.Range("D3").Text)) & "'];
                                     var searchComplete = function(results) {
                                         var plan = results.getPlan(0);
-                                        geoDistance(id, plan.getDistance(true), plan.getDuration(true), '', '完成');
+                                        geoDistance(" & i & ", plan.getDistance(true), plan.getDuration(true), '', '完成');
                                     };
                                     var transit = new BMap.TransitRoute(map, {
                                         " & renderOptions & "
@@ -139,12 +139,12 @@ Partial Public Class DataMapAddin
                                    "
                             WebBrowser.EvalScript(str)
                             Call mDelay(SpeedGeoPath + 1000)
-                            If Btn_Stop.Pressed = True Then Exit Sub
+                            If Btn_Stop.Pressed = True Then Btn_Stop.Pressed = False : Exit Sub
                         End If
                     End If
                 Catch ex As Exception
-                    Btn_Stop.Pressed = False
                     sheet.Range("N" & 2).Value = "Error: " & ex.Message
+                    If Btn_Stop.Pressed Then Exit For
                 End Try
                 Call System.Windows.Forms.Application.DoEvents()
             Next

@@ -25,10 +25,10 @@ Partial Public Class DataMapAddin
             lat2 = sheet.Range("G" & rowNum).Text
             ' Clearing overlays first removes the previously drawn route. SerializeObject makes D3
             ' a quoted, escaped JS string: "LEAST_TIME" becomes "BMAP_TRANSIT_POLICY_LEAST_TIME"
-            ' in quotes.
+            ' in quotes, and window[] gives the map constant of that name.
             jsStr = "map.clearOverlays();var p1 = new BMap.Point(" & JsNumberOrNaN(lng1) & ", " & JsNumberOrNaN(lat1) & ");
                                     var p2 = new BMap.Point(" & JsNumberOrNaN(lng2) & ", " & JsNumberOrNaN(lat2) & ");
-                                    var policystr = " & JsonConvert.SerializeObject("BMAP_TRANSIT_POLICY_" & sheet.Range("D3").Text) & ";
+                                    var policystr = window[" & JsonConvert.SerializeObject("BMAP_TRANSIT_POLICY_" & sheet.Range("D3").Text) & "];
                                     var transit = new BMap.TransitRoute(map, {
                                         " & i & "
                                         intercityPolicy: policystr,
@@ -56,38 +56,38 @@ Partial Public Class DataMapAddin
                         ' The callback fires only when the search succeeds, so a failed search
                         ' leaves the row at "Send".
                         sheet.Range("N" & i2).Value = "Send"
-                        ' The row number is embedded as id so the callback can report which row
-                        ' the result belongs to.
+                        ' The row number is embedded in the callback and in the route's name, so a
+                        ' reply that comes after the next row's script still reports its own row.
                         jsStr = "var p1 = new BMap.Point(" & JsNumberOrNaN(lng1) & ", " & JsNumberOrNaN(lat1) & ");
                                     var p2 = new BMap.Point(" & JsNumberOrNaN(lng2) & ", " & JsNumberOrNaN(lat2) & ");
                                     var id = " & i2 & ";
-                                    var policystr = " & JsonConvert.SerializeObject("BMAP_TRANSIT_POLICY_" & sheet.Range("D3").Text) & ";
+                                    var policystr = window[" & JsonConvert.SerializeObject("BMAP_TRANSIT_POLICY_" & sheet.Range("D3").Text) & "];
                                     var searchComplete = function(results) {
-                                        if (transit.getStatus() != BMAP_STATUS_SUCCESS) {
+                                        if (transit" & i2 & ".getStatus() != BMAP_STATUS_SUCCESS) {
                                             return;
                                         }
                                         var plan = results.getPlan(0);
-                                        geoDistance(id, plan.getDistance(true), plan.getDuration(true), '', '完成');
+                                        geoDistance(" & i2 & ", plan.getDistance(true), plan.getDuration(true), '', '完成');
                                     };
-                                    var transit = new BMap.TransitRoute(map, {
+                                    var transit" & i2 & " = new BMap.TransitRoute(map, {
                                         " & i & "
                                         onSearchComplete: searchComplete,
                                         intercityPolicy: policystr,
                                         transitTypePolicy: BMAP_TRANSIT_TYPE_POLICY_TRAIN
                                     });
-                                    transit.search(p1, p2);
+                                    transit" & i2 & ".search(p1, p2);
                                    "
                         WebBrowser.EvalScript(jsStr)
                         ' Waits SpeedGeoPath plus one second between requests, then checks for a
                         ' stop request before the next row.
                         moduleMap.mDelay(moduleMap.SpeedGeoPath + 1000)
-                        If Btn_Stop.Pressed = True Then Return
+                        If Btn_Stop.Pressed = True Then Btn_Stop.Pressed = False : Return
                     End If
                 Catch ex As Exception
-                    Btn_Stop.Pressed = False
                     ' Every row's error goes to N2, so only the latest error is kept. The loop
-                    ' goes on with the next row.
+                    ' goes on with the next row unless Stop is pressed.
                     sheet.Range("N" & 2).Value = "Error: " & ex.Message
+                    If Btn_Stop.Pressed Then Exit For
 
                 End Try
                 ' Lets the stop button and the web view's callbacks be handled between rows.
@@ -112,7 +112,7 @@ Partial Public Class DataMapAddin
             lat2 = sheet.Range("G" & rowNum).Text
             jsStr = "map.clearOverlays();var p1 = new BMap.Point(" & JsNumberOrNaN(lng1) & ", " & JsNumberOrNaN(lat1) & ");
                                     var p2 = new BMap.Point(" & JsNumberOrNaN(lng2) & ", " & JsNumberOrNaN(lat2) & ");
-                                    var policystr = " & JsonConvert.SerializeObject("BMAP_TRANSIT_POLICY_" & sheet.Range("D3").Text) & ";
+                                    var policystr = window[" & JsonConvert.SerializeObject("BMAP_TRANSIT_POLICY_" & sheet.Range("D3").Text) & "];
                                     var transit = new BMap.TransitRoute(map, {
                                         " & i & "
                                         intercityPolicy: policystr,
@@ -137,29 +137,29 @@ Partial Public Class DataMapAddin
                         jsStr = "var p1 = new BMap.Point(" & JsNumberOrNaN(lng1) & ", " & JsNumberOrNaN(lat1) & ");
                                     var p2 = new BMap.Point(" & JsNumberOrNaN(lng2) & ", " & JsNumberOrNaN(lat2) & ");
                                     var id = " & i2 & ";
-                                    var policystr = " & JsonConvert.SerializeObject("BMAP_TRANSIT_POLICY_" & sheet.Range("D3").Text) & ";
+                                    var policystr = window[" & JsonConvert.SerializeObject("BMAP_TRANSIT_POLICY_" & sheet.Range("D3").Text) & "];
                                     var searchComplete = function(results) {
-                                        if (transit.getStatus() != BMAP_STATUS_SUCCESS) {
+                                        if (transit" & i2 & ".getStatus() != BMAP_STATUS_SUCCESS) {
                                             return;
                                         }
                                         var plan = results.getPlan(0);
-                                        geoDistance(id, plan.getDistance(true), plan.getDuration(true), '', '完成');
+                                        geoDistance(" & i2 & ", plan.getDistance(true), plan.getDuration(true), '', '完成');
                                     };
-                                    var transit = new BMap.TransitRoute(map, {
+                                    var transit" & i2 & " = new BMap.TransitRoute(map, {
                                         " & i & "
                                         onSearchComplete: searchComplete,
                                         intercityPolicy: policystr,
                                         transitTypePolicy: BMAP_TRANSIT_TYPE_POLICY_AIRPLANE
                                     });
-                                    transit.search(p1, p2);
+                                    transit" & i2 & ".search(p1, p2);
                                    "
                         WebBrowser.EvalScript(jsStr)
                         moduleMap.mDelay(moduleMap.SpeedGeoPath + 1000)
-                        If Btn_Stop.Pressed = True Then Return
+                        If Btn_Stop.Pressed = True Then Btn_Stop.Pressed = False : Return
                     End If
                 Catch ex As Exception
-                    Btn_Stop.Pressed = False
                     sheet.Range("N" & 2).Value = "Error: " & ex.Message
+                    If Btn_Stop.Pressed Then Exit For
 
                 End Try
                 System.Windows.Forms.Application.DoEvents()

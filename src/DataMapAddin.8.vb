@@ -62,28 +62,28 @@ Partial Public Class DataMapAddin
                                     var p2 = new BMap.Point(" & JsNumberExpr(P3) & ", " & JsNumberExpr(P4) & ");
                                     var id = " & i & ";
                                     var searchComplete = function(results) {
-                                        if (riding.getStatus() != BMAP_STATUS_SUCCESS) {
+                                        if (riding" & i & ".getStatus() != BMAP_STATUS_SUCCESS) {
                                             return;
                                         }
                                         var plan = results.getPlan(0);
-                                        geoDistance(id, plan.getDistance(true), plan.getDuration(true), '', '完成');
+                                        geoDistance(" & i & ", plan.getDistance(true), plan.getDuration(true), '', '完成');
                                     };
-                                    var riding = new BMap.RidingRoute(map, {
+                                    var riding" & i & " = new BMap.RidingRoute(map, {
                                         " & paras & "
                                         onSearchComplete: searchComplete
                                     });
-                                    riding.search(p1, p2);
+                                    riding" & i & ".search(p1, p2);
                                    "
                         WebBrowser.EvalScript(evstr)
                         ' mDelay spaces the requests. Stop is checked only after a request is
                         ' sent, so skipped or invalid rows don't check it.
                         mDelay(SpeedGeoPath)
-                        If Btn_Stop.Pressed Then Exit Sub
+                        If Btn_Stop.Pressed Then Btn_Stop.Pressed = False : Exit Sub
                     End If
                 End If
             Catch ex As Exception
-                Btn_Stop.Pressed = False
                 sheet.Range("N" & 2).Value = "Error: " & ex.Message
+                If Btn_Stop.Pressed Then Exit For
             End Try
             ' DoEvents lets the Stop click and the browser callbacks run while this loop is still
             ' going.
@@ -161,12 +161,12 @@ Partial Public Class DataMapAddin
                         }); "
                         WebBrowser.EvalScript(evstr)
                         mDelay(SpeedGeoPath)
-                        If Btn_Stop.Pressed Then Exit Sub
+                        If Btn_Stop.Pressed Then Btn_Stop.Pressed = False : Exit Sub
                     End If
                 End If
             Catch ex As Exception
-                Btn_Stop.Pressed = False
                 sheet.Range("B" & 2).Value = "Error: " & ex.Message
+                If Btn_Stop.Pressed Then Exit For
             End Try
             System.Windows.Forms.Application.DoEvents()
         Next

@@ -54,13 +54,13 @@ Partial Public Class DataMapAddin
                     ' The search is asynchronous and its result arrives later through
                     ' geoDistance. This delay only spaces out the requests.
                     moduleMap.mDelay(moduleMap.SpeedGeoPath)
-                    If Btn_Stop.Pressed = True Then Exit Sub
+                    If Btn_Stop.Pressed = True Then Btn_Stop.Pressed = False : Exit Sub
                 End If
             Catch ex As Exception
-                ' A failing row releases Stop and reports in B2, but the loop carries on with
-                ' the next row.
-                Btn_Stop.Pressed = False
+                ' A failing row reports in B2, and the loop carries on with the next row
+                ' unless Stop is pressed.
                 sheet.Range("B" & 2).Value = "Error: " & ex.Message
+                If Btn_Stop.Pressed Then Exit For
             End Try
             ' Lets the Stop button click and the pending JS callbacks run while this loop
             ' holds the UI thread.
@@ -106,11 +106,11 @@ Partial Public Class DataMapAddin
                     WebBrowser.EvalScript(Script)
                     moduleMap.mDelay(moduleMap.SpeedGeoPath)
                     ' Stop is checked only after a request has been sent.
-                    If Btn_Stop.Pressed = True Then Exit Sub
+                    If Btn_Stop.Pressed = True Then Btn_Stop.Pressed = False : Exit Sub
                 End If
             Catch ex As Exception
-                Btn_Stop.Pressed = False
                 sheet.Range("B" & 2).Value = "Error: " & ex.Message
+                If Btn_Stop.Pressed Then Exit For
             End Try
             System.Windows.Forms.Application.DoEvents()
         Next

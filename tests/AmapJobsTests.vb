@@ -233,8 +233,10 @@ Public Class AmapJobsTests
     <Fact>
     Public Sub GB006_MeasuresStraightLineDistances()
         Dim ws = Prepare("GB006")
+        ws.Range("F5").Value = 116.4812345678 ' more decimals than the cell shows
         Go()
         Assert.Contains("new AMap.LngLat(116.397, 39.908)", view.Scripts(0))
+        Assert.Contains("lnglat.distance([116.4812345678, 39.99])", view.Scripts(0))
         Assert.Contains("new AMap.LngLat(113.264, 23.129);", view.Scripts(1))
         Assert.Contains("lnglat.distance([113.3, 23.1])", view.Scripts(1))
         Play(view.Scripts(1), "var lnglat", "geoDistanceD", 4373.2)
@@ -307,6 +309,7 @@ Public Class AmapJobsTests
                                              End Function
             Go()
             Assert.Equal(If(id = "GA006", 2, 1), view.Scripts.Count)
+            Assert.False(m.Btn_Stop.Pressed, id) ' released, so the next run is not stopped at once
         Next
     End Sub
 

@@ -51,7 +51,7 @@ Public Class BaiduJobsTests
                                 {1, 116.31, 39.98, 1}, {2, 113.27, 23.13, 3}, {3, 120.16, 30.28, 1, 120.17})
         m.Btn_Stop.Pressed = True
         Addin.Run(m, "Type_BA003")
-        m.Btn_Stop.Pressed = False
+        Assert.False(m.Btn_Stop.Pressed)
         Addin.Run(m, "Type_BA003")
         Dim sent = m.WebBrowser.Scripts
         Assert.Equal(3, sent.Count)
@@ -82,7 +82,7 @@ Public Class BaiduJobsTests
                                 {4, 120.16, 30.28, Nothing, Nothing, 121.47, 31.23, Nothing, Nothing, "170公里"})
         m.Btn_Stop.Pressed = True
         Addin.Run(m, "Type_" & id, False, 5)
-        m.Btn_Stop.Pressed = False
+        Assert.False(m.Btn_Stop.Pressed)
         Addin.Run(m, "Type_" & id, False, 5)
         Dim sent = m.WebBrowser.Scripts
         Assert.Equal(3, sent.Count)
@@ -95,12 +95,38 @@ Public Class BaiduJobsTests
         Assert.Contains("113.27", sent(2))
         Assert.Contains("114.06", sent(2))
         Assert.Contains("var id = 6;", sent(2))
+        ' The reply names its own row and route, which the next row's script doesn't overwrite, and
+        ' the policy is the map's constant.
+        Assert.Contains("geoDistance(6,", sent(2))
+        If id >= "BB003" Then Assert.Contains("6.getStatus()", sent(2))
+        If id <> "BB005" Then Assert.Contains("policystr = window[", sent(2))
         Assert.Equal("Lng or Lat is not Numeric,", m.sheet.Range("N7").Value)
         Assert.Null(m.sheet.Range("N8").Value)
 
         m.WebBrowser.InvokeJSFunction("geoDistance", 6, "152.3公里", "2小时5分钟", "", "完成")
         Assert.Equal(New Object() {"152.3公里", "2小时5分钟", "完成"}, Behind.Cells(m, "J6", "K6", "N6"))
         Assert.Equal("Send", m.sheet.Range("N5").Value)
+    End Sub
+
+    ' In a decimal-comma locale the cells show "116,31"; the points get the numbers, not the text.
+    <Fact>
+    Public Sub BB001_BB002_SendDecimalCommaCoordinatesAsNumbers()
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            For Each id In {"BB001", "BB002"}
+                Dim m = Behind.CarryOut({"路线（百度）"}, {"说明"}, {"模板ID", id, "策略", "LEAST_TIME"}, {"序号"}, {1, 116.31, 39.98, Nothing, Nothing, 121.47, 31.23})
+                Addin.Run(m, "Type_" & id, False, 5)
+                Addin.Run(m, "Type_" & id, True, 5)
+                Assert.Equal(2, m.WebBrowser.Scripts.Count)
+                For Each s In m.WebBrowser.Scripts
+                    Assert.Contains("new BMap.Point(116.31, 39.98);", s)
+                    Assert.Contains("new BMap.Point(121.47, 31.23);", s)
+                Next
+            Next
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
     <Fact>
