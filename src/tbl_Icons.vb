@@ -31,7 +31,9 @@ Public Class tbl_Icons
             WebView_SVG.Url = urlPath + "/icoGallery/index.html"
             WebView_WEB.Url = urlPath + "/icon/icon.html?accountId=" + UserID
         End If
-        EO.WebEngine.EngineOptions.Default.SetDefaultBrowserOptions(browser_options)
+        WebView_PNG.SetOptions(browser_options)
+        WebView_SVG.SetOptions(browser_options)
+        WebView_WEB.SetOptions(browser_options)
         '按F12不弹右键菜单，不允许查看源代码
         AddHandler WebView_PNG.BeforeContextMenu, AddressOf WebView_BeforeContextMenu
         AddHandler WebView_SVG.BeforeContextMenu, AddressOf WebView_BeforeContextMenu

@@ -14,7 +14,7 @@ Public Class tbl_dataTemplate
         EO.WebBrowser.Runtime.AddLicense("YOUR_EO_LICENSE_KEY")
         Dim ops = New BrowserOptions
         ops.EnableWebSecurity = False
-        EngineOptions.Default.SetDefaultBrowserOptions(ops)
+        WebView_Template.SetOptions(ops)
         Dim curWorksheet As Excel.Worksheet = ExcelApp.ActiveSheet
         Type_ID = curWorksheet.Range("B3").Text
         Dim dataTemplateType = ""

@@ -11,13 +11,6 @@ Namespace Global.EO.WebEngine
         Public Property EnableWebSecurity As Boolean = True
     End Class
 
-    Public Class EngineOptions
-        Public Shared ReadOnly [Default] As New EngineOptions
-
-        Public Sub SetDefaultBrowserOptions(options As BrowserOptions)
-        End Sub
-    End Class
-
     Public Class Engine
         Public Shared Sub CleanUpCacheFolders(policy As CacheFolderCleanUpPolicy)
         End Sub
