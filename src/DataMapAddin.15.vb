@@ -276,7 +276,7 @@ Partial Public Class DataMapAddin
             Btn_ShowMap.Visible = False
             WebBrowser = MapWin.WebBrowser
         Else
-            MapWin.Hide()
+            MapWin.Close()
             If Type_eMbed.Pressed = False Then
                 MapPane.Show()
                 ' The pane comes back minimized rather than closed, so the map stays available. In
