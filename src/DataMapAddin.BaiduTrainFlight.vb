@@ -16,9 +16,9 @@ Partial Public Class DataMapAddin
     ''' </summary>
     Private Sub Type_BB003(ByVal showStatus As Boolean, ByVal rowNum As Integer)
 
-        Dim i = "", jsStr = "", lng1, lat1, lng2, lat2
+        Dim renderOptions = "", jsStr = "", lng1, lat1, lng2, lat2
         If showStatus = True Then
-            i = "renderOptions: {map: map, autoViewport: true},"
+            renderOptions = "renderOptions: {map: map, autoViewport: true},"
             lng1 = sheet.Range("B" & rowNum).Text
             lat1 = sheet.Range("C" & rowNum).Text
             lng2 = sheet.Range("F" & rowNum).Text
@@ -30,7 +30,7 @@ Partial Public Class DataMapAddin
                                     var p2 = new BMap.Point(" & JsNumberOrNaN(lng2) & ", " & JsNumberOrNaN(lat2) & ");
                                     var policystr = window[" & JsonConvert.SerializeObject("BMAP_TRANSIT_POLICY_" & sheet.Range("D3").Text) & "];
                                     var transit = new BMap.TransitRoute(map, {
-                                        " & i & "
+                                        " & renderOptions & "
                                         intercityPolicy: policystr,
                                         transitTypePolicy: BMAP_TRANSIT_TYPE_POLICY_TRAIN
                                     });
@@ -39,43 +39,43 @@ Partial Public Class DataMapAddin
             WebBrowser.EvalScript(jsStr)
         Else
             ' Without renderOptions the batch searches draw nothing on the map.
-            i = ""
+            renderOptions = ""
             ' The script's callback calls geoDistance, so it must be registered before any row is
             ' sent.
             WebBrowser.RegisterJSExtensionFunction("geoDistance", New EO.WebBrowser.JSExtInvokeHandler(AddressOf WebView_JSgeobDistance))
-            For i2 = 5 To DataNum
+            For i = 5 To DataNum
                 Try
-                    lng1 = sheet.Range("B" & i2).Text
-                    lat1 = sheet.Range("C" & i2).Text
-                    lng2 = sheet.Range("F" & i2).Text
-                    lat2 = sheet.Range("G" & i2).Text
+                    lng1 = sheet.Range("B" & i).Text
+                    lat1 = sheet.Range("C" & i).Text
+                    lng2 = sheet.Range("F" & i).Text
+                    lat2 = sheet.Range("G" & i).Text
                     ' Rows with non-numeric coordinates are marked and never sent.
                     If IsNumeric(lng1) = False Or IsNumeric(lat1) = False Or IsNumeric(lng2) = False Or IsNumeric(lat2) = False Then
-                        sheet.Range("N" & i2).Value = "Lng or Lat is not Numeric,"
-                    ElseIf sheet.Range("J" & i2).Text = "" Then
+                        sheet.Range("N" & i).Value = "Lng or Lat is not Numeric,"
+                    ElseIf sheet.Range("J" & i).Text = "" Then
                         ' The callback fires only when the search succeeds, so a failed search
                         ' leaves the row at "Send".
-                        sheet.Range("N" & i2).Value = "Send"
+                        sheet.Range("N" & i).Value = "Send"
                         ' The row number is embedded in the callback and in the route's name, so a
                         ' reply that comes after the next row's script still reports its own row.
                         jsStr = "var p1 = new BMap.Point(" & JsNumberOrNaN(lng1) & ", " & JsNumberOrNaN(lat1) & ");
                                     var p2 = new BMap.Point(" & JsNumberOrNaN(lng2) & ", " & JsNumberOrNaN(lat2) & ");
-                                    var id = " & i2 & ";
+                                    var id = " & i & ";
                                     var policystr = window[" & JsonConvert.SerializeObject("BMAP_TRANSIT_POLICY_" & sheet.Range("D3").Text) & "];
                                     var searchComplete = function(results) {
-                                        if (transit" & i2 & ".getStatus() != BMAP_STATUS_SUCCESS) {
+                                        if (transit" & i & ".getStatus() != BMAP_STATUS_SUCCESS) {
                                             return;
                                         }
                                         var plan = results.getPlan(0);
-                                        geoDistance(" & i2 & ", plan.getDistance(true), plan.getDuration(true), '', '完成');
+                                        geoDistance(" & i & ", plan.getDistance(true), plan.getDuration(true), '', '完成');
                                     };
-                                    var transit" & i2 & " = new BMap.TransitRoute(map, {
-                                        " & i & "
+                                    var transit" & i & " = new BMap.TransitRoute(map, {
+                                        " & renderOptions & "
                                         onSearchComplete: searchComplete,
                                         intercityPolicy: policystr,
                                         transitTypePolicy: BMAP_TRANSIT_TYPE_POLICY_TRAIN
                                     });
-                                    transit" & i2 & ".search(p1, p2);
+                                    transit" & i & ".search(p1, p2);
                                    "
                         WebBrowser.EvalScript(jsStr)
                         ' Waits SpeedGeoPath plus one second between requests, then checks for a
@@ -103,9 +103,9 @@ Partial Public Class DataMapAddin
     ''' </summary>
     Private Sub Type_BB004(ByVal showStatus As Boolean, ByVal rowNum As Integer)
 
-        Dim i = "", jsStr = "", lng1, lat1, lng2, lat2
+        Dim renderOptions = "", jsStr = "", lng1, lat1, lng2, lat2
         If showStatus = True Then
-            i = "renderOptions: {map: map, autoViewport: true},"
+            renderOptions = "renderOptions: {map: map, autoViewport: true},"
             lng1 = sheet.Range("B" & rowNum).Text
             lat1 = sheet.Range("C" & rowNum).Text
             lng2 = sheet.Range("F" & rowNum).Text
@@ -114,7 +114,7 @@ Partial Public Class DataMapAddin
                                     var p2 = new BMap.Point(" & JsNumberOrNaN(lng2) & ", " & JsNumberOrNaN(lat2) & ");
                                     var policystr = window[" & JsonConvert.SerializeObject("BMAP_TRANSIT_POLICY_" & sheet.Range("D3").Text) & "];
                                     var transit = new BMap.TransitRoute(map, {
-                                        " & i & "
+                                        " & renderOptions & "
                                         intercityPolicy: policystr,
                                         transitTypePolicy: BMAP_TRANSIT_TYPE_POLICY_AIRPLANE
                                     });
@@ -122,36 +122,36 @@ Partial Public Class DataMapAddin
                                    "
             WebBrowser.EvalScript(jsStr)
         Else
-            i = ""
+            renderOptions = ""
             WebBrowser.RegisterJSExtensionFunction("geoDistance", New EO.WebBrowser.JSExtInvokeHandler(AddressOf WebView_JSgeobDistance))
-            For i2 = 5 To DataNum
+            For i = 5 To DataNum
                 Try
-                    lng1 = sheet.Range("B" & i2).Text
-                    lat1 = sheet.Range("C" & i2).Text
-                    lng2 = sheet.Range("F" & i2).Text
-                    lat2 = sheet.Range("G" & i2).Text
+                    lng1 = sheet.Range("B" & i).Text
+                    lat1 = sheet.Range("C" & i).Text
+                    lng2 = sheet.Range("F" & i).Text
+                    lat2 = sheet.Range("G" & i).Text
                     If IsNumeric(lng1) = False Or IsNumeric(lat1) = False Or IsNumeric(lng2) = False Or IsNumeric(lat2) = False Then
-                        sheet.Range("N" & i2).Value = "Lng or Lat is not Numeric,"
-                    ElseIf sheet.Range("J" & i2).Text = "" Then
-                        sheet.Range("N" & i2).Value = "Send"
+                        sheet.Range("N" & i).Value = "Lng or Lat is not Numeric,"
+                    ElseIf sheet.Range("J" & i).Text = "" Then
+                        sheet.Range("N" & i).Value = "Send"
                         jsStr = "var p1 = new BMap.Point(" & JsNumberOrNaN(lng1) & ", " & JsNumberOrNaN(lat1) & ");
                                     var p2 = new BMap.Point(" & JsNumberOrNaN(lng2) & ", " & JsNumberOrNaN(lat2) & ");
-                                    var id = " & i2 & ";
+                                    var id = " & i & ";
                                     var policystr = window[" & JsonConvert.SerializeObject("BMAP_TRANSIT_POLICY_" & sheet.Range("D3").Text) & "];
                                     var searchComplete = function(results) {
-                                        if (transit" & i2 & ".getStatus() != BMAP_STATUS_SUCCESS) {
+                                        if (transit" & i & ".getStatus() != BMAP_STATUS_SUCCESS) {
                                             return;
                                         }
                                         var plan = results.getPlan(0);
-                                        geoDistance(" & i2 & ", plan.getDistance(true), plan.getDuration(true), '', '完成');
+                                        geoDistance(" & i & ", plan.getDistance(true), plan.getDuration(true), '', '完成');
                                     };
-                                    var transit" & i2 & " = new BMap.TransitRoute(map, {
-                                        " & i & "
+                                    var transit" & i & " = new BMap.TransitRoute(map, {
+                                        " & renderOptions & "
                                         onSearchComplete: searchComplete,
                                         intercityPolicy: policystr,
                                         transitTypePolicy: BMAP_TRANSIT_TYPE_POLICY_AIRPLANE
                                     });
-                                    transit" & i2 & ".search(p1, p2);
+                                    transit" & i & ".search(p1, p2);
                                    "
                         WebBrowser.EvalScript(jsStr)
                         moduleMap.mDelay(moduleMap.SpeedGeoPath + 1000)
