@@ -4,24 +4,24 @@ Partial Public Class DataMapAddin
 
 #Region "场景"
     Private Sub Type_BB001(showStatus As Boolean, rowNum As Integer)
-        Dim str As String = ""
+        Dim jsStr As String = ""
         Dim renderOptions As String = ""
         If showStatus Then
             ' These render options make the route draw on the map and fit the view to it. The
             ' batch leaves them empty, so nothing is drawn there.
             renderOptions = "renderOptions: {map: map, autoViewport: true},"
-            Dim p1 As Object = sheet.Range("B" & rowNum).Text
-            Dim p2 As Object = sheet.Range("C" & rowNum).Text
-            Dim p3 As Object = sheet.Range("F" & rowNum).Text
-            Dim p4 As Object = sheet.Range("G" & rowNum).Text
+            Dim lng1 As Object = sheet.Range("B" & rowNum).Text
+            Dim lat1 As Object = sheet.Range("C" & rowNum).Text
+            Dim lng2 As Object = sheet.Range("F" & rowNum).Text
+            Dim lat2 As Object = sheet.Range("G" & rowNum).Text
             ' Or evaluates all four checks. The coordinates go into the script unquoted, so a row
             ' is drawn only when IsNumeric accepts every one of them.
-            If Not IsNumeric(p1) Or Not IsNumeric(p2) Or Not IsNumeric(p3) Or Not IsNumeric(p4) Then
+            If Not IsNumeric(lng1) Or Not IsNumeric(lat1) Or Not IsNumeric(lng2) Or Not IsNumeric(lat2) Then
                 sheet.Range("N" & rowNum).Value = "Lng or Lat is not Numeric,"
             Else
                 ' Overlays are cleared first so only this row's route stays on the map.
-                str = "map.clearOverlays();var p1 = new BMap.Point(" & JsNumberOrNaN(p1) & ", " & JsNumberOrNaN(p2) & ");
-                                    var p2 = new BMap.Point(" & JsNumberOrNaN(p3) & ", " & JsNumberOrNaN(p4) & ");
+                jsStr = "map.clearOverlays();var p1 = new BMap.Point(" & JsNumberOrNaN(lng1) & ", " & JsNumberOrNaN(lat1) & ");
+                                    var p2 = new BMap.Point(" & JsNumberOrNaN(lng2) & ", " & JsNumberOrNaN(lat2) & ");
                                     var policystr = window['BMAP_DRIVING_POLICY_" & JsStringContent(CStr(sheet.Range("D3").Text)) & "'];
                                     var driving = new BMap.DrivingRoute(map, {
                                         " & renderOptions & "
@@ -29,7 +29,7 @@ Partial Public Class DataMapAddin
                                     driving.setPolicy(policystr);
                                     driving.search(p1, p2);
                                     "
-                WebBrowser.EvalScript(str)
+                WebBrowser.EvalScript(jsStr)
             End If
         Else
             renderOptions = ""
@@ -39,19 +39,19 @@ Partial Public Class DataMapAddin
             ' Data rows start at 5. If DataNum is below 5, nothing is sent.
             For i As Integer = 5 To DataNum
                 Try
-                    Dim p1 As Object = sheet.Range("B" & i).Text
-                    Dim p2 As Object = sheet.Range("C" & i).Text
-                    Dim p3 As Object = sheet.Range("F" & i).Text
-                    Dim p4 As Object = sheet.Range("G" & i).Text
-                    If Not IsNumeric(p1) Or Not IsNumeric(p2) Or Not IsNumeric(p3) Or Not IsNumeric(p4) Then
+                    Dim lng1 As Object = sheet.Range("B" & i).Text
+                    Dim lat1 As Object = sheet.Range("C" & i).Text
+                    Dim lng2 As Object = sheet.Range("F" & i).Text
+                    Dim lat2 As Object = sheet.Range("G" & i).Text
+                    If Not IsNumeric(lng1) Or Not IsNumeric(lat1) Or Not IsNumeric(lng2) Or Not IsNumeric(lat2) Then
                         sheet.Range("N" & i).Value = "Lng or Lat is not Numeric,"
                     Else
                         ' Only rows whose J cell is empty are sent. Rows that already have text
                         ' there are skipped when the batch runs again.
                         If sheet.Range("J" & i).Text = "" Then
                             sheet.Range("N" & i).Value = "Send"
-                            str = "var p1 = new BMap.Point(" & JsNumberOrNaN(p1) & ", " & JsNumberOrNaN(p2) & ");
-                                    var p2 = new BMap.Point(" & JsNumberOrNaN(p3) & ", " & JsNumberOrNaN(p4) & ");
+                            jsStr = "var p1 = new BMap.Point(" & JsNumberOrNaN(lng1) & ", " & JsNumberOrNaN(lat1) & ");
+                                    var p2 = new BMap.Point(" & JsNumberOrNaN(lng2) & ", " & JsNumberOrNaN(lat2) & ");
                                     var id = " & i & ";
                                     var policystr = window['BMAP_DRIVING_POLICY_" & JsStringContent(CStr(sheet.Range("D3").Text)) & "'];
                                     var searchComplete = function(results) {
@@ -65,7 +65,7 @@ Partial Public Class DataMapAddin
                                     driving.setPolicy(policystr);
                                     driving.search(p1, p2);
                                     "
-                            WebBrowser.EvalScript(str)
+                            WebBrowser.EvalScript(jsStr)
                             ' Requests are spaced SpeedGeoPath plus 1000 apart. Stop is checked
                             ' only after a row has actually been sent.
                             Call mDelay(SpeedGeoPath + 1000)
@@ -86,19 +86,19 @@ Partial Public Class DataMapAddin
     End Sub
 
     Private Sub Type_BB002(showStatus As Boolean, rowNum As Integer)
-        Dim str As String = ""
+        Dim jsStr As String = ""
         Dim renderOptions As String = ""
         If showStatus Then
             renderOptions = "renderOptions: {map: map, autoViewport: true},"
-            Dim p1 As Object = sheet.Range("B" & rowNum).Text
-            Dim p2 As Object = sheet.Range("C" & rowNum).Text
-            Dim p3 As Object = sheet.Range("F" & rowNum).Text
-            Dim p4 As Object = sheet.Range("G" & rowNum).Text
-            If Not IsNumeric(p1) Or Not IsNumeric(p2) Or Not IsNumeric(p3) Or Not IsNumeric(p4) Then
+            Dim lng1 As Object = sheet.Range("B" & rowNum).Text
+            Dim lat1 As Object = sheet.Range("C" & rowNum).Text
+            Dim lng2 As Object = sheet.Range("F" & rowNum).Text
+            Dim lat2 As Object = sheet.Range("G" & rowNum).Text
+            If Not IsNumeric(lng1) Or Not IsNumeric(lat1) Or Not IsNumeric(lng2) Or Not IsNumeric(lat2) Then
                 sheet.Range("N" & rowNum).Value = "Lng or Lat is not Numeric,"
             Else
-                str = "map.clearOverlays();var p1 = new BMap.Point(" & JsNumberOrNaN(p1) & ", " & JsNumberOrNaN(p2) & ");
-                                    var p2 = new BMap.Point(" & JsNumberOrNaN(p3) & ", " & JsNumberOrNaN(p4) & ");
+                jsStr = "map.clearOverlays();var p1 = new BMap.Point(" & JsNumberOrNaN(lng1) & ", " & JsNumberOrNaN(lat1) & ");
+                                    var p2 = new BMap.Point(" & JsNumberOrNaN(lng2) & ", " & JsNumberOrNaN(lat2) & ");
                                     var policystr = window['BMAP_TRANSIT_POLICY_" & JsStringContent(CStr(sheet.Range("D3").Text)) & "'];
                                     var transit = new BMap.TransitRoute(map, {
                                         " & renderOptions & "
@@ -106,24 +106,24 @@ Partial Public Class DataMapAddin
                                     transit.setPolicy(policystr);
                                     transit.search(p1, p2);
                                    "
-                WebBrowser.EvalScript(str)
+                WebBrowser.EvalScript(jsStr)
             End If
         Else
             renderOptions = ""
             WebBrowser.RegisterJSExtensionFunction("geoDistance", New JSExtInvokeHandler(AddressOf WebView_JSgeobDistance)) '回调函数
             For i As Integer = 5 To DataNum
                 Try
-                    Dim p1 As Object = sheet.Range("B" & i).Text
-                    Dim p2 As Object = sheet.Range("C" & i).Text
-                    Dim p3 As Object = sheet.Range("F" & i).Text
-                    Dim p4 As Object = sheet.Range("G" & i).Text
-                    If Not IsNumeric(p1) Or Not IsNumeric(p2) Or Not IsNumeric(p3) Or Not IsNumeric(p4) Then
+                    Dim lng1 As Object = sheet.Range("B" & i).Text
+                    Dim lat1 As Object = sheet.Range("C" & i).Text
+                    Dim lng2 As Object = sheet.Range("F" & i).Text
+                    Dim lat2 As Object = sheet.Range("G" & i).Text
+                    If Not IsNumeric(lng1) Or Not IsNumeric(lat1) Or Not IsNumeric(lng2) Or Not IsNumeric(lat2) Then
                         sheet.Range("N" & i).Value = "Lng or Lat is not Numeric,"
                     Else
                         If sheet.Range("J" & i).Text = "" Then
                             sheet.Range("N" & i).Value = "Send"
-                            str = "var p1 = new BMap.Point(" & JsNumberOrNaN(p1) & ", " & JsNumberOrNaN(p2) & ");
-                                    var p2 = new BMap.Point(" & JsNumberOrNaN(p3) & ", " & JsNumberOrNaN(p4) & ");
+                            jsStr = "var p1 = new BMap.Point(" & JsNumberOrNaN(lng1) & ", " & JsNumberOrNaN(lat1) & ");
+                                    var p2 = new BMap.Point(" & JsNumberOrNaN(lng2) & ", " & JsNumberOrNaN(lat2) & ");
                                     var id = " & i & ";
                                     var policystr = window['BMAP_TRANSIT_POLICY_" & JsStringContent(CStr(sheet.Range("D3").Text)) & "'];
                                     var searchComplete = function(results) {
@@ -137,7 +137,7 @@ Partial Public Class DataMapAddin
                                     transit.setPolicy(policystr);
                                     transit.search(p1, p2);
                                    "
-                            WebBrowser.EvalScript(str)
+                            WebBrowser.EvalScript(jsStr)
                             Call mDelay(SpeedGeoPath + 1000)
                             If Btn_Stop.Pressed = True Then Btn_Stop.Pressed = False : Exit Sub
                         End If
