@@ -9,25 +9,25 @@ Partial Public Class DataMapAddin
     Inherits AddinExpress.MSO.ADXAddinModule
 
     Private Sub Type_GA006()
-        Dim Lng1, Lat1, Rng As Object
-        Dim RegionXY0, RegionXY As String
+        Dim Lng1, Lat1, vertexValues As Object
+        Dim polygonScript, RegionXY As String
 
         WebBrowser.RegisterJSExtensionFunction("geoPointInRing", New JSExtInvokeHandler(AddressOf WebView_JSgeoPointInRing))
 
         Try
 
-            Dim intRowMax As Integer = ExcelApp.WorksheetFunction.CountA(sheet.Range("3:3"))
+            Dim intColMax As Integer = ExcelApp.WorksheetFunction.CountA(sheet.Range("3:3"))
 
             ' The column letter comes from the count of filled cells in row 3, so it only reaches
             ' A to Z. For example, 5 filled cells give Chr(69), which makes the range C3:E3.
-            Rng = sheet.Range("C3:" & Chr(intRowMax + 64) & 3).Value
+            vertexValues = sheet.Range("C3:" & Chr(intColMax + 64) & 3).Value
 
             RegionXY = ""
             ' The range starts at C, which skips two cells, hence the minus two. With 5 filled
             ' cells the loop reads 3 vertices.
-            For i = 1 To intRowMax - 2
+            For i = 1 To intColMax - 2
                 ' A vertex cell may hold either "lng_lat" or "lng,lat".
-                Dim parts As String() = CStr(Rng(1, i)).Split({"_"c, ","c})
+                Dim parts As String() = CStr(vertexValues(1, i)).Split({"_"c, ","c})
                 ' Each vertex is prepended, so path lists them in reverse column order and ends
                 ' with a trailing comma.
                 RegionXY = "[" & String.Join(",", parts.Select(Function(p) JsNumber(p))) & "]," & RegionXY
@@ -37,7 +37,7 @@ Partial Public Class DataMapAddin
             ' handler shows it in a message box.
             RegionXY = "var path = [" & Left(RegionXY, Len(RegionXY) - 1) & "];"
 
-            RegionXY0 = "var polygon = new AMap.Polygon({
+            polygonScript = "var polygon = new AMap.Polygon({
                                 map: map,
                                 fillOpacity:0.4,
                                 path: path
@@ -45,7 +45,7 @@ Partial Public Class DataMapAddin
                         map.setFitView();
                               "
 
-            WebBrowser.EvalScript(RegionXY & vbNewLine & RegionXY0)
+            WebBrowser.EvalScript(RegionXY & vbNewLine & polygonScript)
 
             mDelay(2000)
 
@@ -137,8 +137,8 @@ Partial Public Class DataMapAddin
 
     Private Sub Type_GB001(showStatus As Boolean, rowNum As Integer)
         Dim Lng1, Lat1, Lng2, Lat2 As Object, i As Integer
-        Dim RegionStatus As String
-        RegionStatus = ""
+        Dim drivingScript As String
+        drivingScript = ""
 
         If showStatus Then
 
@@ -147,11 +147,11 @@ Partial Public Class DataMapAddin
             Lng2 = sheet.Range("F" & rowNum).Text
             Lat2 = sheet.Range("G" & rowNum).Text
 
-            RegionStatus = "map.clearMap();
+            drivingScript = "map.clearMap();
                         var driving = new AMap.Driving({map: map,policy: AMap.DrivingPolicy." & DrivingPolicyName() & "});
                         driving.search([" & JsNumber(Lng1) & "," & JsNumber(Lat1) & "],[" & JsNumber(Lng2) & "," & JsNumber(Lat2) & "]); "
 
-            WebBrowser.EvalScript(RegionStatus)
+            WebBrowser.EvalScript(drivingScript)
 
         Else
             WebBrowser.RegisterJSExtensionFunction("geoDistance", New JSExtInvokeHandler(AddressOf WebView_JSgeoDistance))
@@ -172,7 +172,7 @@ Partial Public Class DataMapAddin
                         ' geoDistance, which may come after later rows are sent.
                         sheet.Range("N" & i).Value = "Send"
 
-                        RegionStatus = "
+                        drivingScript = "
                         var driving = new AMap.Driving({policy: AMap.DrivingPolicy." & DrivingPolicyName() & "});
                         driving.search([" & JsNumber(Lng1) & "," & JsNumber(Lat1) & "],[" & JsNumber(Lng2) & "," & JsNumber(Lat2) & "], function(status, result) {
                         if (status === 'complete' && result.info === 'OK') {
@@ -181,7 +181,7 @@ Partial Public Class DataMapAddin
                         if (status === 'error') {geoDistance(" & i & ",'','','','',errorCodes[result]);};
                         if (status === 'no_data') {geoDistance(" & i & ",'','','','','无数据');};
                         }); "
-                        WebBrowser.EvalScript(RegionStatus)
+                        WebBrowser.EvalScript(drivingScript)
 
                         mDelay(SpeedGeoPath)
 
