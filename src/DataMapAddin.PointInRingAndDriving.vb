@@ -91,7 +91,7 @@ Partial Public Class DataMapAddin
             Btn_Stop.Pressed = False
 
         Catch ex As Exception
-            MsgBox(ex.Message, 0 + 0, "DataMap For Excel")
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "DataMap For Excel")
         End Try
     End Sub
 
