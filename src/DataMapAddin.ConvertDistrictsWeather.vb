@@ -37,14 +37,14 @@ Partial Public Class DataMapAddin
             Try
                 Dim Lng_Temp = sheet.Range("B" & i).Text
                 Dim Lat_Temp = sheet.Range("C" & i).Text
-                Dim myCoordinates As String = sheet.Range("D" & i).Text
+                Dim fromCoordType As String = sheet.Range("D" & i).Text
                 If sheet.Range("E" & i).Text = "" Then
                     ' SerializeObject turns each cell's text into a quoted JS string, so quotes in
                     ' a cell cannot break the script. Number() then converts it inside the page.
                     Dim JS_Convertor As String = "var convertor = new BMap.Convertor();
 var pointArr = [];
 pointArr.push(new BMap.Point(Number(" & JsonConvert.SerializeObject(Lng_Temp) & "), Number(" & JsonConvert.SerializeObject(Lat_Temp) & ")));
-convertor.translate(pointArr, Number(" & JsonConvert.SerializeObject(myCoordinates) & "), 5, function(data) {
+convertor.translate(pointArr, Number(" & JsonConvert.SerializeObject(fromCoordType) & "), 5, function(data) {
     if (data.status === 0) {
         geoConvertB(" & i & ", data.points[0].lng, data.points[0].lat)
     }
@@ -94,7 +94,7 @@ convertor.translate(pointArr, Number(" & JsonConvert.SerializeObject(myCoordinat
 
             ' C3 is the area to search and D3 the subdistrict depth. Names are joined into a
             ' parent_child path, and rows come parent first, then children.
-            Dim JS_REPLY As String = "districtSearch(" & JsonConvert.SerializeObject(sheet.Range("C3").Text) & ",Number(" & JsonConvert.SerializeObject(sheet.Range("D3").Text) & "));
+            Dim JS_DistrictSearch As String = "districtSearch(" & JsonConvert.SerializeObject(sheet.Range("C3").Text) & ",Number(" & JsonConvert.SerializeObject(sheet.Range("D3").Text) & "));
 function districtSearch(addr, subdistrict) {
     AMap.service('AMap.DistrictSearch', function() { //回调函数
         new AMap.DistrictSearch({
@@ -130,7 +130,7 @@ function districtSearch(addr, subdistrict) {
     });
 }
 "
-            WebBrowser.EvalScript(JS_REPLY)
+            WebBrowser.EvalScript(JS_DistrictSearch)
             If Btn_Stop.Pressed Then
                 Btn_Stop.Pressed = False
                 Exit Sub
@@ -145,8 +145,8 @@ function districtSearch(addr, subdistrict) {
         Try
             ' Each entry holds level, adcode, short name, lng, lat, citycode and path, separated
             ' by commas.
-            Dim row As Integer = e.Arguments(0).length
-            For i As Integer = 0 To row - 1
+            Dim entryCount As Integer = e.Arguments(0).length
+            For i As Integer = 0 To entryCount - 1
                 sheet.Range("A" & i + 5).Value = i + 1
                 sheet.Range("B" & i + 5).Value = Split(e.Arguments(0)(i), ",")(0)
                 sheet.Range("C" & i + 5).Value = Split(e.Arguments(0)(i), ",")(1)
@@ -184,12 +184,12 @@ function districtSearch(addr, subdistrict) {
                     ' Set before sending. The callback overwrites it with a completion status, so
                     ' a row still showing "Send" got no answer.
                     sheet.Range("I" & i).Value = "Send"
-                    Dim JS_Convertor As String = "var weather = new AMap.Weather();
+                    Dim JS_Weather As String = "var weather = new AMap.Weather();
                                     weather.getLive(" & JsonConvert.SerializeObject(Weather_citycode) & ", function(err, result) {
                                     if (!err) {              
                                     geoWeather(" & i & ",result.weather,result.temperature,result.windDirection,result.windPower,result.humidity,result.reportTime,'完成');           
                                     }});"
-                    WebBrowser.EvalScript(JS_Convertor)
+                    WebBrowser.EvalScript(JS_Weather)
                     If Btn_Stop.Pressed Then Btn_Stop.Pressed = False : Exit Sub
                 End If
                 ' Also runs for rows that are skipped.
