@@ -21,14 +21,14 @@ Partial Public Class DataMapAddin
         Dim evstr As String = "", paras As String = ""
         If showStatus Then
             paras = "renderOptions: {map: map, autoViewport: true},"
-            Dim P1 = sheet.Range("B" & rowNum).Text
-            Dim P2 = sheet.Range("C" & rowNum).Text
-            Dim P3 = sheet.Range("F" & rowNum).Text
-            Dim P4 = sheet.Range("G" & rowNum).Text
+            Dim Olng = sheet.Range("B" & rowNum).Text
+            Dim Olat = sheet.Range("C" & rowNum).Text
+            Dim Dlng = sheet.Range("F" & rowNum).Text
+            Dim Dlat = sheet.Range("G" & rowNum).Text
             ' Clearing old overlays first means only this row's route stays on the map. Nothing is
             ' written back to the sheet in this mode.
-            evstr = "map.clearOverlays();var p1 = new BMap.Point(" & JsNumberExpr(P1) & ", " & JsNumberExpr(P2) & ");
-                                    var p2 = new BMap.Point(" & JsNumberExpr(P3) & ", " & JsNumberExpr(P4) & ");
+            evstr = "map.clearOverlays();var p1 = new BMap.Point(" & JsNumberExpr(Olng) & ", " & JsNumberExpr(Olat) & ");
+                                    var p2 = new BMap.Point(" & JsNumberExpr(Dlng) & ", " & JsNumberExpr(Dlat) & ");
                                     var riding= new BMap.RidingRoute(map, {
                                         " & paras & "
                                     });
@@ -43,11 +43,11 @@ Partial Public Class DataMapAddin
         WebBrowser.RegisterJSExtensionFunction("geoDistance", New EO.WebBrowser.JSExtInvokeHandler(AddressOf WebView_JSgeobDistance))
         For i As Integer = 5 To DataNum
             Try
-                Dim P1 = sheet.Range("B" & i).Text
-                Dim P2 = sheet.Range("C" & i).Text
-                Dim P3 = sheet.Range("F" & i).Text
-                Dim P4 = sheet.Range("G" & i).Text
-                If Not IsNumeric(P1) Or Not IsNumeric(P2) Or Not IsNumeric(P3) Or Not IsNumeric(P4) Then
+                Dim Olng = sheet.Range("B" & i).Text
+                Dim Olat = sheet.Range("C" & i).Text
+                Dim Dlng = sheet.Range("F" & i).Text
+                Dim Dlat = sheet.Range("G" & i).Text
+                If Not IsNumeric(Olng) Or Not IsNumeric(Olat) Or Not IsNumeric(Dlng) Or Not IsNumeric(Dlat) Then
                     sheet.Range("N" & i).Value = "Lng or Lat is not Numeric,"
                 Else
                     ' Rows that already have a distance in column J are skipped, so running again
@@ -58,8 +58,8 @@ Partial Public Class DataMapAddin
                         ' geoDistance receives (row, distance, duration, cost, status). Cost is
                         ' always empty for riding. A failed search returns without calling it, so
                         ' the row stays at "Send" with J empty.
-                        evstr = "var p1 = new BMap.Point(" & JsNumberExpr(P1) & ", " & JsNumberExpr(P2) & ");
-                                    var p2 = new BMap.Point(" & JsNumberExpr(P3) & ", " & JsNumberExpr(P4) & ");
+                        evstr = "var p1 = new BMap.Point(" & JsNumberExpr(Olng) & ", " & JsNumberExpr(Olat) & ");
+                                    var p2 = new BMap.Point(" & JsNumberExpr(Dlng) & ", " & JsNumberExpr(Dlat) & ");
                                     var id = " & i & ";
                                     var searchComplete = function(results) {
                                         if (riding" & i & ".getStatus() != BMAP_STATUS_SUCCESS) {
@@ -94,17 +94,17 @@ Partial Public Class DataMapAddin
     End Sub
 
     Private Sub WebView_JSgeobDistance(sender As Object, e As EO.WebBrowser.JSExtInvokeArgs)
-        Dim j As Integer
+        Dim rowNum As Integer
         ' Argument 0 is the sheet row number the script was built with.
-        j = e.Arguments(0)
+        rowNum = e.Arguments(0)
         Try
-            sheet.Range("J" & j).Value = e.Arguments(1)
-            sheet.Range("K" & j).Value = e.Arguments(2)
+            sheet.Range("J" & rowNum).Value = e.Arguments(1)
+            sheet.Range("K" & rowNum).Value = e.Arguments(2)
             ' Argument 3 (cost) is never written by this handler.
-            sheet.Range("N" & j).Value = e.Arguments(4)
+            sheet.Range("N" & rowNum).Value = e.Arguments(4)
             ' Keeps the updated row near the top of the window. For example, row 20 scrolls to row
             ' 16.
-            ExcelApp.ActiveWindow.ScrollRow = j - 4
+            ExcelApp.ActiveWindow.ScrollRow = rowNum - 4
         Catch ex As Exception
         End Try
 
@@ -126,24 +126,24 @@ Partial Public Class DataMapAddin
             Exit Sub
         End If
         If showStatus Then
-            Dim P1 = sheet.Range("B" & rowNum).Text
-            Dim P2 = sheet.Range("C" & rowNum).Text
-            Dim P3 = sheet.Range("F" & rowNum).Text
-            Dim P4 = sheet.Range("G" & rowNum).Text
+            Dim Olng = sheet.Range("B" & rowNum).Text
+            Dim Olat = sheet.Range("C" & rowNum).Text
+            Dim Dlng = sheet.Range("F" & rowNum).Text
+            Dim Dlat = sheet.Range("G" & rowNum).Text
             evstr = "map.clearMap();
                         var transfer = new AMap.Transfer ({map: map,city: " & JsJsonString(sheet.Range("F3").Text) & "," & paras & "policy: AMap.TransferPolicy[" & JsJsonString(sheet.Range("D3").Text) & "]});
-                        transfer.search([" & JsNumberExpr(P1) & "," & JsNumberExpr(P2) & "],[" & JsNumberExpr(P3) & "," & JsNumberExpr(P4) & "]); "
+                        transfer.search([" & JsNumberExpr(Olng) & "," & JsNumberExpr(Olat) & "],[" & JsNumberExpr(Dlng) & "," & JsNumberExpr(Dlat) & "]); "
             WebBrowser.EvalScript(evstr)
             Exit Sub
         End If
         WebBrowser.RegisterJSExtensionFunction("geoDistance", New EO.WebBrowser.JSExtInvokeHandler(AddressOf WebView_JSgeoDistance))
         For i As Integer = 5 To DataNum
             Try
-                Dim P1 = sheet.Range("B" & i).Text
-                Dim P2 = sheet.Range("C" & i).Text
-                Dim P3 = sheet.Range("F" & i).Text
-                Dim P4 = sheet.Range("G" & i).Text
-                If Not IsNumeric(P1) Or Not IsNumeric(P2) Or Not IsNumeric(P3) Or Not IsNumeric(P4) Then
+                Dim Olng = sheet.Range("B" & i).Text
+                Dim Olat = sheet.Range("C" & i).Text
+                Dim Dlng = sheet.Range("F" & i).Text
+                Dim Dlat = sheet.Range("G" & i).Text
+                If Not IsNumeric(Olng) Or Not IsNumeric(Olat) Or Not IsNumeric(Dlng) Or Not IsNumeric(Dlat) Then
                     sheet.Range("N" & i).Value = "Lng or Lat is not Numeric,"
                 Else
                     If sheet.Range("J" & i).Text = "" Then
@@ -152,7 +152,7 @@ Partial Public Class DataMapAddin
                         ' handler writes to N.
                         evstr = "
                         var transfer  = new AMap.Transfer ({city: " & JsJsonString(sheet.Range("F3").Text) & "," & paras & "policy: AMap.TransferPolicy[" & JsJsonString(sheet.Range("D3").Text) & "]});
-                        transfer.search([" & JsNumberExpr(P1) & "," & JsNumberExpr(P2) & "],[" & JsNumberExpr(P3) & "," & JsNumberExpr(P4) & "], function(status, result) {
+                        transfer.search([" & JsNumberExpr(Olng) & "," & JsNumberExpr(Olat) & "],[" & JsNumberExpr(Dlng) & "," & JsNumberExpr(Dlat) & "], function(status, result) {
                         if (status === 'complete' && result.info === 'OK') {
                         geoDistance(" & i & ",result.plans[0].distance,result.plans[0].time,result.plans[0].cost,'','完成');
                         };
