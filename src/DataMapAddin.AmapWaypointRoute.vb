@@ -9,42 +9,42 @@ Partial Public Class DataMapAddin
     ''' every row from 5 to DataNum in turn.
     ''' </summary>
     Private Sub Type_GB005(ByVal showStatus As Boolean, ByVal rowNum As Integer)
-        Dim PolysString As String = ""
-        Dim waypoints, lines, polys As String
+        Dim JsScript As String = ""
+        Dim waypoints, lineColor, waypointMarkers As String
         Dim lngPath As String = ""
-        Dim way As Integer
-        Dim a, b, c, d, Ranges As Object
+        Dim waypointCount As Integer
+        Dim Olng, Olat, Dlng, Dlat, waypointCells As Object
         Dim i As Integer
 
         If showStatus Then
             'single point
-            a = sheet.Range("C" & rowNum).Text
-            b = sheet.Range("D" & rowNum).Text
-            c = sheet.Range("F" & rowNum).Text
-            d = sheet.Range("G" & rowNum).Text
-            lines = JsEscape(sheet.Range("M" & rowNum).Text)
-            ' CountA counts non-empty cells, but the loop reads the first "way" columns from N.
+            Olng = sheet.Range("C" & rowNum).Text
+            Olat = sheet.Range("D" & rowNum).Text
+            Dlng = sheet.Range("F" & rowNum).Text
+            Dlat = sheet.Range("G" & rowNum).Text
+            lineColor = JsEscape(sheet.Range("M" & rowNum).Text)
+            ' CountA counts non-empty cells, but the loop reads the first waypointCount columns from N.
             ' Waypoints must therefore be filled from N onward with no gaps.
-            way = CInt(ExcelApp.WorksheetFunction.CountA(sheet.Range("N" & rowNum & ":W" & rowNum)))
-            If way = 0 Then
+            waypointCount = CInt(ExcelApp.WorksheetFunction.CountA(sheet.Range("N" & rowNum & ":W" & rowNum)))
+            If waypointCount = 0 Then
                 waypoints = ""
-                polys = ""
+                waypointMarkers = ""
             Else
-                Ranges = sheet.Range("N" & rowNum & ":W" & rowNum).Value
+                waypointCells = sheet.Range("N" & rowNum & ":W" & rowNum).Value
                 waypoints = ""
-                polys = ""
-                For i = 0 To way - 1
+                waypointMarkers = ""
+                For i = 0 To waypointCount - 1
                     ' Each waypoint cell must hold "lng,lat", because the code indexes the part
                     ' after the comma.
-                    waypoints = waypoints & "new AMap.LngLat(" & JsNumberOfText(Split(Ranges(1, i + 1), ",")(0)) & "," & JsNumberOfText(Split(Ranges(1, i + 1), ",")(1)) & "),"
-                    polys = polys & "[" & JsNumberOfText(Split(Ranges(1, i + 1), ",")(0)) & "," & JsNumberOfText(Split(Ranges(1, i + 1), ",")(1)) & "],"
+                    waypoints = waypoints & "new AMap.LngLat(" & JsNumberOfText(Split(waypointCells(1, i + 1), ",")(0)) & "," & JsNumberOfText(Split(waypointCells(1, i + 1), ",")(1)) & "),"
+                    waypointMarkers = waypointMarkers & "[" & JsNumberOfText(Split(waypointCells(1, i + 1), ",")(0)) & "," & JsNumberOfText(Split(waypointCells(1, i + 1), ",")(1)) & "],"
                 Next
                 ' Left drops the trailing comma left by the loop.
                 waypoints = "waypoints:[" & Left(waypoints, Len(waypoints) - 1) & "]"
             End If
-            PolysString = "map.clearMap();
+            JsScript = "map.clearMap();
                         var driving = new AMap.Driving({map: map,policy: AMap.DrivingPolicy['" & JsEscape(sheet.Range("D3").Text) & "']});
-                        driving.search([" & JsNumberOfText(a) & "," & JsNumberOfText(b) & "],[" & JsNumberOfText(c) & "," & JsNumberOfText(d) & "],{" & waypoints & "}); 
+                        driving.search([" & JsNumberOfText(Olng) & "," & JsNumberOfText(Olat) & "],[" & JsNumberOfText(Dlng) & "," & JsNumberOfText(Dlat) & "],{" & waypoints & "}); 
     function drawRoute (route) {
         var path = parseRouteToPath(route)
                  var startMarker = new AMap.Marker({
@@ -63,7 +63,7 @@ Partial Public Class DataMapAddin
             outlineColor: '#ffeeee',
             borderWeight: 2,
             strokeWeight: 8,
-            strokeColor: '" & lines & "',
+            strokeColor: '" & lineColor & "',
             lineJoin: 'round'
         })
         routeLine.setMap(map)
@@ -80,33 +80,33 @@ Partial Public Class DataMapAddin
         }
         return path
     }"
-            WebBrowser.EvalScript(PolysString)
+            WebBrowser.EvalScript(JsScript)
         Else
             ' The row callbacks in the script call back into .NET through this name.
             WebBrowser.RegisterJSExtensionFunction("geoDistanceM", New EO.WebBrowser.JSExtInvokeHandler(AddressOf WebView_JSgeoDistanceM))
             For i = 5 To DataNum
                 Try
-                    a = sheet.Range("C" & i).Text
-                    b = sheet.Range("D" & i).Text
-                    c = sheet.Range("F" & i).Text
-                    d = sheet.Range("G" & i).Text
-                    lines = JsEscape(sheet.Range("M" & i).Text)
-                    way = CInt(ExcelApp.WorksheetFunction.CountA(sheet.Range("N" & i & ":W" & i)))
-                    If way = 0 Then
+                    Olng = sheet.Range("C" & i).Text
+                    Olat = sheet.Range("D" & i).Text
+                    Dlng = sheet.Range("F" & i).Text
+                    Dlat = sheet.Range("G" & i).Text
+                    lineColor = JsEscape(sheet.Range("M" & i).Text)
+                    waypointCount = CInt(ExcelApp.WorksheetFunction.CountA(sheet.Range("N" & i & ":W" & i)))
+                    If waypointCount = 0 Then
                         waypoints = ""
-                        polys = ""
+                        waypointMarkers = ""
                     Else
-                        Ranges = sheet.Range("N" & i & ":W" & i).Value
+                        waypointCells = sheet.Range("N" & i & ":W" & i).Value
                         waypoints = ""
-                        polys = ""
-                        For j As Integer = 0 To way - 1
-                            waypoints = waypoints & "new AMap.LngLat(" & JsNumberOfText(Split(Ranges(1, j + 1), ",")(0)) & "," & JsNumberOfText(Split(Ranges(1, j + 1), ",")(1)) & "),"
-                            polys = polys & "[" & JsNumberOfText(Split(Ranges(1, j + 1), ",")(0)) & "," & JsNumberOfText(Split(Ranges(1, j + 1), ",")(1)) & "],"
+                        waypointMarkers = ""
+                        For j As Integer = 0 To waypointCount - 1
+                            waypoints = waypoints & "new AMap.LngLat(" & JsNumberOfText(Split(waypointCells(1, j + 1), ",")(0)) & "," & JsNumberOfText(Split(waypointCells(1, j + 1), ",")(1)) & "),"
+                            waypointMarkers = waypointMarkers & "[" & JsNumberOfText(Split(waypointCells(1, j + 1), ",")(0)) & "," & JsNumberOfText(Split(waypointCells(1, j + 1), ",")(1)) & "],"
                         Next
                         waypoints = "waypoints:[" & Left(waypoints, Len(waypoints) - 1) & "]"
                         ' Names carry the row number, so each row's script declares its own
                         ' globals, e.g. markers7 and positions7 for row 7.
-                        polys = "var markers" & i & "  = [];var positions" & i & "  =[" & Left(polys, Len(polys) - 1) & "];
+                        waypointMarkers = "var markers" & i & "  = [];var positions" & i & "  =[" & Left(waypointMarkers, Len(waypointMarkers) - 1) & "];
                                 for (var i = 0, marker; i < positions" & i & " .length; i++) {
         marker = new AMap.Marker({
             map: map,
@@ -116,18 +116,18 @@ Partial Public Class DataMapAddin
         markers" & i & ".push(marker);
     };"
                     End If
-                    If Not IsNumeric(a) Or Not IsNumeric(b) Or Not IsNumeric(c) Or Not IsNumeric(d) Then
+                    If Not IsNumeric(Olng) Or Not IsNumeric(Olat) Or Not IsNumeric(Dlng) Or Not IsNumeric(Dlat) Then
                         sheet.Range("L" & i).Value = "Lng or Lat is not Numeric,"
                     ElseIf sheet.Range("H" & i).Text = "" Then
                         ' "Send" is written before the search runs. The search is asynchronous,
                         ' and its callback passes the row number i so the result can be matched to
                         ' its row.
                         sheet.Range("L" & i).Value = "Send"
-                        PolysString = "
+                        JsScript = "
                         var driving" & i & " = new AMap.Driving({policy: AMap.DrivingPolicy['" & JsEscape(sheet.Range("D3").Text) & "']});
-                        driving" & i & ".search([" & JsNumberOfText(a) & "," & JsNumberOfText(b) & "],[" & JsNumberOfText(c) & "," & JsNumberOfText(d) & "],{" & waypoints & "}, function(status, result) {
+                        driving" & i & ".search([" & JsNumberOfText(Olng) & "," & JsNumberOfText(Olat) & "],[" & JsNumberOfText(Dlng) & "," & JsNumberOfText(Dlat) & "],{" & waypoints & "}, function(status, result) {
                         if (status === 'complete' && result.info === 'OK') {                       
-                        geoDistanceM(" & i & ",result.routes[0].distance,result.routes[0].time,result.routes[0].tolls,result.routes[0].tolls_distance,'完成');drawRoute(result.routes[0]);" & polys & "};
+                        geoDistanceM(" & i & ",result.routes[0].distance,result.routes[0].time,result.routes[0].tolls,result.routes[0].tolls_distance,'完成');drawRoute(result.routes[0]);" & waypointMarkers & "};
                         if (status === 'error') {geoDistanceM(" & i & ",'','','','',errorCodes[result]);};
                         if (status === 'no_data') {geoDistanceM(" & i & ",'','','','','无数据');};
                         }); 
@@ -149,7 +149,7 @@ Partial Public Class DataMapAddin
             outlineColor: '#ffeeee',
             borderWeight: 2,
             strokeWeight: 8,
-            strokeColor: '" & lines & "',
+            strokeColor: '" & lineColor & "',
             lineJoin: 'round'
         })
         routeLine.setMap(map)
@@ -166,7 +166,7 @@ Partial Public Class DataMapAddin
         }
         return path
     }"
-                        WebBrowser.EvalScript(PolysString)
+                        WebBrowser.EvalScript(JsScript)
                         ' Runs after every sent row, before the next row is read.
                         Call moduleMap.mDelay(moduleMap.SpeedGeoPath)
                         ' Exit Sub skips the reset after the loop, so the button is released first.
