@@ -109,7 +109,7 @@ Partial Public Class DataMapAddin
             ' geoPOInum and geoPOI by name.
             WebBrowser.RegisterJSExtensionFunction("geoPOInum", AddressOf WebView_JSgeoPOInum)
             WebBrowser.RegisterJSExtensionFunction("geoPOI", AddressOf WebView_JSgeoPOI)
-            Dim searchWord As String, owncity As Object, Region As String, type As String, cpoint As Object, distance As Object
+            Dim searchWord As String, radius As Object, Region As String, type As String, cpoint As Object, centerLat As Object
             searchWord = sheet.Range("D" & 3).Text
             Region = sheet.Range("F" & 3).Text
             ' Region and type fall back to defaults, so only the keyword is required.
@@ -117,8 +117,8 @@ Partial Public Class DataMapAddin
             type = sheet.Range("H" & 3).Text
             If type = "" Then type = "餐饮服务|商务住宅|生活服务"
             cpoint = sheet.Range("J" & 3).Text
-            distance = sheet.Range("K" & 3).Text
-            owncity = sheet.Range("M" & 3).Text
+            centerLat = sheet.Range("K" & 3).Text
+            radius = sheet.Range("M" & 3).Text
 
             If searchWord = "" Then
                 sheet.Range("B" & 2).Value = "Error:检索内容和目标城市不允许为空！"
@@ -130,10 +130,10 @@ Partial Public Class DataMapAddin
             ' With all three cells empty, only three arguments are passed, so cpoint and distance
             ' are undefined in the script and a plain keyword search runs. Otherwise a nearby
             ' search is made inside a drawn circle.
-            If cpoint = "" And distance = "" And owncity = "" Then
+            If cpoint = "" And centerLat = "" And radius = "" Then
                 cpoint = JsString(searchWord) & "," & JsString(Region) & "," & JsString(type)
             Else
-                cpoint = JsString(searchWord) & "," & JsString(Region) & "," & JsString(type) & ",[" & JsNumberOrBlank(cpoint) & "," & JsNumberOrBlank(distance) & "]," & JsNumberOrBlank(owncity)
+                cpoint = JsString(searchWord) & "," & JsString(Region) & "," & JsString(type) & ",[" & JsNumberOrBlank(cpoint) & "," & JsNumberOrBlank(centerLat) & "]," & JsNumberOrBlank(radius)
             End If
             ' Earlier results in rows 5 to 1000 are wiped, and N3 is reset before geoPOInum writes
             ' the new total.
