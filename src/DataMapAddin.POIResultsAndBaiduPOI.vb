@@ -17,27 +17,27 @@ Partial Public Class DataMapAddin
     ''' </summary>
     Private Sub WebView_JSgeoPOI(sender As Object, e As JSExtInvokeArgs)
         Try
-            Dim poiNum As Integer
-            Dim pointList As Integer
-            poiNum = CInt(e.Arguments(0) - 1)
-            pointList = e.Arguments(1).Length
+            Dim pageIndex As Integer
+            Dim poiCount As Integer
+            pageIndex = CInt(e.Arguments(0) - 1)
+            poiCount = e.Arguments(1).Length
 
-            For i = 0 To pointList - 1
-                sheet.Range("A" & i + 5 + poiNum * 50).Value = i + 1 + poiNum * 50
-                sheet.Range("B" & i + 5 + poiNum * 50).Value = Split(e.Arguments(1)(i), "_")(0)
-                sheet.Range("C" & i + 5 + poiNum * 50).Value = Split(e.Arguments(1)(i), "_")(1)
-                sheet.Range("D" & i + 5 + poiNum * 50).Value = Split(e.Arguments(1)(i), "_")(2)
-                sheet.Range("E" & i + 5 + poiNum * 50).Value = Split(e.Arguments(1)(i), "_")(3)
-                sheet.Range("F" & i + 5 + poiNum * 50).Value = Split(e.Arguments(1)(i), "_")(4)
-                sheet.Range("G" & i + 5 + poiNum * 50).Value = Split(e.Arguments(1)(i), "_")(5)
-                sheet.Range("H" & i + 5 + poiNum * 50).Value = Split(e.Arguments(1)(i), "_")(6)
-                sheet.Range("I" & i + 5 + poiNum * 50).Value = Split(e.Arguments(1)(i), "_")(7)
-                sheet.Range("J" & i + 5 + poiNum * 50).Value = Split(e.Arguments(1)(i), "_")(8)
-                sheet.Range("K" & i + 5 + poiNum * 50).Value = Split(e.Arguments(1)(i), "_")(9)
-                sheet.Range("L" & i + 5 + poiNum * 50).Value = Split(e.Arguments(1)(i), "_")(10)
-                sheet.Range("M" & i + 5 + poiNum * 50).Value = Split(e.Arguments(1)(i), "_")(11)
-                sheet.Range("N" & i + 5 + poiNum * 50).Value = Split(e.Arguments(1)(i), "_")(12)
-                sheet.Range("O" & i + 5 + poiNum * 50).Value = Split(e.Arguments(1)(i), "_")(13)
+            For i = 0 To poiCount - 1
+                sheet.Range("A" & i + 5 + pageIndex * 50).Value = i + 1 + pageIndex * 50
+                sheet.Range("B" & i + 5 + pageIndex * 50).Value = Split(e.Arguments(1)(i), "_")(0)
+                sheet.Range("C" & i + 5 + pageIndex * 50).Value = Split(e.Arguments(1)(i), "_")(1)
+                sheet.Range("D" & i + 5 + pageIndex * 50).Value = Split(e.Arguments(1)(i), "_")(2)
+                sheet.Range("E" & i + 5 + pageIndex * 50).Value = Split(e.Arguments(1)(i), "_")(3)
+                sheet.Range("F" & i + 5 + pageIndex * 50).Value = Split(e.Arguments(1)(i), "_")(4)
+                sheet.Range("G" & i + 5 + pageIndex * 50).Value = Split(e.Arguments(1)(i), "_")(5)
+                sheet.Range("H" & i + 5 + pageIndex * 50).Value = Split(e.Arguments(1)(i), "_")(6)
+                sheet.Range("I" & i + 5 + pageIndex * 50).Value = Split(e.Arguments(1)(i), "_")(7)
+                sheet.Range("J" & i + 5 + pageIndex * 50).Value = Split(e.Arguments(1)(i), "_")(8)
+                sheet.Range("K" & i + 5 + pageIndex * 50).Value = Split(e.Arguments(1)(i), "_")(9)
+                sheet.Range("L" & i + 5 + pageIndex * 50).Value = Split(e.Arguments(1)(i), "_")(10)
+                sheet.Range("M" & i + 5 + pageIndex * 50).Value = Split(e.Arguments(1)(i), "_")(11)
+                sheet.Range("N" & i + 5 + pageIndex * 50).Value = Split(e.Arguments(1)(i), "_")(12)
+                sheet.Range("O" & i + 5 + pageIndex * 50).Value = Split(e.Arguments(1)(i), "_")(13)
                 System.Windows.Forms.Application.DoEvents()
             Next
         Catch ex As Exception
@@ -50,16 +50,16 @@ Partial Public Class DataMapAddin
             ' geoPOInum and geoPOI from its search-complete handler.
             Call WebBrowser.RegisterJSExtensionFunction("geoPOInum", New JSExtInvokeHandler(AddressOf Me.WebView_JSbgeoPOInum))
             Call WebBrowser.RegisterJSExtensionFunction("geoPOI", New JSExtInvokeHandler(AddressOf Me.WebView_JSbgeoPOI))
-            Dim strTable As String
+            Dim radius As String
             Dim commuteCenter As String
-            Dim cityName As String
+            Dim keyword As String
             Dim distance As String
             Dim strEval As String
-            cityName = sheet.Range("D" & 3).Text
+            keyword = sheet.Range("D" & 3).Text
             commuteCenter = sheet.Range("F" & 3).Text
             distance = sheet.Range("H" & 3).Text
-            strTable = sheet.Range("J" & 3).Text
-            If cityName = "" Or commuteCenter = "" Or distance = "" Or strTable = "" Then
+            radius = sheet.Range("J" & 3).Text
+            If keyword = "" Or commuteCenter = "" Or distance = "" Or radius = "" Then
                 sheet.Range("B" & 2).Value = "Error:检索参数不允许为空！"
                 Exit Sub
             End If
@@ -71,18 +71,18 @@ Partial Public Class DataMapAddin
             ' Escapes the backslash before the quote, because the keyword sits inside a
             ' single-quoted script string. In the other order, the backslash added for each quote
             ' would be doubled again.
-            cityName = Replace(Replace(cityName, "\", "\\"), "'", "\'")
+            keyword = Replace(Replace(keyword, "\", "\\"), "'", "\'")
             ' Only re-formatted numbers reach the script. A bad value throws FormatException,
             ' which the catch below writes to B2.
             commuteCenter = FormatScriptNumbers(commuteCenter)
             distance = FormatScriptNumbers(distance)
             ' J3 becomes the third argument of poiSearch, which uses it as the search radius. The
             ' script reads only cpoint[0] and cpoint[1] from the array, so F3 must hold "lng,lat".
-            strTable = FormatScriptNumbers(strTable)
+            radius = FormatScriptNumbers(radius)
             strEval = "//map.clearOverlays();
-           poiSearch('" & cityName & "'," & _
+           poiSearch('" & keyword & "'," & _
                                      "[" & commuteCenter & ", " & distance & "]," & _
-                                     strTable & ");" & _
+                                     radius & ");" & _
 "function poiSearch(searchWord,cpoint,distance) {      
         var Point = new BMap.Point(cpoint[0], cpoint[1]);
         //var circle = new BMap.Circle(Point,distance,{fillColor:'blue', strokeWeight: 3 ,fillOpacity: 0.1, strokeOpacity: 0.7});
@@ -163,29 +163,29 @@ Partial Public Class DataMapAddin
     ''' </summary>
     Private Sub WebView_JSbgeoPOI(sender As Object, e As JSExtInvokeArgs)
         Try
-            Dim poiNum As Integer
-            Dim pointList As Integer
-            Dim pointListStr As String
-            poiNum = e.Arguments(0)
-            pointList = Split(e.Arguments(1), "_").Length
-            pointListStr = e.Arguments(1)
+            Dim pageIndex As Integer
+            Dim poiCount As Integer
+            Dim poiRecords As String
+            pageIndex = e.Arguments(0)
+            poiCount = Split(e.Arguments(1), "_").Length
+            poiRecords = e.Arguments(1)
             ' With 20 rows per page, page 2, record 3 lands on row 48 and is numbered 44. This
             ' matches pageCapacity in the script.
-            For i = 0 To pointList - 1
-                sheet.Range("A" & i + 5 + poiNum * 20).Value = i + 1 + poiNum * 20
+            For i = 0 To poiCount - 1
+                sheet.Range("A" & i + 5 + pageIndex * 20).Value = i + 1 + pageIndex * 20
                 ' Field 0 is the title and goes to D. Longitude and latitude go to B and C.
-                sheet.Range("D" & i + 5 + poiNum * 20).Value = Split(Split(pointListStr, "_")(i), "|X|")(0)
-                sheet.Range("B" & i + 5 + poiNum * 20).Value = Split(Split(pointListStr, "_")(i), "|X|")(1)
-                sheet.Range("C" & i + 5 + poiNum * 20).Value = Split(Split(pointListStr, "_")(i), "|X|")(2)
-                sheet.Range("E" & i + 5 + poiNum * 20).Value = Split(Split(pointListStr, "_")(i), "|X|")(3)
-                sheet.Range("F" & i + 5 + poiNum * 20).Value = Split(Split(pointListStr, "_")(i), "|X|")(4)
-                sheet.Range("G" & i + 5 + poiNum * 20).Value = Split(Split(pointListStr, "_")(i), "|X|")(5)
-                sheet.Range("H" & i + 5 + poiNum * 20).Value = Split(Split(pointListStr, "_")(i), "|X|")(6)
-                sheet.Range("I" & i + 5 + poiNum * 20).Value = Split(Split(pointListStr, "_")(i), "|X|")(7)
-                sheet.Range("J" & i + 5 + poiNum * 20).Value = Split(Split(pointListStr, "_")(i), "|X|")(8)
-                sheet.Range("K" & i + 5 + poiNum * 20).Value = Split(Split(pointListStr, "_")(i), "|X|")(9)
-                sheet.Range("L" & i + 5 + poiNum * 20).Value = Split(Split(pointListStr, "_")(i), "|X|")(10)
-                sheet.Range("M" & i + 5 + poiNum * 20).Value = "Done"
+                sheet.Range("D" & i + 5 + pageIndex * 20).Value = Split(Split(poiRecords, "_")(i), "|X|")(0)
+                sheet.Range("B" & i + 5 + pageIndex * 20).Value = Split(Split(poiRecords, "_")(i), "|X|")(1)
+                sheet.Range("C" & i + 5 + pageIndex * 20).Value = Split(Split(poiRecords, "_")(i), "|X|")(2)
+                sheet.Range("E" & i + 5 + pageIndex * 20).Value = Split(Split(poiRecords, "_")(i), "|X|")(3)
+                sheet.Range("F" & i + 5 + pageIndex * 20).Value = Split(Split(poiRecords, "_")(i), "|X|")(4)
+                sheet.Range("G" & i + 5 + pageIndex * 20).Value = Split(Split(poiRecords, "_")(i), "|X|")(5)
+                sheet.Range("H" & i + 5 + pageIndex * 20).Value = Split(Split(poiRecords, "_")(i), "|X|")(6)
+                sheet.Range("I" & i + 5 + pageIndex * 20).Value = Split(Split(poiRecords, "_")(i), "|X|")(7)
+                sheet.Range("J" & i + 5 + pageIndex * 20).Value = Split(Split(poiRecords, "_")(i), "|X|")(8)
+                sheet.Range("K" & i + 5 + pageIndex * 20).Value = Split(Split(poiRecords, "_")(i), "|X|")(9)
+                sheet.Range("L" & i + 5 + pageIndex * 20).Value = Split(Split(poiRecords, "_")(i), "|X|")(10)
+                sheet.Range("M" & i + 5 + pageIndex * 20).Value = "Done"
                 ' Lets Excel repaint and handle input between rows while pages stream in.
                 System.Windows.Forms.Application.DoEvents()
             Next
@@ -196,8 +196,8 @@ Partial Public Class DataMapAddin
 
     Private Sub Type_GC002()
 
-        Dim formGeocode As New POITools()
-        formGeocode.Show()
+        Dim formPOITools As New POITools()
+        formPOITools.Show()
     End Sub
 
 End Class
