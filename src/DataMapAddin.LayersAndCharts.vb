@@ -13,35 +13,35 @@ Partial Public Class DataMapAddin
     Private Sub Type_VIEW(ByVal ID As String)
         Try
             WebBrowser.RegisterJSExtensionFunction("geoCell", AddressOf WebView_JSgeoCell)
-            Dim mapPara, filePara, commonPara, xymapPara, xyappPara, AddInfo As String
+            Dim mapPara, recordPara, commonPara, xymapPara, xyappPara, AddInfo As String
             Dim dataPara As Object
-            Dim mapSheet, appSheet As String
-            mapSheet = functionStr(ID)
-            appSheet = functionStr(ID & "APP")
+            Dim mapFunction, appFunction As String
+            mapFunction = functionStr(ID)
+            appFunction = functionStr(ID & "APP")
             If strcommonParamter = "" Then
-                commonPara = sheet.Range(mapSheet.Split("Ω")(0)).Text
+                commonPara = sheet.Range(mapFunction.Split("Ω")(0)).Text
             Else
                 commonPara = strcommonParamter
             End If
 
             '获取横向最大数
-            Dim rowX As Integer
-            Dim rowY As String
-            rowY = mapSheet.Split("Ω")(1)
-            If rowY = "" Or rowY.ToUpper = "Z" Then
-                rowX = ExcelApp.WorksheetFunction.CountA(sheet.Range("4:4"))
+            Dim columnCount As Integer
+            Dim lastColumn As String
+            lastColumn = mapFunction.Split("Ω")(1)
+            If lastColumn = "" Or lastColumn.ToUpper = "Z" Then
+                columnCount = ExcelApp.WorksheetFunction.CountA(sheet.Range("4:4"))
                 ' Maps a column count to its letter: 5 filled header cells in row 4 give "E". An
                 ' empty last-column field or "Z" means the last column is taken from that count.
-                rowY = Chr(64 + rowX)
+                lastColumn = Chr(64 + columnCount)
             Else
                 ' The reverse mapping: "E" gives 5 columns, read as A through E.
-                rowX = Asc(rowY.ToUpper) - 64
+                columnCount = Asc(lastColumn.ToUpper) - 64
             End If
 
-            xymapPara = mapSheet.Split("Ω")(2)
-            xyappPara = appSheet.Split("Ω")(2)
+            xymapPara = mapFunction.Split("Ω")(2)
+            xyappPara = appFunction.Split("Ω")(2)
             '获取信息点
-            dataPara = sheet.Range("A5:" & rowY & DataNum).Value
+            dataPara = sheet.Range("A5:" & lastColumn & DataNum).Value
 
             mapPara = ""
             processWin = New processWin
@@ -51,33 +51,33 @@ Partial Public Class DataMapAddin
             ' For example, DataNum = 14 gives 10 records read from A5 down to row 14.
             processWin.ProgressBar.Maximum = DataNum - 4
             For i = 1 To DataNum - 4
-                filePara = ""
-                For j = 1 To rowX
+                recordPara = ""
+                For j = 1 To columnCount
                     ' Row 4 headers become the object keys. Both keys and cell values go inside
                     ' single-quoted script literals, so both pass through JsText.
-                    filePara &= ",'" & JsText(sheet.Range(Chr(64 + j) & "4").Text & "") & "':'" & JsText(dataPara(i, j) & "") & "'"
+                    recordPara &= ",'" & JsText(sheet.Range(Chr(64 + j) & "4").Text & "") & "':'" & JsText(dataPara(i, j) & "") & "'"
                 Next
-                ' Drops the leading comma. This needs rowX of at least 1; otherwise Right gets a
+                ' Drops the leading comma. This needs columnCount of at least 1; otherwise Right gets a
                 ' negative length and throws.
-                mapPara &= ",{" & Right(filePara, Len(filePara) - 1) & "}"
+                mapPara &= ",{" & Right(recordPara, Len(recordPara) - 1) & "}"
                 processWin.ProgressBar.Value = i
                 ' Lets the progress window repaint and stay responsive during a long read.
                 System.Windows.Forms.Application.DoEvents()
             Next
-            Dim urlStr As String
+            Dim themeScript As String
             If Type_Base = "aMap" Then
-                urlStr = "var themeListEx ={'MapStyle1':'" & MapStyle1 _
+                themeScript = "var themeListEx ={'MapStyle1':'" & MapStyle1 _
                     & "','MapStyle2':'" & MapStyle2 _
                     & "','MapStyle3':'" & MapStyle3 _
                     & "'};"
             Else
-                urlStr = ""
+                themeScript = ""
             End If
             ' With no data rows, mapPara is empty and Right throws here, so the catch closes the
             ' window and no script runs.
             mapPara = Right(mapPara, Len(mapPara) - 1)
             mapPara = "var datas = [" & mapPara & "];"
-            AddInfo = "filePath = '" & FilePath.Replace("\", "/") & "';" & urlStr
+            AddInfo = "filePath = '" & FilePath.Replace("\", "/") & "';" & themeScript
             AddInfo = AddInfo & vbCrLf & mapPara & "viewer(datas,'" & JsText(commonPara) & "');" & vbCrLf
             ' The stored script writes double quotes as the "dqMakr" marker, so they are restored
             ' before it is evaluated.
@@ -94,10 +94,10 @@ Partial Public Class DataMapAddin
         Try
             WebBrowser.RegisterJSExtensionFunction("geoCell", AddressOf WebView_JSgeoCell)
             Dim mapPara As String
-            Dim filePara As String
+            Dim recordPara As String
             Dim commonPara As String
-            Dim mapSheet As String
-            Dim appSheet As String
+            Dim mapFunction As String
+            Dim appFunction As String
             Dim ymapPara As String
             Dim yappPara As String
             Dim dataPara As Object
@@ -106,28 +106,28 @@ Partial Public Class DataMapAddin
             Dim colorlist As String
             Dim symbolist As String
             Dim tlImage As String
-            Dim rowX As Integer
-            Dim rowY As String
-            mapSheet = functionStr(ID)
-            appSheet = functionStr(ID & "APP")
+            Dim columnCount As Integer
+            Dim lastColumn As String
+            mapFunction = functionStr(ID)
+            appFunction = functionStr(ID & "APP")
             If strcommonParamter = "" Then
-                commonPara = sheet.Range(mapSheet.Split("Ω")(0)).Text
+                commonPara = sheet.Range(mapFunction.Split("Ω")(0)).Text
             Else
                 commonPara = strcommonParamter
             End If
 
             '获取横向最大数
-            rowY = mapSheet.Split("Ω")(1)
-            If rowY = "" Or rowY.ToUpper = "Z" Then
-                rowX = ExcelApp.WorksheetFunction.CountA(sheet.Range("4:4"))
-                rowY = Chr(64 + rowX)
+            lastColumn = mapFunction.Split("Ω")(1)
+            If lastColumn = "" Or lastColumn.ToUpper = "Z" Then
+                columnCount = ExcelApp.WorksheetFunction.CountA(sheet.Range("4:4"))
+                lastColumn = Chr(64 + columnCount)
             Else
-                rowX = Asc(rowY.ToUpper) - 64
+                columnCount = Asc(lastColumn.ToUpper) - 64
             End If
 
-            ymapPara = mapSheet.Split("Ω")(2)
-            yappPara = appSheet.Split("Ω")(2)
-            dataPara = sheet.Range("A5:" & rowY & DataNum).Value
+            ymapPara = mapFunction.Split("Ω")(2)
+            yappPara = appFunction.Split("Ω")(2)
+            dataPara = sheet.Range("A5:" & lastColumn & DataNum).Value
 
             mapPara = ""
             processWin = New processWin
@@ -135,11 +135,11 @@ Partial Public Class DataMapAddin
             processWin.ProgressBar.Minimum = 0
             processWin.ProgressBar.Maximum = DataNum - 4
             For i = 1 To DataNum - 4
-                filePara = ""
-                For j = 1 To rowX
-                    filePara &= ",'" & JsText(sheet.Range(Chr(64 + j) & "4").Text & "") & "':'" & JsText(dataPara(i, j) & "") & "'"
+                recordPara = ""
+                For j = 1 To columnCount
+                    recordPara &= ",'" & JsText(sheet.Range(Chr(64 + j) & "4").Text & "") & "':'" & JsText(dataPara(i, j) & "") & "'"
                 Next
-                mapPara &= ",{" & Right(filePara, Len(filePara) - 1) & "}"
+                mapPara &= ",{" & Right(recordPara, Len(recordPara) - 1) & "}"
                 processWin.ProgressBar.Value = i
                 System.Windows.Forms.Application.DoEvents()
             Next
