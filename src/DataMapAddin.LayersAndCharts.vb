@@ -81,7 +81,7 @@ Partial Public Class DataMapAddin
             AddInfo = AddInfo & vbCrLf & mapPara & "viewer(datas,'" & JsText(commonPara) & "');" & vbCrLf
             ' The stored script writes double quotes as the "dqMakr" marker, so they are restored
             ' before it is evaluated.
-            AddInfo = AddInfo & xymapPara.Replace("dqMakr", Chr(34)) & vbCrLf & xyappPara
+            AddInfo = AddInfo & xymapPara.Replace("dqMakr", ControlChars.Quote) & vbCrLf & xyappPara
             WebBrowser.EvalScript(AddInfo)
             processWin.Close()
         Catch ex As Exception
@@ -186,7 +186,7 @@ Partial Public Class DataMapAddin
             AddInfo = AddInfo & vbCrLf & mapPara & "viewer(datas,'" & JsText(commonPara) & "');" & vbCrLf
             ' seriesNum is not set here. It must exist in the page by the time appgui runs, after
             ' viewer and the chart script.
-            AddInfo = AddInfo & ymapPara.Replace("dqMakr", Chr(34)) & vbCrLf & "appgui(seriesNum);" & vbCrLf & yappPara
+            AddInfo = AddInfo & ymapPara.Replace("dqMakr", ControlChars.Quote) & vbCrLf & "appgui(seriesNum);" & vbCrLf & yappPara
 
             WebBrowser.EvalScript(AddInfo)
             processWin.Close()
