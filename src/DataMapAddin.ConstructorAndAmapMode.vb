@@ -75,7 +75,7 @@ Partial Public Class DataMapAddin
 
     Private Sub Gly_bTheme_OnAction(ByVal sender As System.Object, ByVal Control As AddinExpress.MSO.IRibbonControl, ByVal selectedId As String, ByVal selectedIndex As Integer) Handles Gly_bTheme.OnAction
         If Btn_ShowMap.Pressed = False And Btn_MapWin.Pressed = False Then
-            MsgBox("需要打开面板显示绘图区！", 0, "DataMap For Excel")
+            MsgBox("需要打开面板显示绘图区！", vbOKOnly, "DataMap For Excel")
             Exit Sub
         End If
         If Btn_MapWin.Pressed = True Then

@@ -14,7 +14,7 @@ Partial Public Class DataMapAddin
             Me.sheet = ExcelApp.ActiveSheet
             ' The resource folder must be set before either button does anything.
             If moduleMap.FilePath = "" Then
-                VB.MsgBox("本地资源文件夹未设置，请到转到【账户】】菜单中【用户参数】页面，设置本地资源文件夹路径！", 0, "DataMap For Excel")
+                VB.MsgBox("本地资源文件夹未设置，请到转到【账户】】菜单中【用户参数】页面，设置本地资源文件夹路径！", vbOKOnly, "DataMap For Excel")
                 Exit Sub
             End If
             ' Only the displayed text "EA001" in B3 triggers any action; other values do nothing.
@@ -42,14 +42,14 @@ Partial Public Class DataMapAddin
                     sheet.Shapes.Range(str_emid).Select()
             End Select
         Catch ex As Exception
-            VB.MsgBox(ex.Message, 0, "DataMap For Excel")
+            VB.MsgBox(ex.Message, vbOKOnly, "DataMap For Excel")
         End Try
     End Sub
     Private Sub Btn_d2emp_OnClick(sender As Object, control As AddinExpress.MSO.IRibbonControl, pressed As Boolean) Handles Btn_d2emp.OnClick
         Try
             Me.sheet = ExcelApp.ActiveSheet
             If moduleMap.FilePath = "" Then
-                VB.MsgBox("本地资源文件夹未设置，请到转到【账户】】菜单中【用户参数】页面，设置本地资源文件夹路径！", 0, "DataMap For Excel")
+                VB.MsgBox("本地资源文件夹未设置，请到转到【账户】】菜单中【用户参数】页面，设置本地资源文件夹路径！", vbOKOnly, "DataMap For Excel")
                 Exit Sub
             End If
             moduleMap.Type_ID = sheet.Range("B3").Text
@@ -62,7 +62,7 @@ Partial Public Class DataMapAddin
                     LoadSelectEMData(ExcelApp.Selection.name)
             End Select
         Catch ex As Exception
-            VB.MsgBox(ex.Message, 0, "DataMap For Excel")
+            VB.MsgBox(ex.Message, vbOKOnly, "DataMap For Excel")
         End Try
     End Sub
 
@@ -89,7 +89,7 @@ Partial Public Class DataMapAddin
         Try
             LoadSelectEMData(Pro_Name)
         Catch ex As Exception
-            VB.MsgBox(ex.Message, 0, "DataMap For Excel")
+            VB.MsgBox(ex.Message, vbOKOnly, "DataMap For Excel")
         End Try
     End Sub
 End Class

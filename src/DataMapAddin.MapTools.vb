@@ -16,7 +16,7 @@ Partial Public Class DataMapAddin
         ' does not stay pressed without an active tool.
         If Btn_ShowMap.Pressed = False And Btn_MapWin.Pressed = False Then
             Btn_Zoom.Pressed = False
-            MsgBox("需要打开面板显示绘图区！", 0, "DataMap For Excel")
+            MsgBox("需要打开面板显示绘图区！", vbOKOnly, "DataMap For Excel")
             Exit Sub
         Else
             ' When both are pressed, the window's view is used rather than the pane's.
@@ -69,7 +69,7 @@ var myDrag = new BMapLib.RectangleZoom(map, {
                 End Select
             End If
         Catch ex As Exception
-            MsgBox(ex.Message, 0, "DataMap For Excel")
+            MsgBox(ex.Message, vbOKOnly, "DataMap For Excel")
             Exit Sub
         End Try
 
@@ -99,12 +99,12 @@ var myDrag = new BMapLib.RectangleZoom(map, {
             End Try
 
             If moduleMap.ShowWarningStatus = True Then
-                ' With vbOKCancel, MsgBox returns 1 only for OK. Any other answer leaves without
+                ' With vbOKCancel, MsgBox returns vbOK only for OK. Any other answer leaves without
                 ' opening the sharing form.
                 If MsgBox("数据安全警告：" _
                           & vbCrLf _
                           & vbCrLf _
-                          & "分享将会本地sheet页面的数据上传到服务器生成网页链接，获得该链接的任何用户均可访问该网页，同意选择【确定】，不同意选择【取消】", vbOKCancel, "Datamap For Excel") = 1 Then
+                          & "分享将会本地sheet页面的数据上传到服务器生成网页链接，获得该链接的任何用户均可访问该网页，同意选择【确定】，不同意选择【取消】", vbOKCancel, "Datamap For Excel") = vbOK Then
                     tbl_Sharing = New tbl_Sharing
                     tbl_Sharing.Show()
                 Else
@@ -135,7 +135,7 @@ var myDrag = new BMapLib.RectangleZoom(map, {
                 Exit Sub
             End If
         Catch ex As Exception
-            MsgBox(ex.Message, 0, "DataMap For Excel")
+            MsgBox(ex.Message, vbOKOnly, "DataMap For Excel")
             Exit Sub
         End Try
 
@@ -152,7 +152,7 @@ var myDrag = new BMapLib.RectangleZoom(map, {
                 Exit Sub
             End If
         Catch ex As Exception
-            MsgBox(ex.Message, 0, "DataMap For Excel")
+            MsgBox(ex.Message, vbOKOnly, "DataMap For Excel")
             Exit Sub
         End Try
 
@@ -164,12 +164,12 @@ var myDrag = new BMapLib.RectangleZoom(map, {
     End Sub
     Private Sub glyTheme_OnAction(ByVal sender As Object, ByVal Control As AddinExpress.MSO.IRibbonControl, ByVal selectedId As String, ByVal selectedIndex As Integer) Handles glyTheme.OnAction
         If IsEditing() = True Then
-            MsgBox("当Excel单元格处于编辑状态，无法执行操作！", 0, "DataMap For Excel")
+            MsgBox("当Excel单元格处于编辑状态，无法执行操作！", vbOKOnly, "DataMap For Excel")
             Exit Sub
         End If
 
         If Btn_ShowMap.Pressed = False And Btn_MapWin.Pressed = False Then
-            MsgBox("需要打开面板显示绘图区！", 0, "DataMap For Excel")
+            MsgBox("需要打开面板显示绘图区！", vbOKOnly, "DataMap For Excel")
             Exit Sub
         End If
 
@@ -242,13 +242,13 @@ var myDrag = new BMapLib.RectangleZoom(map, {
         ' cell is being edited.
         If IsEditing() = True Then
             Btn_MLngLat.Pressed = False
-            MsgBox("当Excel单元格处于编辑状态，无法执行操作！", 0, "DataMap For Excel")
+            MsgBox("当Excel单元格处于编辑状态，无法执行操作！", vbOKOnly, "DataMap For Excel")
             Exit Sub
         End If
 
         If Btn_ShowMap.Pressed = False And Btn_MapWin.Pressed = False Then
             Btn_MLngLat.Pressed = False
-            MsgBox("需要打开面板显示绘图区！", 0, "DataMap For Excel")
+            MsgBox("需要打开面板显示绘图区！", vbOKOnly, "DataMap For Excel")
             Exit Sub
         Else
             If Btn_MapWin.Pressed = True Then
@@ -333,7 +333,7 @@ var myDrag = new BMapLib.RectangleZoom(map, {
             End If
 
         Catch ex As Exception
-            MsgBox(ex.Message, 0, "DataMap For Excel")
+            MsgBox(ex.Message, vbOKOnly, "DataMap For Excel")
             Exit Sub
         End Try
     End Sub
@@ -341,7 +341,7 @@ var myDrag = new BMapLib.RectangleZoom(map, {
 
         If Btn_ShowMap.Pressed = False And Btn_MapWin.Pressed = False Then
             Btn_Area.Pressed = False
-            MsgBox("需要打开面板显示绘图区！", 0, "DataMap For Excel")
+            MsgBox("需要打开面板显示绘图区！", vbOKOnly, "DataMap For Excel")
             Exit Sub
         Else
             If Btn_MapWin.Pressed = True Then
@@ -370,7 +370,7 @@ var myDrag = new BMapLib.RectangleZoom(map, {
                 WebBrowser.EvalScript("mouseTool.close(true)")
             End If
         Catch ex As Exception
-            MsgBox(ex.Message, 0, "DataMap For Excel")
+            MsgBox(ex.Message, vbOKOnly, "DataMap For Excel")
             Exit Sub
         End Try
 
@@ -380,7 +380,7 @@ var myDrag = new BMapLib.RectangleZoom(map, {
     Private Sub Btn_Distance_OnClick(ByVal sender As System.Object, ByVal control As AddinExpress.MSO.IRibbonControl, ByVal pressed As System.Boolean) Handles Btn_Distance.OnClick
         If Btn_ShowMap.Pressed = False And Btn_MapWin.Pressed = False Then
             Btn_Distance.Pressed = False
-            MsgBox("需要打开面板显示绘图区！", 0, "DataMap For Excel")
+            MsgBox("需要打开面板显示绘图区！", vbOKOnly, "DataMap For Excel")
             Exit Sub
         Else
             If Btn_MapWin.Pressed = True Then
@@ -419,7 +419,7 @@ var myDis = new BMapLib.DistanceTool(map);myDis.open();
                 End Select
             End If
         Catch ex As Exception
-            MsgBox(ex.Message, 0, "DataMap For Excel")
+            MsgBox(ex.Message, vbOKOnly, "DataMap For Excel")
             Exit Sub
         End Try
     End Sub
@@ -434,7 +434,7 @@ var myDis = new BMapLib.DistanceTool(map);myDis.open();
 
     Private Sub Btn_Reload_OnClick(ByVal sender As System.Object, ByVal control As AddinExpress.MSO.IRibbonControl, ByVal pressed As System.Boolean) Handles Btn_Reload.OnClick
         If Btn_ShowMap.Pressed = False And Btn_MapWin.Pressed = False Then
-            MsgBox("需要打开面板显示绘图区！", 0, "DataMap For Excel")
+            MsgBox("需要打开面板显示绘图区！", vbOKOnly, "DataMap For Excel")
             Exit Sub
         Else
             If Btn_MapWin.Pressed = True Then
@@ -456,7 +456,7 @@ var myDis = new BMapLib.DistanceTool(map);myDis.open();
             Btn_MLngLat.Pressed = False
             Gly_aTheme.SelectedItemIndex = 0
         Catch ex As Exception
-            MsgBox(ex.Message, 0, "DataMap For Excel")
+            MsgBox(ex.Message, vbOKOnly, "DataMap For Excel")
             Exit Sub
         End Try
 
@@ -466,7 +466,7 @@ var myDis = new BMapLib.DistanceTool(map);myDis.open();
     Private Sub Gly_aTheme_OnAction(ByVal sender As System.Object, ByVal Control As AddinExpress.MSO.IRibbonControl, ByVal selectedId As String, ByVal selectedIndex As System.Int32) Handles Gly_aTheme.OnAction
         If Btn_ShowMap.Pressed = False And Btn_MapWin.Pressed = False Then
 
-            MsgBox("需要打开面板显示绘图区！", 0, "DataMap For Excel")
+            MsgBox("需要打开面板显示绘图区！", vbOKOnly, "DataMap For Excel")
             Exit Sub
         Else
             If Btn_MapWin.Pressed = True Then
@@ -562,7 +562,7 @@ map.add(googleLayer);"
     ''' </summary>
     Private Sub Btn_CtrlShow_OnClick(ByVal sender As System.Object, ByVal control As AddinExpress.MSO.IRibbonControl, ByVal pressed As System.Boolean) Handles Btn_CtrlShow.OnClick
         If Btn_ShowMap.Pressed = False And Btn_MapWin.Pressed = False Then
-            MsgBox("需要打开面板显示绘图区！", 0, "DataMap For Excel")
+            MsgBox("需要打开面板显示绘图区！", vbOKOnly, "DataMap For Excel")
             Exit Sub
         End If
         If Btn_MapWin.Pressed = False Then WebBrowser = TryCast(MPCollectionItem.TaskPaneInstance, mapPane).WebBrowser
