@@ -135,7 +135,7 @@ Partial Public Class DataMapAddin
             Dim ProName, ProValue, Pro_Name As String
             ' Freeform shapes are numbered from 4 upwards. For example, the first three freeforms
             ' of AnHui become AnHui_4, AnHui_5 and AnHui_6.
-            Dim layers As Integer = 4
+            Dim freeformNum As Integer = 4
             ' Inserting and ungrouping shapes cannot be done while a cell is being edited, so the
             ' command stops here instead.
             If IsEditing() Then
@@ -148,22 +148,21 @@ Partial Public Class DataMapAddin
             End If
             sheet = ExcelApp.ActiveSheet
             ' D3 holds the region name. A blank cell does nothing.
-            Dim Typeval1 As String = sheet.Range("D3").Text
+            Dim regionName As String = sheet.Range("D3").Text
 
-            If Typeval1 = "" Then
+            If regionName = "" Then
                 Exit Sub
             End If
             Dim shp1 As Object
 
-            Pro_Name = EmfMapName(Typeval1)
+            Pro_Name = EmfMapName(regionName)
             If Pro_Name = "" Then
                 Exit Sub
             End If
 
             ' The picture is looked up as <FilePath>\emf\<Pro_Name>.emf, for example
             ' ...\emf\AnHui.emf.
-            Dim flag As Boolean = My.Computer.FileSystem.FileExists(FilePath & "\emf\" & Pro_Name & ".emf")
-            If flag Then
+            If My.Computer.FileSystem.FileExists(FilePath & "\emf\" & Pro_Name & ".emf") Then
                 ' The inserted picture is left selected because the next step works on
                 ' ExcelApp.Selection.
                 ExcelApp.ActiveSheet.Pictures.Insert(FilePath & "\emf\" & Pro_Name & ".emf").Select()
@@ -183,8 +182,8 @@ Partial Public Class DataMapAddin
                 ' both the English and the Chinese prefix. Other members keep their names and do
                 ' not use up a number.
                 If InStr(shp2.Name, "Freeform") > 0 Or InStr(shp2.Name, "任意多边形") > 0 Then
-                    shp2.Name = Pro_Name & "_" & layers
-                    layers = layers + 1
+                    shp2.Name = Pro_Name & "_" & freeformNum
+                    freeformNum = freeformNum + 1
                 End If
                 ' Lets Excel process messages while a large map is being renamed shape by shape.
                 System.Windows.Forms.Application.DoEvents()
@@ -199,9 +198,9 @@ Partial Public Class DataMapAddin
     ''' The EMF map file name (without .emf) of a D3 region name, or "" when the region has no map
     ''' file. Btn_InsertMap and LoadEMData share this table.
     ''' </summary>
-    Private Function EmfMapName(ByVal Typeval1 As String) As String
+    Private Function EmfMapName(ByVal regionName As String) As String
         Dim ProName, ProValue, Pro_Name As String
-        Select Case Typeval1
+        Select Case regionName
             Case "安徽省"
                 ProName = "安徽省"
                 ProValue = 1
