@@ -292,8 +292,8 @@ var myDrag = new BMapLib.RectangleZoom(map, {
         sheet = ExcelApp.ActiveSheet
         ' Argument 0 is the longitude and argument 1 the latitude, in the order the click script
         ' passes them to geoMAddress.
-        Dim selectedValue As Double = CDbl(CType(e.Arguments, Object())(0))
-        Dim selectedValue2 As Double = CDbl(CType(e.Arguments, Object())(1))
+        Dim lng As Double = CDbl(e.Arguments(0))
+        Dim lat As Double = CDbl(e.Arguments(1))
 
         ' A click event that still reaches here after the toggle is released writes nothing.
         If Btn_MLngLat.Pressed = True Then
@@ -310,7 +310,7 @@ var myDrag = new BMapLib.RectangleZoom(map, {
             If moduleMap.Type_ID = "GA006" Then
                 activRow = ExcelApp.ActiveCell.Row
                 activCol = ExcelApp.ActiveCell.Column
-                ExcelApp.ActiveCell.Value() = CStr(selectedValue) & "," & CStr(selectedValue2)
+                ExcelApp.ActiveCell.Value() = CStr(lng) & "," & CStr(lat)
                 sheet.Cells(activRow, activCol + 1).select
             Else
                 activRow = ExcelApp.ActiveCell.Row
@@ -322,8 +322,8 @@ var myDrag = new BMapLib.RectangleZoom(map, {
                 ' so repeated clicks fill a two-column list.
                 If ExcelApp.ActiveCell.Text = "" And
                     sheet.Cells(activRow, activCol + 1).text = "" Then
-                    ExcelApp.ActiveCell.Value() = selectedValue
-                    sheet.Cells(activRow, activCol + 1).Value() = selectedValue2
+                    ExcelApp.ActiveCell.Value() = lng
+                    sheet.Cells(activRow, activCol + 1).Value() = lat
                 Else
                     MsgBox("相邻两列列单元不为空，有覆盖当前内容的风险，请更换重写选择位置！")
                     Exit Sub
