@@ -74,13 +74,13 @@ Partial Public Class DataMapAddin
         tbl_Format_Load(responseFormat)
     End Sub
     Private Sub tbl_SampleData_Load(SampleStr As String) '绑定sample 暂停
-        Dim TitleDt As JObject = JsonConvert.DeserializeObject(SampleStr)
-        If TitleDt("code").ToString() = 0 Then
+        Dim SampleDt As JObject = JsonConvert.DeserializeObject(SampleStr)
+        If SampleDt("code").ToString() = 0 Then
             ' A data value of null means there is nothing to write.
-            If TitleDt("data").ToString() = "null" Then
+            If SampleDt("data").ToString() = "null" Then
                 Exit Sub
             End If
-            For Each element As JToken In TitleDt("data")
+            For Each element As JToken In SampleDt("data")
                 sheet.Range(element.ToString().Split(":")(0).Replace("""", "")).Value =
                     element.ToString().Split(":")(1).Replace("""", "").Trim() '显示
             Next
@@ -89,42 +89,42 @@ Partial Public Class DataMapAddin
     End Sub
 
     Private Sub tbl_Format_Load(formatStr As String)
-        Dim TitleDt As JObject = JsonConvert.DeserializeObject(formatStr)
+        Dim FormatDt As JObject = JsonConvert.DeserializeObject(formatStr)
         ' An empty response leaves the formats unchanged.
         If formatStr = "" Then
             Exit Sub
         End If
         ' Row 4 is counted only after tbl_Title_Load has written the headers, so the format
         ' request must come after the title loop.
-        Dim xRng As Double = ExcelApp.WorksheetFunction.CountA(sheet.Range("4:4")) '取标头列數
-        If TitleDt("code").ToString() = 0 Then
+        Dim headerCount As Double = ExcelApp.WorksheetFunction.CountA(sheet.Range("4:4")) '取标头列數
+        If FormatDt("code").ToString() = 0 Then
             ' The title range sits in row 1. Replacing "1" gives whole columns ("A1:E1" becomes
             ' "A:E"), and replacing it with "4" gives the header row ("A4:E4").
-            Dim chttitle As String = TitleDt("data")("title").ToString().Replace("""", "")
-            Dim red As String = TitleDt("data")("paramter").ToString().Replace("""", "")
-            Dim width As String = TitleDt("data")("textbox").ToString().Replace("""", "")
-            Dim must As String = TitleDt("data")("required").ToString().Replace("""", "")
-            Dim backDrop As String = TitleDt("data")("nonessential").ToString().Replace("""", "")
+            Dim chttitle As String = FormatDt("data")("title").ToString().Replace("""", "")
+            Dim paramRange As String = FormatDt("data")("paramter").ToString().Replace("""", "")
+            Dim width As String = FormatDt("data")("textbox").ToString().Replace("""", "")
+            Dim must As String = FormatDt("data")("required").ToString().Replace("""", "")
+            Dim backDrop As String = FormatDt("data")("nonessential").ToString().Replace("""", "")
             sheet.Range(chttitle.Replace("1", "")).Font.Name = "Arial"
             ' Column letter from the count of filled header cells in row 4. For example, 5 headers
             ' give Chr(5 + 64) = "E", so the title merges A1:E1. This covers counts 1 to 26 (A to
             ' Z).
-            sheet.Range("A1:" & Chr(xRng + 64) & 1).Merge()
+            sheet.Range("A1:" & Chr(headerCount + 64) & 1).Merge()
             sheet.Range("A1").Font.Size = 16
             sheet.Range("A1").RowHeight = 30
             ' -4108 is xlCenter and -4131 is xlLeft.
             sheet.Range("A1").HorizontalAlignment = -4108
             sheet.Range("A1").Font.FontStyle = "Bold"
-            sheet.Range("A2:" & Chr(xRng + 64) & "2").Interior.Color = 12639424
+            sheet.Range("A2:" & Chr(headerCount + 64) & "2").Interior.Color = 12639424
             sheet.Range("A2").HorizontalAlignment = -4131
             sheet.Range("A2").Font.Size = 10
-            sheet.Range("B2:" & Chr(xRng + 64) & "2").Merge()
+            sheet.Range("B2:" & Chr(headerCount + 64) & "2").Merge()
             sheet.Range("B2").HorizontalAlignment = -4131
             sheet.Range("B2").Font.Size = 10
-            sheet.Range("A3:" & Chr(xRng + 64) & "3").Interior.Color = 14277081
-            sheet.Range("A3:" & Chr(xRng + 64) & "3").Font.Size = 10
-            If red <> "" Then
-                sheet.Range(red).Interior.ColorIndex = 43
+            sheet.Range("A3:" & Chr(headerCount + 64) & "3").Interior.Color = 14277081
+            sheet.Range("A3:" & Chr(headerCount + 64) & "3").Font.Size = 10
+            If paramRange <> "" Then
+                sheet.Range(paramRange).Interior.ColorIndex = 43
             End If
             sheet.Range(chttitle.Replace("1", "4")).Font.Color = &HFFFFFF
             sheet.Range(chttitle.Replace("1", "4")).Font.Bold = True
