@@ -55,10 +55,10 @@ Partial Public Class DataMapAddin
             moduleMap.Type_ID = sheet.Range("B3").Text
             Select Case moduleMap.Type_ID
                 Case "EA001"
-                    Dim ShapeX As Integer
-                    ShapeX = ExcelApp.Selection.ShapeRange.GroupItems.Count
+                    Dim groupCount As Integer
+                    groupCount = ExcelApp.Selection.ShapeRange.GroupItems.Count
                     ' An empty group exits silently without loading data.
-                    If ShapeX = 0 Then Exit Sub
+                    If groupCount = 0 Then Exit Sub
                     LoadSelectEMData(ExcelApp.Selection.name)
             End Select
         Catch ex As Exception
