@@ -235,14 +235,14 @@ Partial Public Class DataMapAddin
     ''' R=255, G=255, B=0, which is "#FFFF00".
     ''' </summary>
     Public Function ExcelColor2HEX(ByVal myColor As Long) As String
-        Dim Tmp1, Tmp2, Tmp3
+        Dim RedNum, GreenNum, BlueNum
         Dim Red1, Green1, Blue1 As String
-        Tmp1 = myColor Mod 256
-        Tmp2 = (myColor \ 256) Mod 256
-        Tmp3 = ((myColor \ 256) \ 256)
-        Red1 = Hex(Tmp1).PadLeft(2, "0"c)
-        Green1 = Hex(Tmp2).PadLeft(2, "0"c)
-        Blue1 = Hex(Tmp3).PadLeft(2, "0"c)
+        RedNum = myColor Mod 256
+        GreenNum = (myColor \ 256) Mod 256
+        BlueNum = ((myColor \ 256) \ 256)
+        Red1 = Hex(RedNum).PadLeft(2, "0"c)
+        Green1 = Hex(GreenNum).PadLeft(2, "0"c)
+        Blue1 = Hex(BlueNum).PadLeft(2, "0"c)
         ExcelColor2HEX = "#" + Red1 + Green1 + Blue1
     End Function
 
