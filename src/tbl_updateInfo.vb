@@ -30,16 +30,16 @@ Public Class tbl_updateInfo
 
             Dim len As Integer = infoLines.Length
 
-            Dim txtTemp As String = ""
+            Dim infoText As String = ""
 
             ' Prepending from the end keeps the source order.
             For i As Integer = len - 1 To 0 Step -1
-                txtTemp = infoLines(i) & vbNewLine & txtTemp
+                infoText = infoLines(i) & vbNewLine & infoText
             Next
 
             Me.Lbl_Version.Text = latestVersion
             Me.Lbl_VersionOld.Text = moduleMap.version
-            Me.TBox_DownloadUrl.Text = txtTemp
+            Me.TBox_DownloadUrl.Text = infoText
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "Datamap For Excel")
         End Try
