@@ -7,8 +7,7 @@ Public Class tbl_updateInfo
 
 
             Dim reader As Xml.XmlReader
-            Dim url As String = "http://updates.example/datamap/version"
-            reader = XmlReader.Create(url)
+            reader = XmlReader.Create("http://updates.example/datamap/version")
 
 
             Dim data As String = ""
@@ -28,12 +27,10 @@ Public Class tbl_updateInfo
 
             Dim infoLines() As String = Split(newInfo, ";")
 
-            Dim len As Integer = infoLines.Length
-
             Dim infoText As String = ""
 
             ' Prepending from the end keeps the source order.
-            For i As Integer = len - 1 To 0 Step -1
+            For i As Integer = infoLines.Length - 1 To 0 Step -1
                 infoText = infoLines(i) & vbNewLine & infoText
             Next
 
