@@ -3,24 +3,24 @@ Imports DevExpress.XtraEditors.Controls
 Public Class ColorSelect
     Public ExcelApp As Microsoft.Office.Interop.Excel.Application = DataMapAddin.CurrentInstance.HostApplication
     Private Sub ColorPick_MapColor_EditValueChanged(sender As Object, e As EventArgs) Handles ColorPick_MapColor.EditValueChanged
-        Dim My As System.Drawing.Color = ColorPick_MapColor.Color
+        Dim pickedColor As System.Drawing.Color = ColorPick_MapColor.Color
 
         ' The fill has no alpha, so transparency is dropped here and only kept in the text.
-        ExcelApp.Selection.Interior.Color = RGB(My.R, My.G, My.B)
-        If My.A = 255 Then
-            ExcelApp.Selection.value = ExcelColor2HEXE(RGB(My.R, My.G, My.B))
+        ExcelApp.Selection.Interior.Color = RGB(pickedColor.R, pickedColor.G, pickedColor.B)
+        If pickedColor.A = 255 Then
+            ExcelApp.Selection.value = ExcelColor2HEXE(RGB(pickedColor.R, pickedColor.G, pickedColor.B))
         Else
             ' Alpha is scaled to 0..1 and rounded, e.g. A=128 gives 0.5.
-            ExcelApp.Selection.value = "rgba(" & My.R & "," & My.G & ", " & My.B & "," & ExcelApp.WorksheetFunction.Round(My.A / 255, 2) & ")"
+            ExcelApp.Selection.value = "rgba(" & pickedColor.R & "," & pickedColor.G & ", " & pickedColor.B & "," & ExcelApp.WorksheetFunction.Round(pickedColor.A / 255, 2) & ")"
         End If
 
     End Sub
     Public Function ExcelColor2HEX(myColor As Long) As String
-        Dim my1, my2, my3
-        my1 = myColor Mod 256
-        my2 = (myColor \ 256) Mod 256
-        my3 = (myColor \ 256) \ 256
-        ExcelColor2HEX = "#" & Hex(my1).PadLeft(2, "0"c) & Hex(my2).PadLeft(2, "0"c) & Hex(my3).PadLeft(2, "0"c)
+        Dim red, green, blue
+        red = myColor Mod 256
+        green = (myColor \ 256) Mod 256
+        blue = (myColor \ 256) \ 256
+        ExcelColor2HEX = "#" & Hex(red).PadLeft(2, "0"c) & Hex(green).PadLeft(2, "0"c) & Hex(blue).PadLeft(2, "0"c)
 
     End Function
     ''' <summary>
@@ -32,7 +32,7 @@ Public Class ColorSelect
 
     End Function
     Private Sub Btn_InCol216_Click(sender As Object, e As EventArgs) Handles Btn_InCol216.Click
-        Dim w As Microsoft.Office.Interop.Excel.Worksheet = ExcelApp.ActiveSheet
+        Dim sheet As Microsoft.Office.Interop.Excel.Worksheet = ExcelApp.ActiveSheet
         Dim rwCount, colCount As Integer
         Dim mRange As Microsoft.Office.Interop.Excel.Range = ExcelApp.Selection
 
@@ -42,7 +42,7 @@ Public Class ColorSelect
             For col = 0 To colCount - 1
                 ' Only the fill is read, so writing a value into the next column does not change
                 ' the color read on the next step.
-                w.Cells(mRange.Row + rw, mRange.Column + col + 1).value = ExcelColor2HEXE(CType(w.Cells(mRange.Row + rw, mRange.Column + col).DisplayFormat.Interior.Color, Long))
+                sheet.Cells(mRange.Row + rw, mRange.Column + col + 1).value = ExcelColor2HEXE(CType(sheet.Cells(mRange.Row + rw, mRange.Column + col).DisplayFormat.Interior.Color, Long))
                 ' Keeps the form responsive while a large selection is processed.
                 Application.DoEvents()
             Next
@@ -63,20 +63,20 @@ Public Class ColorSelect
     ''' gives "#FF8000".
     ''' </summary>
     Public Function ExcelColor2HEXE(myColor As Long) As String
-        Dim my1, my2, my3 As String
-        my1 = Hex(myColor Mod 256)
-        my2 = Hex((myColor \ 256) Mod 256)
-        my3 = Hex((myColor \ 256) \ 256)
+        Dim red, green, blue As String
+        red = Hex(myColor Mod 256)
+        green = Hex((myColor \ 256) Mod 256)
+        blue = Hex((myColor \ 256) \ 256)
         ' Pad each channel to two digits so the code is always six hex characters.
-        If my1.Length = 1 Then my1 = "0" & my1
-        If my2.Length = 1 Then my2 = "0" & my2
-        If my3.Length = 1 Then my3 = "0" & my3
+        If red.Length = 1 Then red = "0" & red
+        If green.Length = 1 Then green = "0" & green
+        If blue.Length = 1 Then blue = "0" & blue
 
-        ExcelColor2HEXE = "#" & my1 & my2 & my3
+        ExcelColor2HEXE = "#" & red & green & blue
 
     End Function
     Private Sub Btn_InExcelCol_Click(sender As Object, e As EventArgs) Handles Btn_InExcelCol.Click
-        Dim w As Microsoft.Office.Interop.Excel.Worksheet = ExcelApp.ActiveSheet
+        Dim sheet As Microsoft.Office.Interop.Excel.Worksheet = ExcelApp.ActiveSheet
         Dim rwCount, colCount As Integer
         Dim mRange As Microsoft.Office.Interop.Excel.Range = ExcelApp.Selection
 
@@ -84,7 +84,7 @@ Public Class ColorSelect
         colCount = mRange.Columns.Count
         For rw = 0 To rwCount - 1
             For col = 0 To colCount - 1
-                w.Cells(mRange.Row + rw, mRange.Column + col + 1).value = w.Cells(mRange.Row + rw, mRange.Column + col).DisplayFormat.Interior.Color
+                sheet.Cells(mRange.Row + rw, mRange.Column + col + 1).value = sheet.Cells(mRange.Row + rw, mRange.Column + col).DisplayFormat.Interior.Color
                 Application.DoEvents()
             Next
             Application.DoEvents()
