@@ -125,7 +125,7 @@ var geom = function(e) {
     End Sub
 
     Private Sub Btn_Search_Click(sender As Object, e As EventArgs) Handles Btn_Search.Click
-        Dim searchInt As String = TBox_Int.Text
+        Dim searchWord As String = TBox_Int.Text
         Dim city As String = TBox_City.Text
         Dim type As String
         ' Index 0 sends a fixed three-category filter joined by '|' instead of its own text.
@@ -136,7 +136,7 @@ var geom = function(e) {
         End If
         numPOI = 0
 
-        If searchInt = "" Then
+        If searchWord = "" Then
             TBox_Info2.Text = "Error:兴趣点不允许为空！"
         ElseIf Not IsNumeric(TBox_Lng.Text) Or Not IsNumeric(TBox_Lat.Text) Then
             TBox_Info2.Text = "Error:中心坐标不允许为空且只允许用数字！"
@@ -161,7 +161,7 @@ var geom = function(e) {
                 ' progress share, so the shares of the final rectangles add up to 1. Each final
                 ' rectangle is fetched in pages of 50 after a random delay of up to 20 s. For
                 ' example, 130 hits make 3 pages.
-                jsStr = "rectanglePoiSearch('" & Replace(Replace(searchInt, "\", "\\"), "'", "\'") & "','" & Replace(Replace(city, "\", "\\"), "'", "\'") & "','" & Replace(Replace(type, "\", "\\"), "'", "\'") & "'," & longLeft & "," & latTop & "," & longRight & "," & latBottom & ");
+                jsStr = "rectanglePoiSearch('" & Replace(Replace(searchWord, "\", "\\"), "'", "\'") & "','" & Replace(Replace(city, "\", "\\"), "'", "\'") & "','" & Replace(Replace(type, "\", "\\"), "'", "\'") & "'," & longLeft & "," & latTop & "," & longRight & "," & latBottom & ");
 function rectanglePoiSearch(searchWord,city,type,x1,y1,x2,y2) {
 	var longLeft = x1 > x2 ? x2 : x1;
 	var longRight = x1 > x2 ? x1 : x2;
