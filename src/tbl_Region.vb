@@ -158,10 +158,10 @@ Public Class tbl_Region
     Private Sub LoadMapList0()
         Dim Rw As Integer = 5
         Try
-            Dim p As String = My.Computer.FileSystem.ReadAllText(FilePath & "\regeions.ini")
+            Dim regionsText As String = My.Computer.FileSystem.ReadAllText(FilePath & "\regeions.ini")
             ' The text must hold a JSON object at the top level. Any other shape fails the JObject
             ' assignment and ends in the Catch.
-            Dim json As JObject = Newtonsoft.Json.JsonConvert.DeserializeObject(p)
+            Dim json As JObject = Newtonsoft.Json.JsonConvert.DeserializeObject(regionsText)
             ' Each top-level key of regeions.ini becomes a country entry. The list is Sorted, so
             ' the keys mix in with 中国.
             For Each child As KeyValuePair(Of String, JToken) In json
@@ -208,15 +208,15 @@ Public Class tbl_Region
             End If
             If Rw0 > 4 Then
                 ' OK clears the old names, and Cancel abandons the fill with column A untouched.
-                Dim k0 = MsgBox("当前A列（从第5行开始，包含数据，是否清空当前内容？", vbOKCancel, "Datamap For Excel")
-                If k0 = vbOK Then
+                Dim answer = MsgBox("当前A列（从第5行开始，包含数据，是否清空当前内容？", vbOKCancel, "Datamap For Excel")
+                If answer = vbOK Then
                     Sheet.Range("A5:A" & Rw0).ClearContents()
                 Else
                     Exit Sub
                 End If
             End If
-            Dim p As String = My.Computer.FileSystem.ReadAllText(FilePath & "\regeions.ini")
-            Dim json As JObject = Newtonsoft.Json.JsonConvert.DeserializeObject(p)
+            Dim regionsText As String = My.Computer.FileSystem.ReadAllText(FilePath & "\regeions.ini")
+            Dim json As JObject = Newtonsoft.Json.JsonConvert.DeserializeObject(regionsText)
             ' If strcommonParamter is not a top-level key, json(...) gives Nothing and the loop
             ' throws. The Catch below reports that in a message box.
             For Each child In json(strcommonParamter)
@@ -238,7 +238,7 @@ Public Class tbl_Region
         ' X 960, Y 240. This needs StartPosition Manual.
         Me.Location = New Point(iScreenWidth / 2, 240)
         Sheet = ExcelApp.ActiveSheet
-        Dim s As String = Sheet.Range("D3").Text
+        Dim savedArea As String = Sheet.Range("D3").Text
         '确保当前的工作表是符合要求的
         If Sheet.Range("B3").Text = "" Then
             MsgBox("找不到数据模板ID", vbOKOnly, "Datamap For Excel")
@@ -258,11 +258,11 @@ Public Class tbl_Region
             End If
             Call LoadMapList0()
             Lbl_Selected.Text = strcommonParamter
-            If s = "" Then
-            ElseIf Asc(Strings.Left(s, 1)) >= Asc("A") Then
+            If savedArea = "" Then
+            ElseIf Asc(Strings.Left(savedArea, 1)) >= Asc("A") Then
                 ' Setting Text raises ComBox_MapType's SelectedIndexChanged, which can write D3
                 ' again.
-                Me.ComBox_MapType.Text = s
+                Me.ComBox_MapType.Text = savedArea
                 Me.ComBox_MapTypeQ.Enabled = False
                 Me.ComBox_MapTypeC.Enabled = False
             Else
