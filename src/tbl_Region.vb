@@ -169,8 +169,7 @@ Public Class tbl_Region
                 Rw = Rw + 1
             Next
         Catch ex As Exception
-            Dim s As String = "Error: " & vbCrLf & ex.Message
-            MsgBox(s, vbOKOnly, "DataMap For Excel")
+            MsgBox("Error: " & vbCrLf & ex.Message, vbOKOnly, "DataMap For Excel")
         End Try
     End Sub
 
@@ -226,8 +225,7 @@ Public Class tbl_Region
                 Rw = Rw + 1
             Next
         Catch ex As Exception
-            Dim s As String = "Error:  " & vbCrLf & ex.Message
-            MsgBox(s, vbOKOnly, "DataMap For Excel")
+            MsgBox("Error:  " & vbCrLf & ex.Message, vbOKOnly, "DataMap For Excel")
         End Try
     End Sub
 
