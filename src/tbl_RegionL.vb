@@ -11,21 +11,21 @@ Public Class tbl_RegionL
         TBox_BoderWidth.Text = TBar_BoderWidth.Value
     End Sub
     Private Sub ColorPick_Colorborder_EditValueChanged(sender As Object, e As EventArgs) Handles ColorPick_Colorborder.EditValueChanged
-        Dim tempcolor As Color = Me.ColorPick_Colorborder.Color
+        Dim borderColor As Color = Me.ColorPick_Colorborder.Color
         ' Opaque colours become hex. Any other colour becomes CSS rgba with alpha rounded to two
         ' places, so A=128 gives 0.5.
-        If tempcolor.A = 255 Then
-            Tbox_Colorborder.Text = ExcelColor2HEX(RGB(tempcolor.R, tempcolor.G, tempcolor.B)) '颜色结果为RGB颜色(R, G, B)
+        If borderColor.A = 255 Then
+            Tbox_Colorborder.Text = ExcelColor2HEX(RGB(borderColor.R, borderColor.G, borderColor.B)) '颜色结果为RGB颜色(R, G, B)
         Else
-            Tbox_Colorborder.Text = "rgba(" & tempcolor.R & "," & tempcolor.G & ", " & tempcolor.B & "," & ExcelApp.WorksheetFunction.Round(tempcolor.A / 255, 2) & ")"
+            Tbox_Colorborder.Text = "rgba(" & borderColor.R & "," & borderColor.G & ", " & borderColor.B & "," & ExcelApp.WorksheetFunction.Round(borderColor.A / 255, 2) & ")"
         End If
     End Sub
     Private Sub ColorPick_Background_EditValueChanged(sender As Object, e As EventArgs) Handles ColorPick_Background.EditValueChanged
-        Dim tempcolor As Color = Me.ColorPick_Background.Color
-        If tempcolor.A = 255 Then
-            Tbox_Colorbackground.Text = ExcelColor2HEX(RGB(tempcolor.R, tempcolor.G, tempcolor.B)) '颜色结果为RGB颜色(R, G, B)
+        Dim backgroundColor As Color = Me.ColorPick_Background.Color
+        If backgroundColor.A = 255 Then
+            Tbox_Colorbackground.Text = ExcelColor2HEX(RGB(backgroundColor.R, backgroundColor.G, backgroundColor.B)) '颜色结果为RGB颜色(R, G, B)
         Else
-            Tbox_Colorbackground.Text = "rgba(" & tempcolor.R & "," & tempcolor.G & ", " & tempcolor.B & "," & ExcelApp.WorksheetFunction.Round(tempcolor.A / 255, 2) & ")"
+            Tbox_Colorbackground.Text = "rgba(" & backgroundColor.R & "," & backgroundColor.G & ", " & backgroundColor.B & "," & ExcelApp.WorksheetFunction.Round(backgroundColor.A / 255, 2) & ")"
         End If
     End Sub
 
