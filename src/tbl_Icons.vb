@@ -66,7 +66,7 @@ Public Class tbl_Icons
                 ClearCache = False
             End Try
             If ClearCache Then
-                EO.WebEngine.Engine.CleanUpCacheFolders(CType(2, EO.WebEngine.CacheFolderCleanUpPolicy))
+                EO.WebEngine.Engine.CleanUpCacheFolders(EO.WebEngine.CacheFolderCleanUpPolicy.AllPossible)
                 SaveSetting("DataMap", "default", "ClearCache", False)
                 ClearCache = False
             End If
