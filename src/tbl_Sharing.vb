@@ -54,8 +54,8 @@ Public Class tbl_Sharing
                 WebBrowser = (TryCast(DataMapAddin.CurrentInstance.MPCollectionItem.TaskPaneInstance, mapPane)).WebBrowser
             End If
 
-            Dim datjs As String = WebBrowser.EvalScript("getPropertyStr();")
-            If IsNothing(datjs) Then
+            Dim propertyStr As String = WebBrowser.EvalScript("getPropertyStr();")
+            If IsNothing(propertyStr) Then
                 Exit Sub
             End If
 
@@ -86,7 +86,7 @@ Public Class tbl_Sharing
                 TotleColumn = Asc(lastColumn.ToUpper) - 64
             End If
             Dim rngstr As String = "A5:" & lastColumn & lastLine
-            Dim rng = Sheet.Range(rngstr).Value
+            Dim cellValues = Sheet.Range(rngstr).Value
             Dim strData = ""
             DataMapAddin.CurrentInstance.processWin = New processWin
             DataMapAddin.CurrentInstance.processWin.Show()
@@ -94,11 +94,11 @@ Public Class tbl_Sharing
             DataMapAddin.CurrentInstance.processWin.ProgressBar.Minimum = 0
             DataMapAddin.CurrentInstance.processWin.ProgressBar.Maximum = lastLine - 4
             For i As Integer = 1 To lastLine - 4 '行
-                Dim str = ""
+                Dim rowStr = ""
                 For j As Integer = 1 To TotleColumn '列
-                    str = str & ",'" & Replace(Replace(Sheet.Range(Chr(64 + j) & "4").Text & "", "\", "\\"), "'", "\'") & "':'" & Replace(Replace(rng(i, j) & "", "\", "\\"), "'", "\'") & "'"
+                    rowStr = rowStr & ",'" & Replace(Replace(Sheet.Range(Chr(64 + j) & "4").Text & "", "\", "\\"), "'", "\'") & "':'" & Replace(Replace(cellValues(i, j) & "", "\", "\\"), "'", "\'") & "'"
                 Next
-                strData = strData & ",{" & Strings.Right(str, Len(str) - 1) & "}"
+                strData = strData & ",{" & Strings.Right(rowStr, Len(rowStr) - 1) & "}"
                 DataMapAddin.CurrentInstance.processWin.ProgressBar.Value = i
                 Application.DoEvents()
             Next
@@ -134,7 +134,7 @@ Public Class tbl_Sharing
 """ & "pubCreatePerson" & """: " & JsonConvert.ToString(UserID) & ",
 """ & "templateId" & """: " & JsonConvert.ToString(Type_ID) & ",
 """ & "data" & """: " & JsonConvert.ToString(strData) & ",
-""" & "property" & """: " & JsonConvert.ToString("var pm = '" & Replace(Replace(parameterValue, "\", "\\"), "'", "\'") & "'; " & symbolStr & colorStr & themeListEx & image64Str & datjs.Replace("""", "dqMakr")) & "}"
+""" & "property" & """: " & JsonConvert.ToString("var pm = '" & Replace(Replace(parameterValue, "\", "\\"), "'", "\'") & "'; " & symbolStr & colorStr & themeListEx & image64Str & propertyStr.Replace("""", "dqMakr")) & "}"
             DataMapAddin.CurrentInstance.processWin.Close()
             '上传服务器
             postStr(Type_ID, shareStr, "shareStr", "templateshare")
@@ -170,13 +170,13 @@ Public Class tbl_Sharing
     Private Function functionStr(ByVal ID As String) As String
         Dim myReq As HttpWebRequest = DirectCast(WebRequest.Create("https://share.example/dmapapi/templatefunction/info/" & ID), HttpWebRequest)
         Dim StrRd As StreamReader = New StreamReader(myReq.GetResponse().GetResponseStream())
-        Dim Str As String = StrRd.ReadToEnd()
+        Dim responseText As String = StrRd.ReadToEnd()
         StrRd.Close()
         Dim code As String
         Dim lastColumn As String
         Dim parameter As String
         Dim codeStr As String
-        Dim jo As JObject = DirectCast(JsonConvert.DeserializeObject(Str), JObject)
+        Dim jo As JObject = DirectCast(JsonConvert.DeserializeObject(responseText), JObject)
         code = jo("code").ToString
         If code = 0 Then
             lastColumn = jo("data")("lastColumn").ToString.Replace("""", "")
