@@ -15,7 +15,7 @@ Public Class tbl_Sharing
         InitializeComponent()
         EO.WebBrowser.Runtime.AddLicense("YOUR_EO_WEBBROWSER_LICENSE_KEY")
         If loginStatus = True Then
-            WebView_Sharing.RegisterJSExtensionFunction("callSharing", New EO.WebBrowser.JSExtInvokeHandler(AddressOf WebView_JScall_DATATPID))
+            WebView_Sharing.RegisterJSExtensionFunction("callSharing", New EO.WebBrowser.JSExtInvokeHandler(AddressOf WebView_JScallSharing))
             WebView_Sharing.Url = "https://share.example/dmapapi/share/list/" & UserID
         End If
     End Sub
@@ -24,7 +24,7 @@ Public Class tbl_Sharing
         e.Menu.Items.Clear()
     End Sub
 
-    Private Sub WebView_JScall_DATATPID(sender As Object, e As EO.WebBrowser.JSExtInvokeArgs)
+    Private Sub WebView_JScallSharing(sender As Object, e As EO.WebBrowser.JSExtInvokeArgs)
         Try
             If IsEditing() = True Then
                 MsgBox("当Excel单元格处于编辑状态，无法执行操作！", MsgBoxStyle.OkOnly, "DataMap For Excel")
