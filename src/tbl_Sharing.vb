@@ -189,8 +189,7 @@ Public Class tbl_Sharing
     End Function
 
     Private Function IsEditing() As Boolean
-        Dim flag = DataMapAddin.CurrentInstance.GetRibbonControlEnabled("FileNewDefault")
-        Return Not flag
+        Return Not DataMapAddin.CurrentInstance.GetRibbonControlEnabled("FileNewDefault")
     End Function
 
     Private Sub tbl_Sharing_Load(sender As Object, e As EventArgs) Handles Me.Load
