@@ -55,9 +55,9 @@ Public Class mapWin
         End Try
     End Sub
     Private Sub mapWin_Load(sender As Object, e As EventArgs) Handles Me.Load
-        Dim y As Integer = Screen.PrimaryScreen.Bounds.Width
-        Dim z As Integer = Screen.PrimaryScreen.Bounds.Height
-        Me.Location = New Point(y / 2, 240)
+        Dim screenWidth As Integer = Screen.PrimaryScreen.Bounds.Width
+        Dim screenHeight As Integer = Screen.PrimaryScreen.Bounds.Height
+        Me.Location = New Point(screenWidth / 2, 240)
         AddHandler WebBrowser.BeforeContextMenu, AddressOf Me.WebView_BeforeContextMenu
     End Sub
 End Class
