@@ -1,4 +1,5 @@
 ' Stand-in for Microsoft.Office.Interop.Excel (the host program Excel): the sheet's shapes, pictures inserted from EMF files, groups of freeforms and text boxes, and shape selections.
+Imports System.Drawing.Imaging
 
 Namespace Microsoft.Office.Interop.Excel
 
@@ -324,16 +325,16 @@ Namespace Microsoft.Office.Interop.Excel
         ' the EMR_EXTTEXTOUTW records (their text) of an EMF file, in file order; Nothing when the
         ' bytes are no EMF (no EMR_HEADER with the " EMF" signature).
         Private Shared Function EmfMembers(bytes() As Byte) As List(Of String)
-            If bytes.Length < 44 OrElse BitConverter.ToUInt32(bytes, 0) <> 1 OrElse BitConverter.ToUInt32(bytes, 40) <> &H464D4520UI Then Return Nothing
+            If bytes.Length < 44 OrElse BitConverter.ToUInt32(bytes, 0) <> EmfPlusRecordType.EmfHeader OrElse BitConverter.ToUInt32(bytes, 40) <> &H464D4520UI Then Return Nothing
             Dim members As New List(Of String)
             Dim pos As Long = 0
             While pos + 8 <= bytes.Length
                 Dim recordType As UInteger = BitConverter.ToUInt32(bytes, CInt(pos))
                 Dim recordSize As UInteger = BitConverter.ToUInt32(bytes, CInt(pos) + 4)
-                If recordType = 14 OrElse recordSize < 8 Then Exit While
-                If recordType = 3 OrElse recordType = 8 OrElse recordType = 86 OrElse recordType = 91 Then members.Add(Nothing)
+                If recordType = EmfPlusRecordType.EmfEof OrElse recordSize < 8 Then Exit While
+                If recordType = EmfPlusRecordType.EmfPolygon OrElse recordType = EmfPlusRecordType.EmfPolyPolygon OrElse recordType = EmfPlusRecordType.EmfPolygon16 OrElse recordType = EmfPlusRecordType.EmfPolyPolygon16 Then members.Add(Nothing)
                 ' EMRTEXT: the character count at 44 and the UTF-16 string's offset at 48.
-                If recordType = 84 Then members.Add(System.Text.Encoding.Unicode.GetString(bytes, CInt(pos + BitConverter.ToUInt32(bytes, CInt(pos) + 48)), 2 * BitConverter.ToInt32(bytes, CInt(pos) + 44)))
+                If recordType = EmfPlusRecordType.EmfExtTextOutW Then members.Add(System.Text.Encoding.Unicode.GetString(bytes, CInt(pos + BitConverter.ToUInt32(bytes, CInt(pos) + 48)), 2 * BitConverter.ToInt32(bytes, CInt(pos) + 44)))
                 pos += recordSize
             End While
             Return members
