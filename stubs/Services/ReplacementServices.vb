@@ -107,13 +107,13 @@ Public NotInheritable Class ReplacementServices
 
     Private Shared Sub Answer(state As Object)
         Dim context As HttpListenerContext = state
-        Dim status As Integer = 200
+        Dim status As Integer = HttpStatusCode.OK
         Dim type As String = "application/json"
         Dim body As String
         Try
             body = Route(context.Request, status, type)
         Catch ex As Exception
-            status = 500
+            status = HttpStatusCode.InternalServerError
             type = "text/plain"
             body = ex.Message
         End Try
@@ -170,7 +170,7 @@ Public NotInheritable Class ReplacementServices
 
         If pathPart = "/v3/config/district" Then Return District(QueryValue(query, "keywords"))
 
-        status = 404
+        status = HttpStatusCode.NotFound
         type = "text/plain"
         Return "Not found: " & pathPart
     End Function
