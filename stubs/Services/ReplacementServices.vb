@@ -26,13 +26,6 @@ Public NotInheritable Class ReplacementServices
     ''' <summary>The share bodies POSTed to templateshare/share, oldest first.</summary>
     Public Shared ReadOnly Shares As New List(Of String)
 
-    ''' <summary>The server's address, for example http://127.0.0.1:40123/ ; Nothing while stopped.</summary>
-    Public Shared ReadOnly Property BaseUrl As String
-        Get
-            Return baseUrlValue
-        End Get
-    End Property
-
     ''' <summary>Starts the server on a free port and points the hosts listed in data\hosts.txt at it.</summary>
     Public Shared Sub Start()
         SyncLock gate
