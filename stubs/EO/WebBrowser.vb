@@ -19,13 +19,13 @@ Namespace Global.EO.WebBrowser
         Inherits EventArgs
     End Class
 
-    Public Class WebViewMenu
+    Public Class Menu
         Public ReadOnly Property Items As New List(Of Object)
     End Class
 
     Public Class BeforeContextMenuEventArgs
         Inherits EventArgs
-        Public ReadOnly Property Menu As New WebViewMenu
+        Public ReadOnly Property Menu As New Menu
     End Class
 
     Public Class Runtime
