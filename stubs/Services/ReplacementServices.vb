@@ -26,13 +26,6 @@ Public NotInheritable Class ReplacementServices
     ''' <summary>The share bodies POSTed to templateshare/share, oldest first.</summary>
     Public Shared ReadOnly Shares As New List(Of String)
 
-    ''' <summary>The server's address, for example http://127.0.0.1:40123/ ; Nothing while stopped.</summary>
-    Public Shared ReadOnly Property BaseUrl As String
-        Get
-            Return baseUrlValue
-        End Get
-    End Property
-
     ''' <summary>Starts the server on a free port and points the hosts listed in data\hosts.txt at it.</summary>
     Public Shared Sub Start()
         SyncLock gate
@@ -107,13 +100,13 @@ Public NotInheritable Class ReplacementServices
 
     Private Shared Sub Answer(state As Object)
         Dim context As HttpListenerContext = state
-        Dim status As Integer = 200
+        Dim status As Integer = HttpStatusCode.OK
         Dim type As String = "application/json"
         Dim body As String
         Try
             body = Route(context.Request, status, type)
         Catch ex As Exception
-            status = 500
+            status = HttpStatusCode.InternalServerError
             type = "text/plain"
             body = ex.Message
         End Try
@@ -170,7 +163,7 @@ Public NotInheritable Class ReplacementServices
 
         If pathPart = "/v3/config/district" Then Return District(QueryValue(query, "keywords"))
 
-        status = 404
+        status = HttpStatusCode.NotFound
         type = "text/plain"
         Return "Not found: " & pathPart
     End Function
