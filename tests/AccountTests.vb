@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Reflection
 
-' F01–F10: the Login form (Btn_Profile), driven as the host does, with the replacement services
+' The Login form (Btn_Profile), driven as the host does, with the replacement services
 ' running (the account service refuses); and the rules they rest on.
 Public Class AccountTests
     Friend Const Refusal As String = "本地替代服务不受理账户与授权请求，一律拒绝"
@@ -127,7 +127,7 @@ Public Class AccountTests
         Assert.Equal(Refusal, info)
     End Sub
 
-    ' F05 then F06; "release again" without a folder refuses first.
+    ' The folder chosen, then its files released again; "release again" without a folder refuses first.
     <Fact>
     Public Sub ResourceFolder_ChosenThenReleasedAgain()
         Dim folder = Path.Combine(Path.GetTempPath(), "datamap-res-" & Guid.NewGuid().ToString("N"))
@@ -160,7 +160,7 @@ Public Class AccountTests
         End Try
     End Sub
 
-    ' F07, and the form showing the saved settings when it opens again.
+    ' The speeds and picture size saved, and the form showing the saved settings when it opens again.
     <Fact>
     Public Sub SpeedsAndPictureSize_SavedAndShownOnOpening()
         Dim shown = "", saved = ""
@@ -262,7 +262,7 @@ Public Class AccountTests
     End Sub
 End Class
 
-' F11–F14: register and ResetPWD, opened from Login; the service refuses.
+' register and ResetPWD, opened from Login; the service refuses.
 Public Class RegisterAndResetTests
 
     ' Opens Login through Btn_Profile and presses the button that opens the form (modeless).

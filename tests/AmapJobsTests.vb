@@ -1,6 +1,6 @@
 Imports Excel = Microsoft.Office.Interop.Excel
 
-' T01, T03, T05, T07–T17: the AMap routines Btn_CarryOut dispatches (GA001–GA006, GB001–GB006, GC001,
+' The AMap routines Btn_CarryOut dispatches (GA001–GA006, GB001–GB006, GC001,
 ' GC002), run behind the sign-in check, with the page's part played by calling the registered functions.
 Public Class AmapJobsTests
     Implements IDisposable

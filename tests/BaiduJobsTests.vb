@@ -1,4 +1,4 @@
-' T02 BA001, T04 BA002, T06 BA003, T18–T22 BB001–BB005, T23 BC001: the Baidu jobs, run behind the
+' BA001, BA002, BA003, BB001–BB005, BC001: the Baidu jobs, run behind the
 ' sign-in check, with the page's part played through the registered callbacks.
 Public Class BaiduJobsTests
 

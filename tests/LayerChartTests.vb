@@ -1,7 +1,7 @@
 Imports System.Drawing.Imaging
 Imports System.IO
 
-' T24 Type_VIEW (data layer), T25 Type_CHART (eCharts chart), geoCell with Btn_Tracert (R27's
+' Type_VIEW (data layer), Type_CHART (eCharts chart), geoCell with Btn_Tracert (its
 ' map→sheet direction), and functionStr, which fetches their template code.
 Public Class LayerChartTests
 

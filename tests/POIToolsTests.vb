@@ -1,4 +1,4 @@
-' F18–F21: the POI tool that GC002 opens: picking the centre, the zoom and range sliders, the
+' The POI tool that GC002 opens: picking the centre, the zoom and range sliders, the
 ' rectangle-split search, and its geoPOI batches and geoPOInum progress.
 Public Class POIToolsTests
     Implements IDisposable

@@ -1,4 +1,4 @@
-' F15–F17 ColorSelect, F22–F23 tbl_Region, F24 tbl_RegionL, F25 tbl_Icons.
+' ColorSelect, tbl_Region, tbl_RegionL, tbl_Icons.
 Imports System.IO
 
 Public Class RegionColorIconTests

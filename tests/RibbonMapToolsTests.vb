@@ -1,8 +1,8 @@
 Imports System.Reflection
 Imports AddinExpress.MSO
 
-' R02–R04, R10–R15, R17–R22 and R27: the mode radio group, the pane and the floating window
-' (mapPane, mapWin: F30), and the map tools, clicked on the ribbon as a user does.
+' The mode radio group, the pane and the floating window
+' (mapPane, mapWin), and the map tools, clicked on the ribbon as a user does.
 Public Class RibbonMapToolsTests
     Implements IDisposable
 

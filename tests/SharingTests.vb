@@ -1,7 +1,7 @@
 Imports Newtonsoft.Json.Linq
 Imports DataMap.Services
 
-' F26 (the share list page) and F27 (publish the sheet as a share) in tbl_Sharing, opened by
+' The share list page and publishing the sheet as a share in tbl_Sharing, opened by
 ' Btn_Sharing; behind the sign-in check, so the tests set the state it would leave.
 Public Class SharingTests
 

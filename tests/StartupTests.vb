@@ -1,4 +1,4 @@
-' R01: ThisAddIn_Startup, run as the host loads the add-in.
+' ThisAddIn_Startup, run as the host loads the add-in.
 Public Class StartupTests
 
     <Fact>

@@ -1,4 +1,4 @@
-' R05–R08, R23, R25, R26: data templates, sample data, clearing, re-formatting, and the embedded EMF map.
+' Data templates, sample data, clearing, re-formatting, and the embedded EMF map.
 Imports System.IO
 Imports Excel = Microsoft.Office.Interop.Excel
 

@@ -1,4 +1,4 @@
-' F28 tbl_Purchase (Btn_Purchase) and F29 tbl_updateInfo (Btn_NewVersion), opened modally as the
+' tbl_Purchase (Btn_Purchase) and tbl_updateInfo (Btn_NewVersion), opened modally as the
 ' ribbon does, with the replacement update service running.
 Public Class UpdateAndPurchaseTests
 

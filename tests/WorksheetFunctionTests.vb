@@ -1,4 +1,4 @@
-' X1–X2: gisFormula's worksheet functions STR_SPLIT and STR_SPLITNUM, as Excel calls them through
+' gisFormula's worksheet functions STR_SPLIT and STR_SPLITNUM, as Excel calls them through
 ' the XLL module; behind the sign-in check the test sets loginStatus itself.
 Public Class WorksheetFunctionTests
 
