@@ -1,9 +1,9 @@
-' A1, A7: the parts the add-in called but did not have: AboutBox, the Tracert selection handler,
-' LoadSelectEMData (R24) and LoadEMData (Btn_CarryOut in Embed mode).
+' AboutBox, the Tracert selection handler, and colouring an inserted map: LoadSelectEMData
+' (Btn_d2emp) and LoadEMData (Btn_CarryOut in Embed mode).
 Imports AddinExpress.MSO
 Imports Excel = Microsoft.Office.Interop.Excel
 
-Public Class MissingPartsTests
+Public Class AboutTracertAndInsertedMapTests
 
     <Fact>
     Public Sub About_ShowsNameAndVersion()
