@@ -42,25 +42,25 @@ Public Module Addin
     ' EMR_EXTTEXTOUTW record with the text; EMR_EOF.
     Public Function Emf(ParamArray members As String()) As Byte()
         Using stream As New IO.MemoryStream(), w As New IO.BinaryWriter(stream)
-            For Each v In {1, 88, 0, 0, 30, 30, 0, 0, 800, 800, &H464D4520, &H10000, 0, members.Length + 2, 1, 0, 0, 0, 1024, 768, 320, 240}
+            For Each v In {Imaging.EmfPlusRecordType.EmfHeader, 88, 0, 0, 30, 30, 0, 0, 800, 800, &H464D4520, &H10000, 0, members.Length + 2, 1, 0, 0, 0, 1024, 768, 320, 240}
                 w.Write(v)
             Next
             For Each label In members
                 If label Is Nothing Then
-                    w.Write(86) : w.Write(40) : w.Write(0) : w.Write(0) : w.Write(30) : w.Write(30) : w.Write(3)
+                    w.Write(Imaging.EmfPlusRecordType.EmfPolygon16) : w.Write(40) : w.Write(0) : w.Write(0) : w.Write(30) : w.Write(30) : w.Write(3)
                     For Each v As Short In {0, 0, 30, 0, 10, 30}
                         w.Write(v)
                     Next
                 Else
                     Dim chars = Text.Encoding.Unicode.GetBytes(label), size = 76 + ((chars.Length + 3) \ 4) * 4
-                    For Each v In {84, size, 0, 0, 30, 30, 1, 0, 0, 10, 10, label.Length, 76, 0, 0, 0, 30, 30, 0}
+                    For Each v In {Imaging.EmfPlusRecordType.EmfExtTextOutW, size, 0, 0, 30, 30, 1, 0, 0, 10, 10, label.Length, 76, 0, 0, 0, 30, 30, 0}
                         w.Write(v)
                     Next
                     w.Write(chars)
                     w.Write(New Byte(size - 77 - chars.Length) {})
                 End If
             Next
-            For Each v In {14, 20, 0, 16, 20}
+            For Each v In {Imaging.EmfPlusRecordType.EmfEof, 20, 0, 16, 20}
                 w.Write(v)
             Next
             stream.Position = 48
