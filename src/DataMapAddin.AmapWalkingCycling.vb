@@ -14,17 +14,17 @@ Partial Public Class DataMapAddin
 
     Private Sub Type_GB003(ByVal showStatus As Boolean, ByVal rowNum As Integer)
         Dim Script As String = ""
-        Dim Olng As Object, Olat As Object, Dlng As Object, Dlat As Object
+        Dim lng1 As Object, lat1 As Object, lng2 As Object, lat2 As Object
         If showStatus Then
-            Olng = sheet.Range("B" & rowNum).Text
-            Olat = sheet.Range("C" & rowNum).Text
-            Dlng = sheet.Range("F" & rowNum).Text
-            Dlat = sheet.Range("G" & rowNum).Text
+            lng1 = sheet.Range("B" & rowNum).Text
+            lat1 = sheet.Range("C" & rowNum).Text
+            lng2 = sheet.Range("F" & rowNum).Text
+            lat2 = sheet.Range("G" & rowNum).Text
             ' Status mode shows only this one row. clearMap removes the previous route, and
             ' passing map makes the plugin draw the result.
             Script = "map.clearMap();
                         var walking = new AMap.Walking({map: map});
-                        walking.search([" & ToJsLiteral(Olng) & "," & ToJsLiteral(Olat) & "],[" & ToJsLiteral(Dlng) & "," & ToJsLiteral(Dlat) & "]); "
+                        walking.search([" & ToJsLiteral(lng1) & "," & ToJsLiteral(lat1) & "],[" & ToJsLiteral(lng2) & "," & ToJsLiteral(lat2) & "]); "
             WebBrowser.EvalScript(Script)
             Exit Sub
         End If
@@ -33,17 +33,17 @@ Partial Public Class DataMapAddin
         WebBrowser.RegisterJSExtensionFunction("geoDistance", New JSExtInvokeHandler(AddressOf WebView_JSgeoDistance))
         For i As Integer = 5 To DataNum
             Try
-                Olng = sheet.Range("B" & i).Text
-                Olat = sheet.Range("C" & i).Text
-                Dlng = sheet.Range("F" & i).Text
-                Dlat = sheet.Range("G" & i).Text
-                If Not IsNumeric(Olng) Or Not IsNumeric(Olat) Or Not IsNumeric(Dlng) Or Not IsNumeric(Dlat) Then
+                lng1 = sheet.Range("B" & i).Text
+                lat1 = sheet.Range("C" & i).Text
+                lng2 = sheet.Range("F" & i).Text
+                lat2 = sheet.Range("G" & i).Text
+                If Not IsNumeric(lng1) Or Not IsNumeric(lat1) Or Not IsNumeric(lng2) Or Not IsNumeric(lat2) Then
                     sheet.Range("N" & i).Value = "Lng or Lat is not Numeric,"
                 ElseIf sheet.Range("J" & i).Text = "" Then
                     sheet.Range("N" & i).Value = "Send"
                     Script = "
                         var walking = new AMap.Walking();
-                        walking.search([" & ToJsLiteral(Olng) & "," & ToJsLiteral(Olat) & "],[" & ToJsLiteral(Dlng) & "," & ToJsLiteral(Dlat) & "], function(status, result) {
+                        walking.search([" & ToJsLiteral(lng1) & "," & ToJsLiteral(lat1) & "],[" & ToJsLiteral(lng2) & "," & ToJsLiteral(lat2) & "], function(status, result) {
                         if (status === 'complete' && result.info === 'OK') {
                         geoDistance(" & i & ",result.routes[0].distance,result.routes[0].time,'','','完成');
                         };
@@ -71,32 +71,32 @@ Partial Public Class DataMapAddin
 
     Private Sub Type_GB004(ByVal showStatus As Boolean, ByVal rowNum As Integer)
         Dim Script As String = ""
-        Dim Olng As Object, Olat As Object, Dlng As Object, Dlat As Object
+        Dim lng1 As Object, lat1 As Object, lng2 As Object, lat2 As Object
         If showStatus Then
-            Olng = sheet.Range("B" & rowNum).Text
-            Olat = sheet.Range("C" & rowNum).Text
-            Dlng = sheet.Range("F" & rowNum).Text
-            Dlat = sheet.Range("G" & rowNum).Text
+            lng1 = sheet.Range("B" & rowNum).Text
+            lat1 = sheet.Range("C" & rowNum).Text
+            lng2 = sheet.Range("F" & rowNum).Text
+            lat2 = sheet.Range("G" & rowNum).Text
             Script = "map.clearMap();
                         var riding = new AMap.Riding({map: map,policy: " & ToJsLiteral(sheet.Range("D3").Text) & "});
-                        riding.search([" & ToJsLiteral(Olng) & "," & ToJsLiteral(Olat) & "],[" & ToJsLiteral(Dlng) & "," & ToJsLiteral(Dlat) & "]); "
+                        riding.search([" & ToJsLiteral(lng1) & "," & ToJsLiteral(lat1) & "],[" & ToJsLiteral(lng2) & "," & ToJsLiteral(lat2) & "]); "
             WebBrowser.EvalScript(Script)
             Exit Sub
         End If
         WebBrowser.RegisterJSExtensionFunction("geoDistance", New JSExtInvokeHandler(AddressOf WebView_JSgeoDistance))
         For i As Integer = 5 To DataNum
             Try
-                Olng = sheet.Range("B" & i).Text
-                Olat = sheet.Range("C" & i).Text
-                Dlng = sheet.Range("F" & i).Text
-                Dlat = sheet.Range("G" & i).Text
-                If Not IsNumeric(Olng) Or Not IsNumeric(Olat) Or Not IsNumeric(Dlng) Or Not IsNumeric(Dlat) Then
+                lng1 = sheet.Range("B" & i).Text
+                lat1 = sheet.Range("C" & i).Text
+                lng2 = sheet.Range("F" & i).Text
+                lat2 = sheet.Range("G" & i).Text
+                If Not IsNumeric(lng1) Or Not IsNumeric(lat1) Or Not IsNumeric(lng2) Or Not IsNumeric(lat2) Then
                     sheet.Range("N" & i).Value = "Lng or Lat is not Numeric,"
                 ElseIf sheet.Range("J" & i).Text = "" Then
                     sheet.Range("N" & i).Value = "Send"
                     Script = "
                         var riding = new AMap.Riding({policy: " & ToJsLiteral(sheet.Range("D3").Text) & "});
-                        riding.search([" & ToJsLiteral(Olng) & "," & ToJsLiteral(Olat) & "],[" & ToJsLiteral(Dlng) & "," & ToJsLiteral(Dlat) & "], function(status, result) {
+                        riding.search([" & ToJsLiteral(lng1) & "," & ToJsLiteral(lat1) & "],[" & ToJsLiteral(lng2) & "," & ToJsLiteral(lat2) & "], function(status, result) {
                         if (status === 'complete' && result.info === 'OK') {
                         geoDistance(" & i & ",result.routes[0].distance,result.routes[0].time,'','','完成');
                         };

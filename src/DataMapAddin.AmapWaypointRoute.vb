@@ -13,15 +13,15 @@ Partial Public Class DataMapAddin
         Dim waypoints, lineColor, waypointMarkers As String
         Dim lngPath As String = ""
         Dim waypointCount As Integer
-        Dim Olng, Olat, Dlng, Dlat, waypointCells As Object
+        Dim lng1, lat1, lng2, lat2, waypointCells As Object
         Dim i As Integer
 
         If showStatus Then
             'single point
-            Olng = sheet.Range("C" & rowNum).Text
-            Olat = sheet.Range("D" & rowNum).Text
-            Dlng = sheet.Range("F" & rowNum).Text
-            Dlat = sheet.Range("G" & rowNum).Text
+            lng1 = sheet.Range("C" & rowNum).Text
+            lat1 = sheet.Range("D" & rowNum).Text
+            lng2 = sheet.Range("F" & rowNum).Text
+            lat2 = sheet.Range("G" & rowNum).Text
             lineColor = JsEscape(sheet.Range("M" & rowNum).Text)
             ' CountA counts non-empty cells, but the loop reads the first waypointCount columns from N.
             ' Waypoints must therefore be filled from N onward with no gaps.
@@ -44,7 +44,7 @@ Partial Public Class DataMapAddin
             End If
             JsScript = "map.clearMap();
                         var driving = new AMap.Driving({map: map,policy: AMap.DrivingPolicy['" & JsEscape(sheet.Range("D3").Text) & "']});
-                        driving.search([" & JsNumberOfText(Olng) & "," & JsNumberOfText(Olat) & "],[" & JsNumberOfText(Dlng) & "," & JsNumberOfText(Dlat) & "],{" & waypoints & "}); 
+                        driving.search([" & JsNumberOfText(lng1) & "," & JsNumberOfText(lat1) & "],[" & JsNumberOfText(lng2) & "," & JsNumberOfText(lat2) & "],{" & waypoints & "}); 
     function drawRoute (route) {
         var path = parseRouteToPath(route)
                  var startMarker = new AMap.Marker({
@@ -86,10 +86,10 @@ Partial Public Class DataMapAddin
             WebBrowser.RegisterJSExtensionFunction("geoDistanceM", New EO.WebBrowser.JSExtInvokeHandler(AddressOf WebView_JSgeoDistanceM))
             For i = 5 To DataNum
                 Try
-                    Olng = sheet.Range("C" & i).Text
-                    Olat = sheet.Range("D" & i).Text
-                    Dlng = sheet.Range("F" & i).Text
-                    Dlat = sheet.Range("G" & i).Text
+                    lng1 = sheet.Range("C" & i).Text
+                    lat1 = sheet.Range("D" & i).Text
+                    lng2 = sheet.Range("F" & i).Text
+                    lat2 = sheet.Range("G" & i).Text
                     lineColor = JsEscape(sheet.Range("M" & i).Text)
                     waypointCount = CInt(ExcelApp.WorksheetFunction.CountA(sheet.Range("N" & i & ":W" & i)))
                     If waypointCount = 0 Then
@@ -116,7 +116,7 @@ Partial Public Class DataMapAddin
         markers" & i & ".push(marker);
     };"
                     End If
-                    If Not IsNumeric(Olng) Or Not IsNumeric(Olat) Or Not IsNumeric(Dlng) Or Not IsNumeric(Dlat) Then
+                    If Not IsNumeric(lng1) Or Not IsNumeric(lat1) Or Not IsNumeric(lng2) Or Not IsNumeric(lat2) Then
                         sheet.Range("L" & i).Value = "Lng or Lat is not Numeric,"
                     ElseIf sheet.Range("H" & i).Text = "" Then
                         ' "Send" is written before the search runs. The search is asynchronous,
@@ -125,7 +125,7 @@ Partial Public Class DataMapAddin
                         sheet.Range("L" & i).Value = "Send"
                         JsScript = "
                         var driving" & i & " = new AMap.Driving({policy: AMap.DrivingPolicy['" & JsEscape(sheet.Range("D3").Text) & "']});
-                        driving" & i & ".search([" & JsNumberOfText(Olng) & "," & JsNumberOfText(Olat) & "],[" & JsNumberOfText(Dlng) & "," & JsNumberOfText(Dlat) & "],{" & waypoints & "}, function(status, result) {
+                        driving" & i & ".search([" & JsNumberOfText(lng1) & "," & JsNumberOfText(lat1) & "],[" & JsNumberOfText(lng2) & "," & JsNumberOfText(lat2) & "],{" & waypoints & "}, function(status, result) {
                         if (status === 'complete' && result.info === 'OK') {                       
                         geoDistanceM(" & i & ",result.routes[0].distance,result.routes[0].time,result.routes[0].tolls,result.routes[0].tolls_distance,'完成');drawRoute(result.routes[0]);" & waypointMarkers & "};
                         if (status === 'error') {geoDistanceM(" & i & ",'','','','',errorCodes[result]);};

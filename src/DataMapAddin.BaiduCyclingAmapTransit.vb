@@ -21,14 +21,14 @@ Partial Public Class DataMapAddin
         Dim evstr As String = "", paras As String = ""
         If showStatus Then
             paras = "renderOptions: {map: map, autoViewport: true},"
-            Dim Olng = sheet.Range("B" & rowNum).Text
-            Dim Olat = sheet.Range("C" & rowNum).Text
-            Dim Dlng = sheet.Range("F" & rowNum).Text
-            Dim Dlat = sheet.Range("G" & rowNum).Text
+            Dim lng1 = sheet.Range("B" & rowNum).Text
+            Dim lat1 = sheet.Range("C" & rowNum).Text
+            Dim lng2 = sheet.Range("F" & rowNum).Text
+            Dim lat2 = sheet.Range("G" & rowNum).Text
             ' Clearing old overlays first means only this row's route stays on the map. Nothing is
             ' written back to the sheet in this mode.
-            evstr = "map.clearOverlays();var p1 = new BMap.Point(" & JsNumberExpr(Olng) & ", " & JsNumberExpr(Olat) & ");
-                                    var p2 = new BMap.Point(" & JsNumberExpr(Dlng) & ", " & JsNumberExpr(Dlat) & ");
+            evstr = "map.clearOverlays();var p1 = new BMap.Point(" & JsNumberExpr(lng1) & ", " & JsNumberExpr(lat1) & ");
+                                    var p2 = new BMap.Point(" & JsNumberExpr(lng2) & ", " & JsNumberExpr(lat2) & ");
                                     var riding= new BMap.RidingRoute(map, {
                                         " & paras & "
                                     });
@@ -43,11 +43,11 @@ Partial Public Class DataMapAddin
         WebBrowser.RegisterJSExtensionFunction("geoDistance", New EO.WebBrowser.JSExtInvokeHandler(AddressOf WebView_JSgeobDistance))
         For i As Integer = 5 To DataNum
             Try
-                Dim Olng = sheet.Range("B" & i).Text
-                Dim Olat = sheet.Range("C" & i).Text
-                Dim Dlng = sheet.Range("F" & i).Text
-                Dim Dlat = sheet.Range("G" & i).Text
-                If Not IsNumeric(Olng) Or Not IsNumeric(Olat) Or Not IsNumeric(Dlng) Or Not IsNumeric(Dlat) Then
+                Dim lng1 = sheet.Range("B" & i).Text
+                Dim lat1 = sheet.Range("C" & i).Text
+                Dim lng2 = sheet.Range("F" & i).Text
+                Dim lat2 = sheet.Range("G" & i).Text
+                If Not IsNumeric(lng1) Or Not IsNumeric(lat1) Or Not IsNumeric(lng2) Or Not IsNumeric(lat2) Then
                     sheet.Range("N" & i).Value = "Lng or Lat is not Numeric,"
                 Else
                     ' Rows that already have a distance in column J are skipped, so running again
@@ -58,8 +58,8 @@ Partial Public Class DataMapAddin
                         ' geoDistance receives (row, distance, duration, cost, status). Cost is
                         ' always empty for riding. A failed search returns without calling it, so
                         ' the row stays at "Send" with J empty.
-                        evstr = "var p1 = new BMap.Point(" & JsNumberExpr(Olng) & ", " & JsNumberExpr(Olat) & ");
-                                    var p2 = new BMap.Point(" & JsNumberExpr(Dlng) & ", " & JsNumberExpr(Dlat) & ");
+                        evstr = "var p1 = new BMap.Point(" & JsNumberExpr(lng1) & ", " & JsNumberExpr(lat1) & ");
+                                    var p2 = new BMap.Point(" & JsNumberExpr(lng2) & ", " & JsNumberExpr(lat2) & ");
                                     var id = " & i & ";
                                     var searchComplete = function(results) {
                                         if (riding" & i & ".getStatus() != BMAP_STATUS_SUCCESS) {
@@ -126,24 +126,24 @@ Partial Public Class DataMapAddin
             Exit Sub
         End If
         If showStatus Then
-            Dim Olng = sheet.Range("B" & rowNum).Text
-            Dim Olat = sheet.Range("C" & rowNum).Text
-            Dim Dlng = sheet.Range("F" & rowNum).Text
-            Dim Dlat = sheet.Range("G" & rowNum).Text
+            Dim lng1 = sheet.Range("B" & rowNum).Text
+            Dim lat1 = sheet.Range("C" & rowNum).Text
+            Dim lng2 = sheet.Range("F" & rowNum).Text
+            Dim lat2 = sheet.Range("G" & rowNum).Text
             evstr = "map.clearMap();
                         var transfer = new AMap.Transfer ({map: map,city: " & JsJsonString(sheet.Range("F3").Text) & "," & paras & "policy: AMap.TransferPolicy[" & JsJsonString(sheet.Range("D3").Text) & "]});
-                        transfer.search([" & JsNumberExpr(Olng) & "," & JsNumberExpr(Olat) & "],[" & JsNumberExpr(Dlng) & "," & JsNumberExpr(Dlat) & "]); "
+                        transfer.search([" & JsNumberExpr(lng1) & "," & JsNumberExpr(lat1) & "],[" & JsNumberExpr(lng2) & "," & JsNumberExpr(lat2) & "]); "
             WebBrowser.EvalScript(evstr)
             Exit Sub
         End If
         WebBrowser.RegisterJSExtensionFunction("geoDistance", New EO.WebBrowser.JSExtInvokeHandler(AddressOf WebView_JSgeoDistance))
         For i As Integer = 5 To DataNum
             Try
-                Dim Olng = sheet.Range("B" & i).Text
-                Dim Olat = sheet.Range("C" & i).Text
-                Dim Dlng = sheet.Range("F" & i).Text
-                Dim Dlat = sheet.Range("G" & i).Text
-                If Not IsNumeric(Olng) Or Not IsNumeric(Olat) Or Not IsNumeric(Dlng) Or Not IsNumeric(Dlat) Then
+                Dim lng1 = sheet.Range("B" & i).Text
+                Dim lat1 = sheet.Range("C" & i).Text
+                Dim lng2 = sheet.Range("F" & i).Text
+                Dim lat2 = sheet.Range("G" & i).Text
+                If Not IsNumeric(lng1) Or Not IsNumeric(lat1) Or Not IsNumeric(lng2) Or Not IsNumeric(lat2) Then
                     sheet.Range("N" & i).Value = "Lng or Lat is not Numeric,"
                 Else
                     If sheet.Range("J" & i).Text = "" Then
@@ -152,7 +152,7 @@ Partial Public Class DataMapAddin
                         ' handler writes to N.
                         evstr = "
                         var transfer  = new AMap.Transfer ({city: " & JsJsonString(sheet.Range("F3").Text) & "," & paras & "policy: AMap.TransferPolicy[" & JsJsonString(sheet.Range("D3").Text) & "]});
-                        transfer.search([" & JsNumberExpr(Olng) & "," & JsNumberExpr(Olat) & "],[" & JsNumberExpr(Dlng) & "," & JsNumberExpr(Dlat) & "], function(status, result) {
+                        transfer.search([" & JsNumberExpr(lng1) & "," & JsNumberExpr(lat1) & "],[" & JsNumberExpr(lng2) & "," & JsNumberExpr(lat2) & "], function(status, result) {
                         if (status === 'complete' && result.info === 'OK') {
                         geoDistance(" & i & ",result.plans[0].distance,result.plans[0].time,result.plans[0].cost,'','完成');
                         };
