@@ -215,13 +215,13 @@ Public Class Login
 
     Private Sub Initialize_File()
         Try
-            Dim exists As Boolean
-            exists = My.Computer.FileSystem.DirectoryExists(FilePath & "\images")
-            If exists = False Then
+            Dim rtn As Boolean
+            rtn = My.Computer.FileSystem.DirectoryExists(FilePath & "\images")
+            If rtn = False Then
                 My.Computer.FileSystem.CreateDirectory(FilePath & "\images")
             End If
-            exists = My.Computer.FileSystem.DirectoryExists(FilePath & "\emf")
-            If exists = False Then
+            rtn = My.Computer.FileSystem.DirectoryExists(FilePath & "\emf")
+            If rtn = False Then
                 My.Computer.FileSystem.CreateDirectory(FilePath & "\emf")
             End If
 
@@ -252,162 +252,162 @@ Public Class Login
     End Sub
 
     Private Sub pushEmfiles()
-        Dim exists As Boolean
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\China.emf")
-        If exists = False Then
+        Dim rtn As Boolean
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\China.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\China.emf", My.Resources.China, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\BeiJing.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\BeiJing.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\BeiJing.emf", My.Resources.BeiJing, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\TianJin.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\TianJin.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\TianJin.emf", My.Resources.TianJin, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\AnHui.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\AnHui.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\AnHui.emf", My.Resources.AnHui, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\AoMen.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\AoMen.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\AoMen.emf", My.Resources.AoMen, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\FuJian.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\FuJian.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\FuJian.emf", My.Resources.FuJian, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\GanSu.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\GanSu.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\GanSu.emf", My.Resources.GanSu, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\GuangDong.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\GuangDong.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\GuangDong.emf", My.Resources.GuangDong, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\GuangXi.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\GuangXi.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\GuangXi.emf", My.Resources.GuangXi, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\GuiZhou.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\GuiZhou.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\GuiZhou.emf", My.Resources.GuiZhou, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\HaiNan.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\HaiNan.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\HaiNan.emf", My.Resources.HaiNan, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\HeBei.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\HeBei.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\HeBei.emf", My.Resources.HeBei, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\HeNan.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\HeNan.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\HeNan.emf", My.Resources.HeNan, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\HeiLongJiang.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\HeiLongJiang.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\HeiLongJiang.emf", My.Resources.HeiLongJiang, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\HuBei.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\HuBei.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\HuBei.emf", My.Resources.HuBei, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\HuNan.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\HuNan.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\HuNan.emf", My.Resources.HuNan, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\JiLin.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\JiLin.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\JiLin.emf", My.Resources.JiLin, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\JiangSu.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\JiangSu.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\JiangSu.emf", My.Resources.JiangSu, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\JiangXi.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\JiangXi.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\JiangXi.emf", My.Resources.JiangXi, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\LiaoNing.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\LiaoNing.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\LiaoNing.emf", My.Resources.LiaoNing, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\NeiMengGu.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\NeiMengGu.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\NeiMengGu.emf", My.Resources.NeiMengGu, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\NingXia.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\NingXia.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\NingXia.emf", My.Resources.NingXia, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\QingHai.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\QingHai.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\QingHai.emf", My.Resources.QingHai, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\ShanDong.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\ShanDong.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\ShanDong.emf", My.Resources.ShanDong, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\ShanXi1.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\ShanXi1.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\ShanXi1.emf", My.Resources.ShanXi1, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\ShanXi3.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\ShanXi3.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\ShanXi3.emf", My.Resources.ShanXi3, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\ShangHai.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\ShangHai.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\ShangHai.emf", My.Resources.ShangHai, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\SiChuan.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\SiChuan.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\SiChuan.emf", My.Resources.SiChuan, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\XiZang.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\XiZang.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\XiZang.emf", My.Resources.XiZang, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\XiangGang.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\XiangGang.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\XiangGang.emf", My.Resources.XiangGang, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\XinJiang.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\XinJiang.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\XinJiang.emf", My.Resources.XinJiang, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\YunNan.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\YunNan.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\YunNan.emf", My.Resources.YunNan, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\ZheJiang.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\ZheJiang.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\ZheJiang.emf", My.Resources.ZheJiang, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\emf\ChongQing.emf")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\emf\ChongQing.emf")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\emf\ChongQing.emf", My.Resources.ChongQing, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\regeions.ini")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\regeions.ini")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllText(FilePath & "\regeions.ini", My.Resources.regeions, False)
         End If
 
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\Plane1.svg")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\Plane1.svg")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\Plane1.svg", My.Resources.Plane1, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\Plane2.svg")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\Plane2.svg")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\Plane2.svg", My.Resources.Plane2, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\Plane3.svg")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\Plane3.svg")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\Plane3.svg", My.Resources.Plane3, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\tree.svg")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\tree.svg")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\tree.svg", My.Resources.tree, False)
         End If
 
@@ -415,77 +415,77 @@ Public Class Login
 
     Private Sub pushPngfiles()
 
-        Dim exists As Boolean
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\marker_azure.png")
-        If exists = False Then
+        Dim rtn As Boolean
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\marker_azure.png")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\marker_azure.png", My.Resources.marker_azure, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\marker_chartreuse.png")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\marker_chartreuse.png")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\marker_chartreuse.png", My.Resources.marker_chartreuse, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\marker_pink.png")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\marker_pink.png")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\marker_pink.png", My.Resources.marker_pink, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\maskBeer.png")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\maskBeer.png")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\maskBeer.png", My.Resources.maskBeer, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\maskBoat.png")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\maskBoat.png")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\maskBoat.png", My.Resources.maskBoat, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\maskCircle.png")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\maskCircle.png")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\maskCircle.png", My.Resources.maskCircle, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\maskHeart.png")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\maskHeart.png")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\maskHeart.png", My.Resources.maskHeart, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\maskMan.png")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\maskMan.png")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\maskMan.png", My.Resources.maskMan, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\maskPoint.png")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\maskPoint.png")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\maskPoint.png", My.Resources.maskPoint, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\maskTree.png")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\maskTree.png")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\maskTree.png", My.Resources.maskTree, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\photoApple.png")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\photoApple.png")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\photoApple.png", My.Resources.photoApple, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\photoLemon.png")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\photoLemon.png")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\photoLemon.png", My.Resources.photoLemon, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\photOrange.png")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\photOrange.png")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\photOrange.png", My.Resources.photOrange, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\photoTomato.png")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\photoTomato.png")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\photoTomato.png", My.Resources.photoTomato, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\pin_azure.png")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\pin_azure.png")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\pin_azure.png", My.Resources.pin_azure, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\pin_chartreuse.png")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\pin_chartreuse.png")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\pin_chartreuse.png", My.Resources.pin_chartreuse, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\pin_pink.png")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\pin_pink.png")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\pin_pink.png", My.Resources.pin_pink, False)
         End If
-        exists = My.Computer.FileSystem.FileExists(FilePath & "\images\car.png")
-        If exists = False Then
+        rtn = My.Computer.FileSystem.FileExists(FilePath & "\images\car.png")
+        If rtn = False Then
             My.Computer.FileSystem.WriteAllBytes(FilePath & "\images\car.png", My.Resources.car, False)
         End If
     End Sub
