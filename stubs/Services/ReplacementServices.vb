@@ -19,7 +19,6 @@ Public NotInheritable Class ReplacementServices
 
     Private Shared ReadOnly gate As New Object
     Private Shared listener As HttpListener
-    Private Shared baseUrlValue As String
     ' The address the hosts point at. It outlives Stop, because a prefix once registered stays.
     Private Shared target As String
 
@@ -34,14 +33,14 @@ Public NotInheritable Class ReplacementServices
             probe.Start()
             Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
             probe.Stop()
-            baseUrlValue = "http://127.0.0.1:" & port & "/"
+            Dim baseUrl As String = "http://127.0.0.1:" & port & "/"
             listener = New HttpListener
-            listener.Prefixes.Add(baseUrlValue)
+            listener.Prefixes.Add(baseUrl)
             listener.Start()
             Dim loopThread As New Thread(AddressOf Serve)
             loopThread.IsBackground = True
             loopThread.Start(listener)
-            target = baseUrlValue
+            target = baseUrl
             ' Every remote host now shares this one endpoint, and the code leaves some readers
             ' open, so the per-endpoint connection limit must not be the bottleneck.
             ServicePointManager.DefaultConnectionLimit = 1000
@@ -54,7 +53,6 @@ Public NotInheritable Class ReplacementServices
             If listener Is Nothing Then Exit Sub
             listener.Close()
             listener = Nothing
-            baseUrlValue = Nothing
         End SyncLock
     End Sub
 
